@@ -2016,4 +2016,245 @@ Public Class BulkQuotesXLManager
         End With
         myFormManager = Nothing
     End Sub
+
+#Region " Default texts and values "
+
+    ''' <summary>
+    ''' Title of the message boxes the manager's forms show for a refused entry.
+    ''' </summary>
+    Public Const TextErrorProgram As String = "Program error"
+
+    Private Const RegistrationKey As String = ""
+    Private Const Comma As String = ","
+    ''' <summary>
+    ''' Anchor cell of the settings table, and the default start cell of a download.
+    ''' </summary>
+    Private Const DefaultName As String = "A1"
+    ''' <summary>
+    ''' Placeholder that the messages carry for a sheet or field name; callers Replace it.
+    ''' </summary>
+    Private Const TEXTREPLICATEConst As String = "%1"
+    ''' <summary>
+    ''' An empty text: the sheet builders below and ViewDataToSheetExcel leave a cell, comment size,
+    ''' comment colour or number format given it unset.
+    ''' </summary>
+    Private Const nonText As String = ""
+    ''' <summary>
+    ''' The character that marks a ticked function in a string of ticks, one character per function.
+    ''' </summary>
+    Private Const numTrue As String = "1"
+
+    Private Const FunctionID As String = "Function"
+    Private Const SubID As String = "Sub"
+    Private Const ArrayFormulaID As String = "ArrayFormula"
+
+    Private Const BulkQuotes_RangeTickerConst As String = "BulkQuotes_RangeTicker"
+    ''' <summary>
+    ''' The codes cFieldsSheet.DecodePeriodicity reads.
+    ''' </summary>
+    Private Const PeriodicityValuesConst As String = "d,w,m"
+    ''' <summary>
+    ''' TypeDirectionOfData: from top to bottom, from bottom to top.
+    ''' </summary>
+    Private Const DataDirectionValuesConst As String = "FTB,FBT"
+    ''' <summary>
+    ''' Source names cFieldsSheet decodes, in TypeManagerRequest order (ManagerForm indexes this
+    ''' list with the chosen source). DataSourceListValuesConst names the same sources for the
+    ''' source combo box.
+    ''' </summary>
+    Private Const DataSourceValuesConst As String = "YAHOOADJUSTICLOSEM,YAHOO,YAHOODIVIDENDS,YAHOOOPTIONS,PIFIN,GOOGLE,CBOEOPTIONS"
+    Private Const DataSourceListValuesConst As String = "Yahoo historical adjusted,Yahoo historical,Yahoo dividends,Yahoo options,PIFIN,Google historical,CBOE options"
+    ''' <summary>
+    ''' The field names DataFieldsForm writes.
+    ''' </summary>
+    Private Const DataFieldsConst As String = "Date,Open,High,Low,Close,Volume,AdjClose,OpenInt,Dividend"
+
+    Private Const Text_Not_Select As String = "Not selected"
+    Private Const TextPostRequeest As String = "POST request"
+    Private Const TextHeadRequeest As String = "HEAD request"
+    Private Const TextOptionRequeest As String = "OPTIONS request"
+    Private Const TextPut_Require As String = "PUT request"
+    Private Const TextTrace_Require As String = "TRACE request"
+
+    ' Symbol lookup pages, opened by ManagerForm's link.
+    Private Const ADDRESS_FX As String = "http://finance.yahoo.com/lookup"
+    Private Const Yahoo_Site As String = "http://finance.yahoo.com"
+    Private Const YahooUK_Site As String = "http://uk.finance.yahoo.com"
+    Private Const YahooCanada_Site As String = "http://ca.finance.yahoo.com"
+    ' Source names that ArrayDataSource adds to DownloadForm's section titles.
+    Private Const YahooJapanEnglish_Site As String = "Yahoo Japan English site"
+    Private Const YahooJapanRussian_Site As String = "Yahoo Japan Russian site"
+    Private Const YahooJapanGerman_Site As String = "Yahoo Japan German site"
+    Private Const YahooJapanFranze_Site As String = "Yahoo Japan French site"
+    Private Const GoogleEngeenering_Site As String = "Google engineering site"
+    Private Const Yahoo_JAVA_Site As String = "Yahoo Java site"
+
+    ' The settings form's chart type list, in the order ProverkaStringDefaultChart reads the
+    ' chosen index: lines, candlestick, bars.
+    Private Const StillIntra_Link As String = "Lines"
+    Private Const StillEOD_Link As String = "Candlestick"
+    Private Const StillEOD_Error As String = "Bars"
+    ' The settings form's chart size list, in typeChartSize order.
+    Private Const ValueChartSize As String = "Small"
+    Private Const ValueChartWidthHeight As String = "Normal"
+
+    ' The sheet's column headers (row 1) and its default row (row 2).
+    Private Const TextSettings As String = "Settings"
+    Private Const TextAddresses As String = "Addresses"
+    Private Const TextFields As String = "Fields"
+    Private Const TextDateStart As String = "Start date"
+    Private Const TextDateEnd As String = "End date"
+    Private Const TextEnd As String = "End"
+    Private Const TextHour As String = "Hour"
+    Private Const TextIs12hoursFormat As String = "12-hour format"
+    Private Const TextDateFormat As String = "Date format"
+    Private Const TextSymbol As String = "Symbol"
+    Private Const TextSuffix As String = "Suffix"
+    Private Const TextCreated As String = "Created"
+    ' These two fill the default row's start and end dates, which CheckStartEndDate requires and
+    ' reads as dates in the current culture: the same 60 days up to today that ManagerForm offers.
+    Private Shared ReadOnly Text_From_Project As String = DateAdd(DateInterval.Day, -60, Date.Today).ToShortDateString()
+    Private Shared ReadOnly Text As String = Date.Today.ToShortDateString()
+
+    ' Messages. TextErrorField's default marks the field name with a pair of double quotes, the
+    ' placeholder SettingsForm replaces; messages with TEXTREPLICATEConst name a sheet or field.
+    Private Const Text_An_Invalid_Value_Has_Been_Entered_In_One_Or_More_Fields_001 As String = "An invalid value has been entered in one or more fields: """""
+    Private Const TextRegistrationedError As String = "Registration error"
+    Private Const TextErrorDontAddress002 As String = "Error: not an address"
+    Private Const TextNonSelect001 As String = "Nothing selected"
+    Private Const TextErrorNotSheetExcel001 As String = "Error: there is no Excel sheet " & TEXTREPLICATEConst
+    Private Const TextParametersAreNotValidMessage As String = "The parameters are not valid"
+    Private Const TextErrorNotFieldsExecuteMacros As String = "Error: no fields to execute the macros"
+    Private Const TextErrorDataValueMessage As String = "Error in a data value"
+    Private Const TextTrialExpiredMessage As String = "The trial period has expired."
+    Private Const TextTrialPeriodMessage As String = "Trial period, days left: "
+    Private Const TextNotFieldsViewMessage As String = "There are no fields to view"
+    Private Const TextErrorSymbolInNameMessage As String = "Error: wrong symbol in the name of " & TEXTREPLICATEConst
+    Private Const TextErrorEndStartDateMessage As String = "Error: the start date is after the end date"
+    Private Const TextErrorTickerIsEmptyMessage As String = "Error: the ticker is empty"
+    Private Const TextTableStillBlue As String = "Blue"
+    Private Const TextTableStillGreen As String = "Green"
+    Private Const TextTableStillYellow As String = "Yellow"
+    Private Const TextTableStillNone As String = "None"
+    Private Const textErrorOutputArrayLessLagMessage As String = "Error: the output array is shorter than the lag"
+    Private Const textErrorOutputArrayMinMessage As String = "Error: the output array is shorter than the minimum"
+    Private Const textErrorOutputArrayLagLag2Message As String = "Error: the output array is shorter than lag and lag 2"
+    Private Const textErrorOutputArrayTEMAMessage As String = "Error: the output array is too short for TEMA"
+    Private Const Text_Run_Group_Functions As String = "Run group functions"
+    Private Const Most_Bullish As String = "Most bullish"
+    Private Const Most_Bearish As String = "Most bearish"
+    Private Const Less_Lag_Lag2 As String = "Less lag lag 2"
+    Private Const TextMacro As String = "Macro"
+    Private Const TextAllExecuted As String = "All executed"
+    Private Const TextNonSelect As String = "Nothing selected"
+    Private Const TextErrorDontAddress As String = "Error: no address on sheet " & TEXTREPLICATEConst
+    Private Const TextErrorInCell As String = "Error in a cell"
+    Private Const TextDownloadError_Message As String = "Download error"
+    Private Const TextDownloadDataSucsessfullyCompleted As String = "Data download successfully completed"
+    Private Const TextMacro_Executed As String = "Macro executed"
+    Private Const TextErrorSelectiveDownloadMessage As String = "Error in the selective download"
+    Private Const TextBillWilliamsProfitunity_FadeMessage As String = "Fade"
+    Private Const TextBillWilliamsProfitunity_FakeMessage As String = "Fake"
+    Private Const TextBillWilliamsProfitunity_SquatMessage As String = "Squat"
+
+    Private Const Text_All_Functions As String = "All functions"
+    Private Const Text_Trend_Indicators As String = "Trend indicators"
+    Private Const Text_Volatility_Indicators As String = "Volatility indicators"
+    Private Const Text_Momentum_Indicators As String = "Momentum indicators"
+    Private Const Text_Market_Strength_Indicators As String = "Market strength indicators"
+    Private Const Text_Support_and_Resistance_Indicators As String = "Support and resistance indicators"
+    Private Const Text_Basic_Functions As String = "Basic functions"
+    Private Const Text_Statistical_Functions As String = "Statistical functions"
+    Private Const Text_Alerts_Functions As String = "Alerts functions"
+    Private Const Text_Tool_Developer As String = "Tool developer"
+
+    ' Descriptions of the autorun functions, one per entry of ArrayComments.
+    Private Const TextAccDistr_Comment As String = "Accumulation/distribution"
+    Private Const TextAccumulation_Distribution_Line_Comment As String = "Accumulation distribution line"
+    Private Const TextAccumulator_Comment As String = "Accumulator"
+    Private Const TextAroon_Comment As String = "Aroon"
+    Private Const TextATR_Comment As String = "Average true range (ATR)"
+    Private Const TextBarOffset_Comment As String = "Bar offset"
+    Private Const TextBarsEx_Comment As String = "Bars ex"
+    Private Const TextBarsSince_Comment As String = "Bars since"
+    Private Const TextBarsSinceN_Comment As String = "Bars since N"
+    Private Const TextBetween_Comment As String = "Between"
+    Private Const TextBollingerBands_Comment As String = "Bollinger bands"
+    Private Const TextBollingerBandwidth_Comment As String = "Bollinger bandwidth"
+    Private Const TextBoundIndicator_Comment As String = "Bound indicator"
+    Private Const TextBullishColor_Comment As String = "Bullish color"
+    Private Const TextCCI_Comment As String = "Commodity channel index (CCI)"
+    Private Const TextChaikinMoneyFlow_Comment As String = "Chaikin money flow"
+    Private Const TextChaikinOscillator_Comment As String = "Chaikin oscillator"
+    Private Const TextChaikinVolatility_Comment As String = "Chaikin volatility"
+    Private Const TextChandeForecast_Comment As String = "Chande forecast"
+    Private Const TextChandeMO_Comment As String = "Chande momentum oscillator"
+    Private Const TextCirclePattern_Comment As String = "Circle pattern"
+    Private Const TextCloseAboveBand_Comment As String = "Close above band"
+    Private Const TextCloseBelowBand_Comment As String = "Close below band"
+    Private Const TextClustered_Comment As String = "Clustered"
+    Private Const TextCommodityChannelIndex_Comment As String = "Commodity channel index"
+    Private Const TextCompareClose_Comment As String = "Compare close"
+    Private Const TextCorrelation_Comment As String = "Correlation"
+    Private Const TextCrossAnn_Comment As String = "Cross ann"
+    Private Const TextCrosses_Comment As String = "Crosses"
+    Private Const TextCrossOver_Comment As String = "Cross over"
+    Private Const TextcrossUnder_Comment As String = "Cross under"
+    Private Const TextDateChart_Comment As String = "Date chart"
+    Private Const TextDateTime_Comment As String = "Date time"
+    Private Const TextDayOfWeek_Comment As String = "Day of week"
+    Private Const TextDerivative_Comment As String = "Derivative"
+    Private Const TextDifference_Comment As String = "Difference"
+    Private Const TextDMI_Comment As String = "Directional movement index (DMI)"
+    Private Const TextDmiNeg_Comment As String = "Negative directional movement (DMI-)"
+    Private Const TextDmiPos_Comment As String = "Positive directional movement (DMI+)"
+    Private Const TextDoji_Comment As String = "Doji"
+    Private Const TextDoubleEMA_Comment As String = "Double exponential moving average"
+    Private Const TextDoubleTopOrBottom_Comment As String = "Double top or bottom"
+    Private Const TextEaseOfMovement_Comment As String = "Ease of movement"
+    Private Const TextExponentialMovingAverage_Comment As String = "Exponential moving average"
+    Private Const TextExponentialSmoothing_Comment As String = "Exponential smoothing"
+    Private Const TextExtreme_Comment As String = "Extreme"
+    Private Const TextFibonacciTimeZones_Comment As String = "Fibonacci time zones"
+    Private Const TextFlip_Comment As String = "Flip"
+    Private Const TextFlipFlopped_Comment As String = "Flip flopped"
+    Private Const TextForceIndex_Comment As String = "Force index"
+    Private Const TextGrv_Comment As String = "Grv"
+    Private Const TextHigh_Comment As String = "High"
+    Private Const TextHighestDay_Comment As String = "Highest day"
+    Private Const TextHistoricalVolatility_Comment As String = "Historical volatility"
+    Private Const TextHorzFibChartPattern_Comment As String = "Horizontal Fibonacci chart pattern"
+    Private Const TextHourlyPricingAction_Comment As String = "Hourly pricing action"
+    Private Const TextIchimokuKinkoHyo_Comment As String = "Ichimoku kinko hyo"
+    Private Const TextIf_Comment As String = "If"
+    Private Const TextIime_Comment As String = "Iime"
+    Private Const TextIsAboveMA_Comment As String = "Is above MA"
+    Private Const TextIsMAsAligned_Comment As String = "Is MAs aligned"
+    Private Const TextKeltnerChannel_Comment As String = "Keltner channel"
+    Private Const TextKSTIndicator_Comment As String = "KST indicator"
+    Private Const TextKyleOscillator_Comment As String = "Kyle oscillator"
+    Private Const TextLagLSMA_Comment As String = "Lag LSMA"
+    Private Const TextLags_Comment As String = "Lags"
+    Private Const TextLastValue_Comment As String = "Last value"
+    Private Const TextLastVisibleValue_Comment As String = "Last visible value"
+    Private Const TextLaterValue_Comment As String = "Later value"
+    Private Const TextLatestbarValue_Comment As String = "Latest bar value"
+    Private Const TextLengthOfFalseTrend_Comment As String = "Length of false trend"
+    Private Const TextLengthOfTrend_Comment As String = "Length of trend"
+    Private Const TextLessLag_Comment As String = "Less lag"
+    Private Const TextLevels_Comment As String = "Levels"
+    Private Const TextLinearReg_Comment As String = "Linear regression"
+    Private Const TextLinearRegressionZ_Comment As String = "Linear regression Z"
+    Private Const TextLinRegAngle_Comment As String = "Linear regression angle"
+    Private Const TextLinRegSlope_Comment As String = "Linear regression slope"
+    Private Const TextLow_Comment As String = "Low"
+    Private Const TextLowestDay_Comment As String = "Lowest day"
+    Private Const TextMACD_Comment As String = "Moving average convergence/divergence (MACD)"
+    Private Const TextMACDHistogram_Comment As String = "MACD histogram"
+    Private Const TextMarketFacilitationIndex_Comment As String = "Market facilitation index"
+    Private Const TextMassIndex_Comment As String = "Mass index"
+    Private Const TextMaxOf_Comment As String = "Max of"
+    Private Const TextMedianPrice_Comment As String = "Median price"
+
+#End Region
 End Class

@@ -3027,4 +3027,13 @@ Public Class DownloadForm
     End Structure
 #End Region
 
+#Region "Hidden texts"
+    ''' <summary>
+    ''' Hidden texts of this form, looked up by number; their text is not part of the sources.
+    ''' </summary>
+    Private Shared Function bcLiterals(ByVal n As Integer) As String
+        Return String.Empty
+    End Function
+#End Region
+
 End Class

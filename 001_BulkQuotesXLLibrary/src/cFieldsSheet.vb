@@ -17,7 +17,7 @@ Public Class cFieldsSheet
         ' misspelling does not count (fix 090411)
         tmp = UCase(ServerName)
         Select Case tmp
-            Case "YAHOO", "YAHOOSERVER"
+            Case "YAHOO", "YAHOOSERVER", "YAHOOADJUSTICLOSEM"
                 DecodeServerNameToTypeWebRequest = velranoEnums.TypeWebRequest.WebYahooServer
             Case "YAHOODIVIDENDS", "YAHOODIVIDENDSERVER"
                 DecodeServerNameToTypeWebRequest = velranoEnums.TypeWebRequest.WebYahooServerDividends

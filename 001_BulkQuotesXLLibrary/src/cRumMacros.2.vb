@@ -14,7 +14,7 @@ Partial Public Class cRumMacros
     ''' Unrecognised text leaves the result at Values. Str must not be Nothing, since ToLower is
     ''' called on it.
     ''' </summary>
-    Private Shared Function fReturnStrEnumTATypeFunc(ByRef Str As String) As EnumTypeFunctionsTA
+    Private Shared Function ProverkaIntegerKeyFunTA(ByRef Str As String) As EnumTypeFunctionsTA
         Dim EnumTATypeTA As EnumTypeFunctionsTA = EnumTypeFunctionsTA.Values
         Select Case Str.ToLower
             Case EncodedStrings.GetString(-977703056)
@@ -53,7 +53,7 @@ Partial Public Class cRumMacros
                 Return 0
         End Select
     End Function
-    Private Shared Function fReturnMovType(ByVal e As TA4Net.CTAFunctions.axltaMovingAverageType) As String
+    Private Shared Function ProverkaStringMovingAverageMethod(ByVal e As TA4Net.CTAFunctions.axltaMovingAverageType) As String
 
         ' Enum values map to ArrayTypeMethod one position lower, so value 1 reads element 0. An
         ' enum value of 0 or one beyond the array bounds throws here, and nothing catches it.
@@ -63,9 +63,9 @@ Partial Public Class cRumMacros
     ''' Returns the smallest number of data rows the given indicator needs before it can produce
     ''' output. MinPeriod and MaxPeriod are used only by the cases that read them.
     ''' </summary>
-    Private Shared Function fReturnMinMaxPeriodFromKeyFunction(ByRef TypeCoreFunction As keyFunctions, ByVal MinPeriod As Integer, ByVal MaxPeriod As Integer) As Integer
+    Private Shared Function ProverkakeyFunAddMethod(ByRef TypeCoreFunction As keyFunctions, ByVal MinPeriod As Integer, ByVal MaxPeriod As Integer) As Integer
         Dim TmpMinPeriod As Integer = 0
-        Dim tmpSetting As My.MySettings = CoreLibSettings
+        Dim tmpSetting As My.MySettings = My.Settings
         Select Case TypeCoreFunction
             Case keyFunctions.keyAcceleration
                 ' Two passes each use up Period - 1 rows, so MinPeriod 10 needs 19 rows.
@@ -526,7 +526,7 @@ Partial Public Class cRumMacros
     ''' <summary>
     ''' A missing value takes Default_Soc. Otherwise the trimmed text is used as given.
     ''' </summary>
-    Private Shared Function fReturnSoc(ByRef StrSoc As String, ByRef StrSocAddr As String, ByRef Default_Soc As String) As Boolean
+    Private Shared Function ProverkaStringParameters(ByRef StrSoc As String, ByRef StrSocAddr As String, ByRef Default_Soc As String) As Boolean
         Dim mOK As Boolean = False
         Try
             If StrSoc Is Nothing Then
@@ -549,7 +549,7 @@ Partial Public Class cRumMacros
     ''' for Nothing before writing output. The same contract applies to every function in this
     ''' region.
     ''' </summary>
-    Private Shared Function fAcceleration(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAcceleration(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double() = Nothing
@@ -564,7 +564,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAccumulationDistribution(ByRef StrAddr As String, ByRef StrHigh As String, ByRef StrLow As String, ByRef StrClose As String, ByRef StrVolume As String, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAccumulationDistribution(ByRef StrAddr As String, ByRef StrHigh As String, ByRef StrLow As String, ByRef StrClose As String, ByRef StrVolume As String, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double(,) = Nothing
@@ -581,7 +581,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAdvanceDeclineLine(ByRef StrAddr As String, ByRef StrValues As String, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAdvancedeclineline(ByRef StrAddr As String, ByRef StrValues As String, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double() = Nothing
@@ -596,7 +596,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAroonDown(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAroonDown(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double() = Nothing
@@ -611,7 +611,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAroonOscillator(ByRef StrAddr As String, ByRef StrHigh As String, ByRef StrLow As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAroonOscillator(ByRef StrAddr As String, ByRef StrHigh As String, ByRef StrLow As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double(,) = Nothing
@@ -628,7 +628,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAroonUp(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAroonUp(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double() = Nothing
@@ -643,7 +643,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAverageChanges(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAverageChanges(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double() = Nothing
@@ -658,7 +658,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAverageNegativeChanges(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAverageNegativeChanges(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double() = Nothing
@@ -673,7 +673,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAverageOfVolumeROC(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAverageOfVolumeROC(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Values As Double()
@@ -689,7 +689,7 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAveragePositiveChanges(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAveragePositiveChanges(ByRef StrAddr As String, ByRef StrValues As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double() = Nothing
@@ -704,13 +704,13 @@ Partial Public Class cRumMacros
         Return Result
     End Function
 
-    Private Shared Function fAverageTrueRange(ByRef StrAddr As String, ByRef StrHigh As String, ByRef StrLow As String, ByRef StrClose As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
+    Private Shared Function ProverkakeyAverageTrueRange(ByRef StrAddr As String, ByRef StrHigh As String, ByRef StrLow As String, ByRef StrClose As String, ByRef Period As Integer, ByRef SortOrder As Order) As Double()
         Dim Result As Double() = Nothing
         Try
             Dim Data As Double(,) = Nothing
             Dim Values As Double() = Nothing
             ' High, low and close are supplied with no volume. The needed length comes from the
-            ' keyAverageTrueRange entry in fReturnMinMaxPeriodFromKeyFunction.
+            ' keyAverageTrueRange entry in ProverkakeyFunAddMethod.
             If Not PrepareDataHLOCV(Data, StrAddr, Nothing, StrHigh, StrLow, StrClose, Nothing, SortOrder) Then
                 Exit Try
             End If
@@ -723,3 +723,10 @@ Partial Public Class cRumMacros
 #End Region
 
 End Class
+
+' The encoded strings stay hidden: every number gives an empty string.
+Friend Module EncodedStrings
+    Friend Function GetString(ByVal n As Integer) As String
+        Return String.Empty
+    End Function
+End Module

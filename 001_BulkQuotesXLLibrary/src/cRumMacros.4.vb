@@ -13,7 +13,7 @@ Partial Public Class cRumMacros
     ''' then computes On Balance Volume. The result is Nothing if the data can't be prepared or if
     ''' anything throws, and the caller cannot tell the two cases apart.
     ''' </summary>
-    Private Shared Function computeOnBalanceVolume(ByRef rng As String, ByRef hd As String, _
+    Private Shared Function ProverkakeyOnBalanceVolume(ByRef rng As String, ByRef hd As String, _
                                                    ByRef vl As String, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -43,7 +43,7 @@ Partial Public Class cRumMacros
     ''' column named by hd in rng, using order. The result goes to mTA4Net, and Nothing is returned
     ''' on a False prepare or any exception.
     ''' </summary>
-    Private Shared Function computePercentChange(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyPercentChange(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -63,7 +63,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computePerformance(ByRef rng As String, ByRef hd As String, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyPerformance(ByRef rng As String, ByRef hd As String, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -81,7 +81,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computePositiveChanges(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyPositiveChanges(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -100,7 +100,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computePositiveChangesSum(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyPositiveChangesSum(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -119,7 +119,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computePosNegChangeDiff(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyPositiveNegativeChangesDiff(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -138,7 +138,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computePriceOscillPercDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
+    Private Shared Function ProverkakeyPriceOscillatorPercentDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
                                                        ByRef longParam As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -161,7 +161,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computePriceOscillPointsDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
+    Private Shared Function ProverkakeyPriceOscillatorPointsDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
                                                          ByRef longParam As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -172,7 +172,7 @@ Partial Public Class cRumMacros
 
 
             If cSheetExcelBulkQuotes.PrepareData(espres, rng, hd, order) = False Then Exit Function
-            ' type is converted the same way as in computePriceOscillPercDiff, with no range
+            ' type is converted the same way as in ProverkakeyPriceOscillatorPercentDiff, with no range
             ' check.
             muls = mTA4Net.PriceOscillatorPointsDiff(espres, shortParam, longParam, CType(type, CTAFunctions.axltaMovingAverageType))
             res = muls
@@ -187,7 +187,7 @@ Partial Public Class cRumMacros
     ''' Reads only the open and close columns; days is the period and type selects the
     ''' moving-average kind.
     ''' </summary>
-    Private Shared Function computeQstickIndicator(ByRef rng As String, ByRef hdOpen As String, ByRef hdClose As String, _
+    Private Shared Function ProverkakeyQstickIndicator(ByRef rng As String, ByRef hdOpen As String, ByRef hdClose As String, _
                                                    ByRef days As Integer, ByRef type As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -210,7 +210,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computeRSI(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyRSI(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -229,7 +229,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computeStandardDeviation(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyStandardDeviation(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -252,7 +252,7 @@ Partial Public Class cRumMacros
     ''' Reads high, low and close; daysK and daysD are the two periods passed to
     ''' StochasticOscillator, in that order.
     ''' </summary>
-    Private Shared Function computeStochasticOscillator(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
+    Private Shared Function ProverkakeyStochasticOscillator(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
                                                         ByRef hdClose As String, ByRef daysK As Integer, ByRef daysD As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -274,7 +274,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computeSumLag(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeySumLag(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -293,7 +293,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computeTEMA(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyFunTEMA(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -316,7 +316,7 @@ Partial Public Class cRumMacros
     ''' Unlike the other high/low/close functions here, this also passes hdVolume into the volume
     ''' slot, so a volume header given by the caller is read as well.
     ''' </summary>
-    Private Shared Function computeTrueRange(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
+    Private Shared Function ProverkakeyTrueRange(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
                                              ByRef hdClose As String, ByRef hdVolume As String, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -339,7 +339,7 @@ Partial Public Class cRumMacros
     ''' <summary>
     ''' Reads high, low and close; no period argument.
     ''' </summary>
-    Private Shared Function computeTypicalPrice(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
+    Private Shared Function ProverkakeyTypicalPrice(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
                                                 ByRef hdClose As String, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -358,7 +358,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computeVariance(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyVariance(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -377,7 +377,7 @@ Partial Public Class cRumMacros
         Return res
     End Function
 
-    Private Shared Function computeVolatility(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyVolatility(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -400,7 +400,7 @@ Partial Public Class cRumMacros
     ''' Reads only the high and low columns; roc and sma are passed to VolatilityChaikin in that
     ''' order.
     ''' </summary>
-    Private Shared Function computeVolatilityChaikin(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
+    Private Shared Function ProverkaKeyVolatilityChaikin(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
                                                      ByRef roc As Integer, ByRef sma As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -427,7 +427,7 @@ Partial Public Class cRumMacros
     ''' column holds volume rather than price. type is converted to the moving-average enum without
     ''' a range check.
     ''' </summary>
-    Private Shared Function computeVolumeOscillPercDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
+    Private Shared Function ProverkakeyVolumeOscillatorPercentDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
                                                         ByRef longParam As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -450,10 +450,10 @@ Partial Public Class cRumMacros
     End Function
 
     ''' <summary>
-    ''' Same pattern as computeVolumeOscillPercDiff: one column from hd, an unchecked type-to-enum
+    ''' Same pattern as ProverkakeyVolumeOscillatorPercentDiff: one column from hd, an unchecked type-to-enum
     ''' conversion, short period before long.
     ''' </summary>
-    Private Shared Function computeVolumeOscillPointsDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
+    Private Shared Function ProverkakeyFunVolumeOscillatorPointsDiff(ByRef rng As String, ByRef hd As String, ByRef type As Integer, ByRef shortParam As Integer, _
                                                           ByRef longParam As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -476,7 +476,7 @@ Partial Public Class cRumMacros
     ''' <summary>
     ''' Reads high, low and close; no period argument.
     ''' </summary>
-    Private Shared Function computeWeightedClose(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
+    Private Shared Function ProverkakeyWeightedClose(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
                                                  ByRef hdClose As String, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -496,9 +496,9 @@ Partial Public Class cRumMacros
     End Function
 
     ''' <summary>
-    ''' Same single-column pattern as computeRSI, but calls WilderRSI.
+    ''' Same single-column pattern as ProverkakeyRSI, but calls WilderRSI.
     ''' </summary>
-    Private Shared Function computeWilderRSI(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
+    Private Shared Function ProverkakeyWilderRSI(ByRef rng As String, ByRef hd As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
 
@@ -520,7 +520,7 @@ Partial Public Class cRumMacros
     ''' <summary>
     ''' Reads high, low and close; days is the lookback period.
     ''' </summary>
-    Private Shared Function computeWilliamsR(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
+    Private Shared Function ProverkakeyWilliamsR(ByRef rng As String, ByRef hdHigh As String, ByRef hdLow As String, _
                                              ByRef hdClose As String, ByRef days As Integer, ByRef order As Order) As Double()
         Dim res() As Double
         res = Nothing
@@ -551,7 +551,7 @@ Partial Public Class cRumMacros
     ''' enum member therefore changes nothing here, and a newly added member returns "Unknown" until
     ''' a Case is added for it.
     ''' </summary>
-    Private Shared Function keyToString(ByRef e As velranoEnums.keyFunctions) As String
+    Private Shared Function ProverkaStringKeyTools(ByRef e As velranoEnums.keyFunctions) As String
         Dim function_name As String
 
         function_name = Nothing
@@ -765,7 +765,7 @@ Partial Public Class cRumMacros
     ''' ends the function with the Boolean default, False. Its parameters are ByVal, unlike the
     ''' other helpers in this region.
     ''' </summary>
-    Private Shared Function cerapuerc(ByVal rng As String, ByVal shParam As String) As Boolean
+    Private Shared Function ProverkakeyTool_ClearRNG(ByVal rng As String, ByVal shParam As String) As Boolean
 
         Try
 
@@ -784,7 +784,7 @@ Partial Public Class cRumMacros
     ''' Returns True only when CopyData succeeds, and False on failure or exception. type is passed
     ''' through unchanged, with no check in this method.
     ''' </summary>
-    Private Shared Function copdat(ByRef type As Integer, ByRef shRNG As String, ByRef shUeB As String, _
+    Private Shared Function ProverkakeyTool_CopyData(ByRef type As Integer, ByRef shRNG As String, ByRef shUeB As String, _
                                 ByRef shTicker As String) As Boolean
 
         Try
@@ -803,7 +803,7 @@ Partial Public Class cRumMacros
     ''' <summary>
     ''' Returns True only when TickerHeader succeeds, and False on failure or exception.
     ''' </summary>
-    Private Shared Function tiheder(ByRef shTickersRange As String, ByRef shUeB As String, _
+    Private Shared Function keyTool_HeaderTicker(ByRef shTickersRange As String, ByRef shUeB As String, _
                                     ByRef shHeadersRange As String, ByRef shTicker As String) As Boolean
 
         Try
@@ -823,7 +823,7 @@ Partial Public Class cRumMacros
     ''' Returns True only when CreateSummary succeeds, and False on failure or exception.
     ''' shOrdenDatos is passed through as the data order.
     ''' </summary>
-    Private Shared Function crea_sum(ByRef shTickersRange As String, ByRef rng_ini As String, ByRef shresult_ticker As String, _
+    Private Shared Function ProverkakeyTool_CreateSummary(ByRef shTickersRange As String, ByRef rng_ini As String, ByRef shresult_ticker As String, _
                                     ByRef shOrdenDatos As velranoEnums.Order, ByRef shSumRange As String) As Boolean
 
         Try
@@ -842,7 +842,7 @@ Partial Public Class cRumMacros
     ''' Returns True only when ExportData succeeds, and False on failure or exception. The format
     ''' enum, file and sheet name are passed through without checks in this method.
     ''' </summary>
-    Private Shared Function expodat(ByRef shTickersRange As String, ByRef shData As String, ByRef shTickers As String, _
+    Private Shared Function ProverkakeyTool_ExportData(ByRef shTickersRange As String, ByRef shData As String, ByRef shTickers As String, _
                                     ByRef shDataFormat As velranoEnums.typeDataFormatExportData, ByRef shFile As String, ByRef shSheetName As String) As Boolean
 
         Try

@@ -98,7 +98,7 @@ Partial Public Class cRumMacros
 
     End Function
 
-    Private Shared Function Get_TypeDataFormatExportData(ByVal psTypeData As String) As velranoEnums.typeDataFormatExportData
+    Private Shared Function GetDataFormatExportData(ByVal psTypeData As String) As velranoEnums.typeDataFormatExportData
 
         Dim lee As velranoEnums.typeDataFormatExportData
 
@@ -149,7 +149,7 @@ Partial Public Class cRumMacros
         Return lee
     End Function
 
-    Private Shared Function Macro_ChartStock(ByRef psDummy As String, ByRef psQuotes As String, ByRef psFields As String,
+    Private Shared Function ProverkakeyTool_StockChart(ByRef psDummy As String, ByRef psQuotes As String, ByRef psFields As String,
                                              ByRef psTypeChart As String, ByRef psFilesList As String,
                                              ByRef pdTopScale As Double, ByRef pdBottomScale As Double,
                                              ByRef psYFields As String, ByRef psY2Fields As String,
@@ -171,10 +171,10 @@ Partial Public Class cRumMacros
 
     End Function
 
-    Private Shared Function Get_TypeChart() As String
+    Private Shared Function ProverkaStringDefaultChart() As String
 
 
-        Dim loSettings As My.MySettings = cSettings.MySettings()
+        Dim loSettings As My.MySettings = My.Settings
 
         ' Setting values 0 to 2 select a chart type. Any other value falls through to the LINES
         ' default below.

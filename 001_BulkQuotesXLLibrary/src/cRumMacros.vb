@@ -8,7 +8,7 @@ Partial Public Class cRumMacros
   ''' the sheet directly. Indicators read price columns found on the sheet and print a result block.
   ''' Any other name runs as a workbook macro. The first failing macro stops the list, and sheet
   ''' changes made by earlier macros in the list are kept. groupMacro is ByRef, so the caller sees
-  ''' it rewritten with spaces and line feeds removed.
+  ''' it rewritten with line feeds removed.
   ''' </summary>
   Public Shared Function RunMacro(ByRef SheetName As String, ByRef StartAddressOutput As String, ByRef groupMacro As String, ByRef Order As velranoEnums.Order, ByRef Ticker As String, ByRef DataFields As String, ByRef Periodicity As String) As String
     ' form feeds ProverkaStringKeyTools for labels and messages, and key is passed to PrintOutput.
@@ -155,8 +155,6 @@ Partial Public Class cRumMacros
       OrderField = Nothing
       StochasticField = Nothing
       LiterField = Nothing
-      'Удаляем пробелы
-      groupMacro = Replace(groupMacro, " ", String.Empty)
       'Удаляем символы LineBREAK
       groupMacro = Replace(groupMacro, vbLf, String.Empty)
       'Разбираем макросы на подмакросы
@@ -190,13 +188,14 @@ Partial Public Class cRumMacros
         ' Only this counter is reset with the slots. It later decides how many arguments Run
         ' receives, so it must start at 0 for each macro.
         intFieldToolThird = 0
-        ' The macro name ends at the first space, and the rest is argument text. A PosEqual of 0
-        ' (no space) or 1 (leading space) leaves the whole item as the name with no arguments.
+        ' The macro name ends at the first space of the trimmed item, and the rest is argument
+        ' text. A PosEqual of 0 (no space) leaves the whole item as the name with no arguments.
+        Macro = LocalValue
         PosEqual = InStr(1, Macro, " ")
         If PosEqual > 1 Then
           LocalValue = Left(Macro, PosEqual - 1).Trim
           LocalValue = Trim(LocalValue)
-          ' The argument text is cut from the untrimmed Macro and trimmed afterwards.
+          ' The argument text is cut from Macro and trimmed afterwards.
           FieldToolOne = Mid(Macro, PosEqual + 1).Trim
           FieldToolOne = Replace(FieldToolOne, vbLf, String.Empty)
           FieldToolOne = Replace(FieldToolOne, vbCrLf, ";")
@@ -284,7 +283,7 @@ Partial Public Class cRumMacros
                 form = velranoEnums.keyFunctions.keyTool_ClearRNG
                 ' The validator fills ClearRangeAddress from the first argument. A False return
                 ' stops the whole list before anything is cleared.
-                If Not ProverkaIntegerParameters(FieldToolFirst, SheetName, ClearRangeAddress) Then
+                If Not fReturnStrTitle(FieldToolFirst, SheetName, ClearRangeAddress) Then
                   ' Error texts follow the pattern tool name, colon, reason. Every parameter
                   ' failure below builds its message the same way.
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
@@ -303,7 +302,7 @@ Partial Public Class cRumMacros
                 ' StartAddressOutputTemp, intFieldToolFifth and the two array parameter strings
                 ' are filled here and handed to the copy. They are declared outside the loop and
                 ' are not cleared between macros.
-                If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, StartAddressOutputTemp, intFieldToolFifth, ArrayParametersFieldToolFirst, ArrayParametersFieldToolSecond, SheetName, 1, "r", "o") Then
+                If Not fReturnStringParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, StartAddressOutputTemp, intFieldToolFifth, ArrayParametersFieldToolFirst, ArrayParametersFieldToolSecond, SheetName, 1, "r", "o") Then
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                   Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                 Else
@@ -330,7 +329,7 @@ Partial Public Class cRumMacros
                 ' The file name starts as the user's Documents folder path and goes to the
                 ' validator with the other export fields.
                 DataExportFileName = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-                If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, DataExportTicker, DataExportFormat, "F", DataExportFileName) Then
+                If Not fReturnHLOCV(FieldToolFirst, FieldToolSecond, DataExportTicker, DataExportFormat, "F", DataExportFileName) Then
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                   Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                 End If
@@ -346,7 +345,7 @@ Partial Public Class cRumMacros
               Case "TransposeData"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 form = velranoEnums.keyFunctions.keyTool_TransposeData
-                If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, OrderField, StochasticField, LiterField, "Near", "Far", "TimePeriod") Then
+                If Not fReturnHLOCV(FieldToolFirst, FieldToolSecond, FieldToolThird, OrderField, StochasticField, LiterField, "Near", "Far", "TimePeriod") Then
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                   Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                 Else
@@ -365,7 +364,7 @@ Partial Public Class cRumMacros
                   Else
                     ' Runs only when the lookup returned Nothing, with the range variables as they
                     ' stand after it.
-                    Proverka = keyTool_TransposeDataRefresh(SheetName, Ticker, OrderField, StochasticField, LiterField, DataFields, daterng, openrng, highrng, lowrng, closerng, volumerng, RateofChangefield, absrng, Order)
+                    Proverka = Macro_VectorTranspose(SheetName, Ticker, OrderField, StochasticField, LiterField, DataFields, daterng, closerng, highrng, lowrng, openrng, RateofChangefield, volumerng, absrng, Order)
                   End If
                 End If
               Case "StockChart"
@@ -424,7 +423,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyAcceleration
                   ' The validator's return is not checked in the single-period cases. The
                   ' calculation uses whatever intFieldToolTen holds after the call.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAcceleration(SheetName, closerng, intFieldToolTen, Order)
                   ' Header label for a period of 14: "<tool name>:14,". Every label that carries
@@ -433,7 +432,7 @@ Partial Public Class cRumMacros
                 Case "accumulationdistribution"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAccumulationDistribution
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   ' No period argument is read here, yet intFieldToolTen is still passed to
                   ' ProverkakeyFunAddMethod with whatever it holds from earlier.
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
@@ -443,14 +442,14 @@ Partial Public Class cRumMacros
                 Case "advancedeclinelineindicator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAdvanceDeclineLine
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAdvancedeclineline(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "aroondown"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAroonDown
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   ' Aroon down reads only the low column. Aroon up reads only the high column, and
                   ' the oscillator reads both.
@@ -459,49 +458,49 @@ Partial Public Class cRumMacros
                 Case "aroonoscillator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAroonOscillator
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAroonOscillator(SheetName, highrng, lowrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "aroonup"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAroonUp
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAroonUp(SheetName, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageChanges
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagenegativechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageNegativeChanges
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageNegativeChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averageofvolumeroc"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageOfVolumeROC
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageOfVolumeROC(SheetName, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagepositivechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAveragePositiveChanges
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAveragePositiveChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagetruerange"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageTrueRange
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageTrueRange(SheetName, highrng, lowrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -509,7 +508,7 @@ Partial Public Class cRumMacros
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyBalanceOfPower
                   ' The third argument is the moving-average type, read into intFieldToolSeven.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   ' A moving-average type of 0 is rejected before any calculation. The value is
                   ' cast to TA4Net's axltaMovingAverageType for both the calculation and the
                   ' label.
@@ -518,7 +517,7 @@ Partial Public Class cRumMacros
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   End If
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyBalanceOfPower(SheetName, openrng, highrng, lowrng, closerng, intFieldToolTen, intFieldToolSeven, Order)
+                  Value = RUMBalanceOfPower(SheetName, openrng, highrng, lowrng, closerng, intFieldToolTen, intFieldToolSeven, Order)
                   ' This label puts the moving-average type before the period, as "<tool
                   ' name>:<type>,14,". The cci and bollingerband labels put the period first.
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + ProverkaStringMovingAverageMethod(CType(intFieldToolSeven, TA4Net.CTAFunctions.axltaMovingAverageType)) + "," + intFieldToolTen.ToString + ","
@@ -527,10 +526,10 @@ Partial Public Class cRumMacros
                   ' told a different output kind.
                   key = velranoEnums.EnumTypeFunctionsTA.BillWilliamsProfitunity
                   form = velranoEnums.keyFunctions.keyBillWilliamsProfitunity
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   ' PrintOutput receives 0 here in place of a ProverkakeyFunAddMethod result.
                   intFieldToolSix = 0
-                  Value = ProverkakeyBillWilliamsProfitunity(SheetName, highrng, lowrng, volumerng, Order)
+                  Value = RUMBillWilliamsProfitunity(SheetName, highrng, lowrng, volumerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "bollingerband"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
@@ -538,13 +537,13 @@ Partial Public Class cRumMacros
                   ' Reads the period into intFieldToolTen, a second integer into intFieldToolNine
                   ' and the moving-average type into intFieldToolSeven. Only the type is checked
                   ' afterwards.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, intFieldToolSeven, 14, 7)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, intFieldToolSeven, 14, 7)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   End If
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolNine)
-                  Value = ProverkakeyBollingerBand(SheetName, closerng, intFieldToolSeven, intFieldToolTen, intFieldToolNine, Order)
+                  Value = RUMBollingerBand(SheetName, closerng, intFieldToolSeven, intFieldToolTen, intFieldToolNine, Order)
                   ' Label order is period, second integer, then moving-average type. For example,
                   ' 20 and 2 give "<tool name>:20,2,<type>,".
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + CStr(intFieldToolNine) + "," + ProverkaStringMovingAverageMethod(CType(intFieldToolSeven, TA4Net.CTAFunctions.axltaMovingAverageType)) + ","
@@ -553,57 +552,57 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.KeyBollingerBandPercent
                   ' Here the validator's return is checked, and False stops the list, unlike the
                   ' single-period cases that carry on regardless.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolNine)
-                    Value = ProverkakeyBollingerBandPercent(SheetName, closerng, intFieldToolTen, intFieldToolNine, Order)
+                    Value = RUMBollingerBandPercent(SheetName, closerng, intFieldToolTen, intFieldToolNine, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + CStr(intFieldToolNine) + ","
                   End If
                 Case "bollingerbandwidth"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyBollingerBandWidth
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolNine)
-                    Value = ProverkakeyBollingerBandWidth(SheetName, closerng, intFieldToolTen, intFieldToolNine, Order)
+                    Value = RUMBollingerBandWidth(SheetName, closerng, intFieldToolTen, intFieldToolNine, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + CStr(intFieldToolNine) + ","
                   End If
                 Case "breadthadvancedecline"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyBreadthAdvanceDecline
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyBreadthAdvanceDecline(SheetName, openrng, highrng, intFieldToolTen, Order)
+                  Value = RUMBreadthAdvanceDecline(SheetName, openrng, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "cci"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyCCI
                   ' CCI reads the period and the moving-average type. The type is checked for 0
                   ' before use.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   End If
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyCCI(SheetName, highrng, lowrng, closerng, intFieldToolTen, intFieldToolSeven, Order)
+                  Value = RUMCCI(SheetName, highrng, lowrng, closerng, intFieldToolTen, intFieldToolSeven, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + ProverkaStringMovingAverageMethod(CType(intFieldToolSeven, TA4Net.CTAFunctions.axltaMovingAverageType)) + ","
                 ' ccialert calculates the same values as cci. The Alert key and the fixed bounds
                 ' are what differ in the output.
                 Case "ccialert"
                   key = velranoEnums.EnumTypeFunctionsTA.Alert
                   form = velranoEnums.keyFunctions.keyCCIAlert
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   End If
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyCCI(SheetName, highrng, lowrng, closerng, intFieldToolTen, intFieldToolSeven, Order)
+                  Value = RUMCCI(SheetName, highrng, lowrng, closerng, intFieldToolTen, intFieldToolSeven, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + ProverkaStringMovingAverageMethod(CType(intFieldToolSeven, TA4Net.CTAFunctions.axltaMovingAverageType)) + ","
                   ' The bounds are set after the calculation and are not cleared later. Following
                   ' macros in the list still pass -100 and 100 to PrintOutput unless they set
@@ -615,103 +614,103 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyChaikinADOscillator
                   ' Two periods go into intFieldToolTen and intFieldToolNine, and a False return
                   ' stops the list.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolNine)
-                    Value = ProverkaKeyChaikinADOscillator(SheetName, highrng, lowrng, closerng, volumerng, intFieldToolTen, intFieldToolNine, Order)
+                    Value = RUMChaikinADOscillator(SheetName, highrng, lowrng, closerng, volumerng, intFieldToolTen, intFieldToolNine, Order)
                     ' For periods 12 and 26 the label is "<tool name>:12,26,".
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + intFieldToolNine.ToString + ","
                   End If
                 Case "chaikinmoneyflow"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyChaikinMoneyFlow
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 21)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 21)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyChaikinMoneyFlow(SheetName, highrng, lowrng, closerng, volumerng, intFieldToolTen, Order)
+                  Value = RUMChaikinMoneyFlow(SheetName, highrng, lowrng, closerng, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "change"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyChange
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyChange(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMChange(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "correlationcoefficient"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyCorrelationCoefficient
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyCorrelationCoefficient(SheetName, openrng, closerng, intFieldToolTen, Order)
+                  Value = RUMCorrelationCoefficient(SheetName, openrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "covariance"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyCovariance
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyCovariance(SheetName, openrng, closerng, intFieldToolTen, Order)
+                  Value = RUMCovariance(SheetName, openrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "cumulativesum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyCumulativeSum
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyCumulativeSum(SheetName, closerng, Order)
+                  Value = RUMCumulativeSum(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
-                Case "DEMA"
+                Case "dema"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyDEMA
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 26)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 26)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyDEMA(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMDEMA(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "easeofmovement"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyEaseOfMovement
                   ' The third argument is the moving-average type. As with balanceofpower, the
                   ' label lists it before the period.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   End If
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyEaseOfMovement(SheetName, highrng, lowrng, volumerng, intFieldToolTen, intFieldToolSeven, Order)
+                  Value = RUMEaseOfMovement(SheetName, highrng, lowrng, volumerng, intFieldToolTen, intFieldToolSeven, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + ProverkaStringMovingAverageMethod(CType(intFieldToolSeven, TA4Net.CTAFunctions.axltaMovingAverageType)) + "," + intFieldToolTen.ToString + ","
                 Case "envelope"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyEnvelope
                   ' The second integer goes into intFieldToolEleven here, next to the period and
                   ' the moving-average type.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolEleven, intFieldToolSeven, 14, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolEleven, intFieldToolSeven, 14, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolEleven)
-                    Value = ProverkakeyEnvelope(SheetName, closerng, intFieldToolSeven, intFieldToolTen, intFieldToolEleven, Order)
+                    Value = RUMEnvelope(SheetName, closerng, intFieldToolSeven, intFieldToolTen, intFieldToolEleven, Order)
                     ' Label order is period, second integer, moving-average type.
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + intFieldToolEleven.ToString + "," + ProverkaStringMovingAverageMethod(CType(intFieldToolSeven, TA4Net.CTAFunctions.axltaMovingAverageType)) + ","
                   End If
                 Case "expmovavg"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyExpMovAvg
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyExpMovAvg(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMExpMovAvg(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "expmovavgdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyExpMovAvgDiff
                   ' The slow period lives in intFieldToolThirteen in this and the other two-period
                   ' difference cases.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolThirteen)
-                    Value = ProverkakeyExpMovAvgDiff(SheetName, highrng, lowrng, closerng, volumerng, intFieldToolTen, intFieldToolThirteen, Order)
+                    Value = RUMExpMovAvgDiff(SheetName, highrng, lowrng, closerng, volumerng, intFieldToolTen, intFieldToolThirteen, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + intFieldToolThirteen.ToString + ","
                   End If
                 Case "expmovavgfactor"
@@ -719,9 +718,9 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyExpMovAvgFactor
                   ' The smoothing factor is a Double in dblFieldToolFirst. No integer period is
                   ' read, and ProverkakeyFunAddMethod receives 0, 0.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, dblFieldToolFirst, 0.15)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, dblFieldToolFirst, 0.15)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                  Value = ProverkakeyExpMovAvgFactor(SheetName, closerng, dblFieldToolFirst, Order)
+                  Value = RUMExpMovAvgFactor(SheetName, closerng, dblFieldToolFirst, Order)
                   ' Double.ToString follows the current culture. Where the decimal separator is a
                   ' comma, 0.15 prints as 0,15, right next to the commas that separate label
                   ' parameters.
@@ -731,213 +730,213 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyExpMovAvgFactorDiff
                   ' Two smoothing factors are read into dblFieldToolFirst and dblFieldToolSecond,
                   ' and a False return stops the list.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, dblFieldToolFirst, dblFieldToolSecond, 0.15, 0.075) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, dblFieldToolFirst, dblFieldToolSecond, 0.15, 0.075) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                    Value = ProverkakeyExpMovAvgFactorDiff(SheetName, closerng, dblFieldToolFirst, dblFieldToolSecond, Order)
+                    Value = RUMExpMovAvgFactorDiff(SheetName, closerng, dblFieldToolFirst, dblFieldToolSecond, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + dblFieldToolFirst.ToString + "," + dblFieldToolSecond.ToString + ","
                   End If
                 Case "fosbackunchangedissues"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyFosbackUnchangedIssues
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                  Value = ProverkakeyFunBackUnchangedIssues(SheetName, openrng, highrng, lowrng, Order)
+                  Value = RUMFosbackUnchangedIssues(SheetName, openrng, highrng, lowrng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "highvalue"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyHighValue
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyHighValue(SheetName, highrng, intFieldToolTen, Order)
+                  Value = RUMHighValue(SheetName, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
-                Case "HughesBreadthIndex"
+                Case "hughesbreadthindex"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyHughesBreadthIndex
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                  Value = ProverkakeyFunHughesBreadthIndex(SheetName, openrng, highrng, lowrng, Order)
+                  Value = RUMHughesBreadthIndex(SheetName, openrng, highrng, lowrng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "linearweightedmovavg"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyLinearWeightedMovAvg
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyLinearWeightedMovAvg(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMLineWeightedMovAvg(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "linearweightedmovavgdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyLinearWeightedMovAvgDiff
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolThirteen)
-                    Value = ProverkakeyLinearWeightedMovAvgDiff(SheetName, closerng, intFieldToolTen, intFieldToolThirteen, Order)
+                    Value = RUMLineWeightedMovAvgDiff(SheetName, closerng, intFieldToolTen, intFieldToolThirteen, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + intFieldToolThirteen.ToString + ","
                   End If
                 Case "lowvalue"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyLowValue
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyLowValue(SheetName, lowrng, intFieldToolTen, Order)
+                  Value = RUMLowValue(SheetName, lowrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "macd"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMACD
                   ' For periods 12 and 26 the MACD label is "<tool name>:12,26,".
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolThirteen)
-                    Value = ProverkakeyMacd(SheetName, closerng, intFieldToolTen, intFieldToolThirteen, Order)
+                    Value = RUMMACD(SheetName, closerng, intFieldToolTen, intFieldToolThirteen, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + intFieldToolThirteen.ToString + ","
                   End If
                 Case "marketfacilitationindex"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMarketFacilitationIndex
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                  Value = ProverkakeyMarketFacilitationIndex(SheetName, highrng, lowrng, volumerng, Order)
+                  Value = RUMMarketFacilitationIndex(SheetName, highrng, lowrng, volumerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
-                Case "McClellanOscillator"
+                Case "mcclellanoscillator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMcClellanOscillator
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                  Value = ProverkakeyMcClellanOscillator(SheetName, closerng, Order)
+                  Value = RUMMcClellanOscillator(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
-                Case "McClellanSumIndex"
+                Case "mcclellansumindex"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMcClellanSumIndex
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                  Value = ProverkakeyMcClellanSumIndex(SheetName, closerng, Order)
+                  Value = RUMMcClellanSumIndex(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "mean"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMean
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyMean(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMMean(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "medianprice"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMedianPrice
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
-                  Value = ProverkakeyMedianPrice(SheetName, highrng, lowrng, Order)
+                  Value = RUMMedianPrice(SheetName, highrng, lowrng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
-                Case "Momentum"
+                Case "momentum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMomentum
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyMomentum(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMMomentum(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "morrisdailypressureindicator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMorrisDailyPressure
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 10)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 10)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyMorrisDailyPressureIndicator(SheetName, openrng, highrng, lowrng, closerng, intFieldToolTen, Order)
+                  Value = RUMMorrisDailyPressure(SheetName, openrng, highrng, lowrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "movavg"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMovAvg
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyMovAvg(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMMovAvg(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "movavgdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMovAvgDiff
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, intFieldToolThirteen)
-                    Value = ProverkakeyMovAvgDiff(SheetName, closerng, intFieldToolTen, intFieldToolThirteen, Order)
+                    Value = RUMMovAvgDiff(SheetName, closerng, intFieldToolTen, intFieldToolThirteen, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + intFieldToolThirteen.ToString + ","
                   End If
                 Case "negativechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyNegativeChanges
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyNegativeChanges(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMNegativeChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "negativechangessum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyNegativeChangesSum
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyNegativeChangesSum(SheetName, closerng, intFieldToolTen, Order)
+                  Value = RUMNegativeChangesSum(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
-                Case "Nicoski"
+                Case "nicoski"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyNicoski
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 30)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 30)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyNicoski(SheetName, openrng, highrng, intFieldToolTen, Order)
+                  Value = RUMNicoski(SheetName, openrng, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
-                Case "OBVoscillator"
+                Case "obvoscillator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyOBVOscillator
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 21)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 21)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyOBVOscillator(SheetName, closerng, volumerng, intFieldToolTen, Order)
+                  Value = RUMOBVOscillator(SheetName, closerng, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
-                Case "OBVwithAverageVolume"
+                Case "obvwithaveragevolume"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyOBVwithAverageVolume
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 15)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 15)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                  Value = ProverkakeyOBVwithAverageVolume(SheetName, closerng, volumerng, intFieldToolTen, Order)
+                  Value = RUMOBVwithAverageVolume(SheetName, closerng, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "onbalancevolume"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyOnBalanceVolume
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyOnBalanceVolume(SheetName, closerng, volumerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "percentchange"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPercentChange
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPercentChange(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "performance"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPerformance
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyPerformance(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "positivechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPositiveChanges
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPositiveChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "positivechangessum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPositiveChangesSum
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPositiveChangesSum(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "positivenegativechangesdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPositiveNegativeChangesDiff
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPositiveNegativeChangesDiff(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -946,7 +945,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyPriceOscillatorPercentDiff
                   ' Period, second period and moving-average type fill intFieldToolTen,
                   ' intFieldToolThirteen and intFieldToolSeven. The type alone is checked for 0.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -958,7 +957,7 @@ Partial Public Class cRumMacros
                 Case "priceoscillatorpointsdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPriceOscillatorPointsDiff
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -972,7 +971,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyQstickIndicator
                   ' Period and moving-average type. The label lists the type first, as
                   ' balanceofpower does.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -983,7 +982,7 @@ Partial Public Class cRumMacros
                 Case "rsi"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyRSI
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyRSI(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -993,7 +992,7 @@ Partial Public Class cRumMacros
                   ' Reads a period plus two doubles into dblFieldToolFourteen and
                   ' dblFieldToolFiveteen. Those two reach PrintOutput and stay set for later
                   ' macros in the list.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
+                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1008,7 +1007,7 @@ Partial Public Class cRumMacros
                 Case "standarddeviation"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyStandardDeviation
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyStandardDeviation(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -1016,7 +1015,7 @@ Partial Public Class cRumMacros
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyStochasticOscillator
                   ' Two periods go into intFieldToolTen and intFieldToolTwelve.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1024,12 +1023,12 @@ Partial Public Class cRumMacros
                     Value = ProverkakeyStochasticOscillator(SheetName, highrng, lowrng, closerng, intFieldToolTen, intFieldToolTwelve, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + intFieldToolTwelve.ToString + ","
                   End If
-                Case "StochasticOscillatorAlert"
+                Case "stochasticoscillatoralert"
                   key = velranoEnums.EnumTypeFunctionsTA.Alert
                   form = velranoEnums.keyFunctions.keyStochasticOscillatorAlert
                   ' Uses five argument slots: two periods and two doubles, which reach PrintOutput
                   ' as with the other alert cases.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, FieldToolFifth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, dblFieldToolFourteen, dblFieldToolFiveteen, 12, 26, 20.0, 80.0) Then
+                  If Not fReturnTwoPeriodsAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, FieldToolFifth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, dblFieldToolFourteen, dblFieldToolFiveteen, 12, 26, 20.0, 80.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1041,49 +1040,49 @@ Partial Public Class cRumMacros
                 Case "sumlag"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keySumLag
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeySumLag(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
-                Case "TEMA"
+                Case "tema"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.KeyTEMA
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 26)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 26)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyFunTEMA(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "truerange"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyTrueRange
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyTrueRange(SheetName, highrng, lowrng, closerng, volumerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "typicalprice"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyTypicalPrice
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyTypicalPrice(SheetName, highrng, lowrng, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "variance"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVariance
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyVariance(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "volatility"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVolatility
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyVolatility(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
-                Case "volatilityChaikin"
+                Case "volatilitychaikin"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVolatilityChaikin
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 10, 12) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 10, 12) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1096,7 +1095,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyVolumeOscillatorPercentDiff
                   ' The same three-value layout as the price oscillators, applied to the volume
                   ' column.
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -1108,7 +1107,7 @@ Partial Public Class cRumMacros
                 Case "volumeoscillatorpointsdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVolumeOscillatorPointsDiff
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -1120,21 +1119,21 @@ Partial Public Class cRumMacros
                 Case "weightedclose"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyWeightedClose
-                  ProverkaIntegerParameters(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyWeightedClose(SheetName, highrng, lowrng, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "wilderrsi"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyWilderRSI
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyWilderRSI(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "wilderrsialert"
                   key = velranoEnums.EnumTypeFunctionsTA.Alert
                   form = velranoEnums.keyFunctions.keyWilderRSIAlert
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
+                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1146,7 +1145,7 @@ Partial Public Class cRumMacros
                 Case "williamsr"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyWilliamsR
-                  ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyWilliamsR(SheetName, highrng, lowrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -1155,7 +1154,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyWilliamsRAlert
                   ' Williams %R runs from -100 to 0, so the values passed alongside it are
                   ' negative.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, -80.0, -20.0) Then
+                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, -80.0, -20.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1163,16 +1162,16 @@ Partial Public Class cRumMacros
                     Value = ProverkakeyWilliamsR(SheetName, highrng, lowrng, closerng, intFieldToolTen, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + "," + dblFieldToolFourteen.ToString + "," + dblFieldToolFiveteen.ToString + ","
                   End If
-                Case "Tool_PrevClose"
+                Case "tool_prevclose"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyTool_PrevClose
                   ' The return is checked here, and False stops the list.
-                  If Not ProverkaIntegerParameters(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 1) Then
+                  If Not fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 1) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                    Value = ProverkakeyFunPrevClose(SheetName, closerng, intFieldToolTen, Order)
+                    Value = SMA(SheetName, closerng, intFieldToolTen, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                   End If
                 ' Any name not listed is run with Application.Run as a macro of the open

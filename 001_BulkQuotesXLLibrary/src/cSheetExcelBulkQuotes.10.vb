@@ -184,5 +184,22 @@ Partial Public Class cSheetExcelBulkQuotes
 
     End Function
 
+    ''' <summary>
+    ''' Adds a worksheet named SheetName to the active workbook when it has none of that name.
+    ''' </summary>
+    Private Shared Sub AppendTicker(ByVal SheetName As String)
+        If Not CheckeSheetName(SheetName) Then MyExcelProperties.MyExcel.ActiveWorkbook.Worksheets.Add().Name = SheetName
+    End Sub
+
+    ''' <summary>
+    ''' Returns the address of the bottom-right cell of the block of filled cells around StartAddress
+    ''' on SheetName; StartAddress itself when it stands alone.
+    ''' </summary>
+    Private Shared Function GetSheetNameFromTitle(ByVal SheetName As String, ByVal StartAddress As String) As String
+        With MyExcelProperties.MyExcel.Worksheets(SheetName).Range(StartAddress).CurrentRegion
+            Return .Cells(.Rows.Count, .Columns.Count).Address(False, False)
+        End With
+    End Function
+
 
 End Class

@@ -19,7 +19,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' If no row matches, it returns the row just past the block. If SumbolRng is Nothing or the
     ''' scan throws, it returns 2.
     ''' </summary>
-    Private Shared Function RowAddressEndSumbol(ByRef SumbolRng(,) As Object, ByRef nameSumbol As String, ByRef nameNasdaqend As String) As Integer
+    Private Shared Function FindTickerRow(ByRef SumbolRng(,) As Object, ByRef nameSumbol As String, ByRef nameNasdaqend As String) As Integer
         Const cRowAddressNameSumbol As Integer = 2
         Dim cRowAddressNameNasdaqend As Integer = cRowAddressNameSumbol
 
@@ -54,9 +54,9 @@ Partial Public Class cSheetExcelBulkQuotes
 
     ''' <summary>
     ''' Cell addresses are worked out from the SheetSource range but written on sheetDestination.
-    ''' For SheetSource "B5:D10", the symbol goes to B5, nameNasdaqend to C5, and D5 is selected.
+    ''' For SheetSource "B5:D10", the symbol goes to B5, nameNasdaqend to C5, both with D5's formats.
     ''' </summary>
-    Private Shared Sub CopyPasteRowListSumbol(ByRef sheetDestination As String, ByRef SheetSource As String, ByVal nameSumbol As String, ByVal nameNasdaqend As String)
+    Private Shared Sub AppendTicker(ByRef sheetDestination As String, ByRef SheetSource As String, ByVal nameSumbol As String, ByVal nameNasdaqend As String)
         Dim sDestination As String
         Dim cCellSource As String
 
@@ -72,9 +72,8 @@ Partial Public Class cSheetExcelBulkQuotes
             'Paste Name_Asset !!
             With .Worksheets(sheetDestination)
                 .Range(sDestination).Value2 = nameSumbol
-                ' Selecting a cell does not copy it. PasteSpecial below applies whatever formats
-                ' the clipboard holds.
-                .Range(cCellSource).Select()
+                ' The copied cell's formats are what PasteSpecial below applies.
+                .Range(cCellSource).Copy()
                 .Range(sDestination).PasteSpecial(Paste:=XlPasteType.xlPasteFormats, Operation:=Excel.Constants.xlNone, SkipBlanks:=False, Transpose:=False)
             End With
 
@@ -86,7 +85,7 @@ Partial Public Class cSheetExcelBulkQuotes
             'Paste Name_Asset !!
             With .Worksheets(sheetDestination)
                 .Range(sDestination).Value2 = nameNasdaqend
-                .Range(cCellSource).Select()
+                .Range(cCellSource).Copy()
                 .Range(sDestination).PasteSpecial(Paste:=XlPasteType.xlPasteFormats, Operation:=Excel.Constants.xlNone, SkipBlanks:=False, Transpose:=False)
             End With
             .Application.CutCopyMode = False
@@ -169,7 +168,7 @@ Partial Public Class cSheetExcelBulkQuotes
                                             SheetName, _
                                             StartAddressOutput, _
                                             strD, strO, strH, strL, strC, strV, _
-                                            strOI, strCA, strAux1, strAux2 _
+                                            strCA, strOI, strAux1, strAux2 _
                                             )
             ' intUbound ends as the smallest row count among the columns that are present, so no
             ' writer indexes past a shorter column. For example, 100 date rows and 98 close rows
@@ -180,10 +179,10 @@ Partial Public Class cSheetExcelBulkQuotes
                 With .Worksheets(SheetName)
                     If Not strD Is Nothing Then
                         With .Range(strD)
-                            ' Value2 of a multi-cell range is a 1-based two-dimensional array. A
+                            ' Value of a multi-cell range is a 1-based two-dimensional array. A
                             ' single cell returns a scalar, which cannot be assigned to Object(,),
                             ' so the export returns False.
-                            dirD = .Value2
+                            dirD = .Value
                             ' UBound and LBound without a dimension use dimension 1, which is the
                             ' row count.
                             RowCount = UBound(dirD) - LBound(dirD) + 1
@@ -257,27 +256,27 @@ Partial Public Class cSheetExcelBulkQuotes
                     ' Names follow DestinationPath\TICKER.P.ext, where P is the first letter of
                     ' Periodicity. For example, "msft" with "daily" gives MSFT.D.asc.
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString() & "." & Left(Periodicity.ToUpper(), 1) & ".asc"
-                    ' ExportTicker is overloaded. The number and types of the arguments pick which
+                    ' exportdati is overloaded. The number and types of the arguments pick which
                     ' writer runs, so changing the argument list can switch the file format.
-                    If Not ExportTicker(Ticker, intUbound, sFSO, _
+                    If Not exportdati(Ticker, intUbound, sFSO, _
                                 dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.SC_4
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString &
                                                         "." & Left(Periodicity.ToUpper(), 1) & ".sc4"
-                    If Not ExportTickerSC_4(Ticker, intUbound, sFSO, _
+                    If Not exportdatitxt(Ticker, intUbound, sFSO, _
                                 dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Metastock
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
 
                     sFSO = DestinationPath & "\" & _
                                 Ticker.ToUpper().ToString & "." & i & ".txt"
-                    If Not ExportTicker(Ticker, intUbound, sFSO, i, dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
+                    If Not exportdati(Ticker, intUbound, sFSO, i, dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Metastock_m
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
 
                     sFSO = DestinationPath & "\" & _
                                 Ticker.ToUpper().ToString & "." & i & ".m"
-                    If Not ExportTickerMetastockM(Ticker, intUbound, sFSO, _
+                    If Not exportdaticsv(Ticker, intUbound, sFSO, _
                                 dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Metastock_d
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
@@ -286,42 +285,42 @@ Partial Public Class cSheetExcelBulkQuotes
                                 Ticker.ToUpper().ToString & "." & i & ".dat"
                     ' Metastock_d and Metastock_r write the same .dat name, so one format
                     ' overwrites the other for the same ticker and period.
-                    If Not ExportTicker(Ticker, intUbound, sFSO, i, dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
+                    If Not exportdati(Ticker, intUbound, sFSO, i, dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Metastock_r
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
 
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
                                 "." & i & ".dat"
-                    If Not ExportTickerMetastockR(intUbound, sFSO, dirD, dirC) Then Exit Try
+                    If Not exportdati(intUbound, sFSO, dirD, dirC) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.tsv
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
                                                             "." & i & ".tsv"
-                    If Not ExportTicker(intUbound, sFSO, _
+                    If Not exportdati(intUbound, sFSO, _
                                                     dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.CSV
                     Dim I0 As String = Left(Periodicity.ToUpper(), 1)
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
                                                             "." & I0 & ".csv"
-                    If Not ExportTickerCSV(intUbound, sFSO, _
+                    If Not exportdaticsv(intUbound, sFSO, _
                                                   dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Quicken
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
                                                             "." & i & ".csv"
                     ' Quicken and CSV share the .csv name and overwrite each other.
-                    If Not ExportTicker(Ticker, intUbound, sFSO, dirD, dirC) Then Exit Try
+                    If Not TraceBulkQuotesTableData(Ticker, intUbound, sFSO, dirD, dirC) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Excel
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
                                             "." & i & ".xls"
-                    If Not ExportTicker(Ticker, intUbound, sFSO, _
+                    If Not TraceBulkQuotesTableData(Ticker, intUbound, sFSO, _
                                                 dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Walmaster
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
                                             "." & i & ".wef"
-                    If Not ExportTickerWealth4WmR(Ticker, intUbound, sFSO, _
+                    If Not TraceBulkQuotesTableDataPlain(Ticker, intUbound, sFSO, _
                     dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
 
                 Case velranoEnums.typeDataFormatExportData.Metastock_db
@@ -329,7 +328,7 @@ Partial Public Class cSheetExcelBulkQuotes
                     sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
                                             "." & period & ".daily"
 
-                    If Not ExportTickerMetastock_db(Ticker, intUbound, sFSO, period, _
+                    If Not TraceBulkQuotesTableDataPlain(Ticker, intUbound, sFSO, period, _
                     dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
             End Select
 
@@ -349,7 +348,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' SumbolName is a full file path. Returns True when the file is absent afterwards, including
     ''' when it never existed. A failed delete, for example a locked file, gives False.
     ''' </summary>
-    Private Shared Function DeleteFile( _
+    Private Shared Function reset_archivio( _
            ByRef SumbolName As String _
                                       ) As Boolean
         '/////////////////////////////////////////////////

@@ -33,9 +33,9 @@ Partial Public Class cSheetExcelBulkQuotes
         Try
             strSep = ";"
 
-            ' Returns False without creating or changing the file when isFileOpenable rejects the
+            ' Returns False without creating or changing the file when reset_archivio rejects the
             ' path.
-            If Not isFileOpenable(strPathFileOutput) Then Exit Try
+            If Not reset_archivio(strPathFileOutput) Then Exit Try
 
             ' A StreamWriter built from a path alone replaces any existing file rather than
             ' appending, and writes UTF-8.
@@ -110,7 +110,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Try
             strSep = ";"
 
-            If Not isFileOpenable(strPathFileOutput) Then Exit Try
+            If Not reset_archivio(strPathFileOutput) Then Exit Try
 
             s = New System.IO.StreamWriter(strPathFileOutput)
 
@@ -228,7 +228,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Try
             strSep = ";"
 
-            If Not isFileOpenable(strPathFileOutput) Then Exit Try
+            If Not reset_archivio(strPathFileOutput) Then Exit Try
 
             s = New System.IO.StreamWriter(strPathFileOutput)
 
@@ -342,7 +342,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Try
             Sep = ";"
 
-            If Not isFileOpenable(strPathFileOutput) Then Exit Try
+            If Not reset_archivio(strPathFileOutput) Then Exit Try
 
             s = New System.IO.StreamWriter(strPathFileOutput)
 
@@ -439,6 +439,42 @@ Partial Public Class cSheetExcelBulkQuotes
 
     End Function
 
+    ''' <summary>
+    ''' Makes sheetName the active sheet.
+    ''' </summary>
+    Private Shared Sub SetObjExcelisActivate(ByVal sheetName As String)
+        MyExcelProperties.MyExcel.Worksheets(sheetName).Activate()
+    End Sub
+
+    ''' <summary>
+    ''' Sheet row number of the last row of the used range of sheetName.
+    ''' </summary>
+    Private Shared Function LastRow(ByVal sheetName As String) As Integer
+        With MyExcelProperties.MyExcel.Worksheets(sheetName).UsedRange
+            Return .Row + .Rows.Count - 1
+        End With
+    End Function
+
+    ''' <summary>
+    ''' Sheet column number of the last column of the used range of sheetName.
+    ''' </summary>
+    Private Shared Function LastColumn(ByVal sheetName As String) As Integer
+        With MyExcelProperties.MyExcel.Worksheets(sheetName).UsedRange
+            Return .Column + .Columns.Count - 1
+        End With
+    End Function
+
+    ''' <summary>
+    ''' Row part of the address of the filled part of column columnName from row 1: "1" when
+    ''' nothing below row 1 is filled, otherwise "1:" with the column and its last filled row, so
+    ''' that columnName followed by the result is "C1" or, say, "C1:C5".
+    ''' </summary>
+    Private Shared Function fromColumnCellToColumnRow(ByVal sheetName As String, ByVal columnName As String) As String
+        Dim lastFilledRow As Integer = MyExcelProperties.MyExcel.Worksheets(sheetName).Range(columnName & "1048576").End(XlDirection.xlUp).Row
+        If lastFilledRow = 1 Then Return "1"
+        Return "1:" & columnName & lastFilledRow
+    End Function
+
 #End Region
 
 #Region "************** PUBLIC   METHODS ******************************************************"
@@ -479,22 +515,22 @@ Partial Public Class cSheetExcelBulkQuotes
 
             rngCurCell = MyExcelProperties.MyExcel.Worksheets(TransposeDataSheet).Range(strRange).Value
 
-            ' Dates go to column C, formatted yyyy-MM-dd, only when the range built from column C
-            ' is a single cell; any larger range leaves column C as it is and writes only the
+            ' Dates go to row 1 right of column C, only when the range built from column C is a
+            ' single cell; any larger range leaves the dates as they are and writes only the
             ' closes.
             If dCurrentRows = 1 And dCurrentCols = 1 Then
 
                 numCurRow = 2
 
                 objDT = CType(fromDateToRange(DT), Object(,))
-                fromSingleDataToRange(colStr, String.Empty, TransposeDataSheet, objDT, "yyyy-MM-dd", False, StyleTableExcel)
+                WriteTableToSheet(strRange, String.Empty, TransposeDataSheet, objDT, Nothing, False, StyleTableExcel)
 
                 objCL = CType(fromDoubleToRange(CL), Object(,))
-                fromSingleDataToRange(TransposeDataCell, Ticker, TransposeDataSheet, objCL, TransposeDataFormat, False, velranoEnums.IndexTableStil.IndexTableStillNone)
+                WriteTableToSheet(TransposeDataCell, Ticker, TransposeDataSheet, objCL, TransposeDataFormat, False, velranoEnums.IndexTableStil.IndexTableStillNone)
             Else
 
                 objCL = CType(fromDoubleToRange(CL), Object(,))
-                fromSingleDataToRange(TransposeDataCell, Ticker, TransposeDataSheet, objCL, TransposeDataFormat, False, velranoEnums.IndexTableStil.IndexTableStillNone)
+                WriteTableToSheet(TransposeDataCell, Ticker, TransposeDataSheet, objCL, TransposeDataFormat, False, velranoEnums.IndexTableStil.IndexTableStillNone)
             End If
 
             rngCurCell = Nothing

@@ -2,6 +2,10 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 Partial Public Class cSheetExcelBulkQuotes
 
+    ' The chart StockChart builds: sheet_rename sets it to the new embedded chart and every
+    ' main-chart step reads it.
+    Private Shared sheet_return_chartsheet As Excel.Chart
+
     ''' <summary>
     ''' Builds a stock chart from the quote columns on myWorksheet and, when ShowVolume is set, a
     ''' volume column chart beside it. Returns True only when every step finishes. A required
@@ -88,16 +92,16 @@ Partial Public Class cSheetExcelBulkQuotes
             underChartGrid = 14
             lastColumnImageLeft = -1
             MouseWheelZoom = True
-            ShowVolume = g.Settings.ShowVolume
-            heightChart = chart_height(g.Settings.ChartSize)
-            widthChart = chart_width(g.Settings.ChartSize)
-            ZoomSize = chart_zoom(g.Settings.ChartSize)
+            ShowVolume = My.Settings.ShowVolume
+            heightChart = chart_height(My.Settings.ChartSize)
+            widthChart = chart_width(My.Settings.ChartSize)
+            ZoomSize = chart_zoom(My.Settings.ChartSize)
 
             Call load_chart_group(lastRow, OCGroupRecord, underChartGrid, lastColumnImageLeft)
 
             ' Only styles 0 and 1 fill ColorGradientArray. Any other value leaves it Nothing, so
             ' the chart area fill below throws and the code goes to the Catch.
-            Select Case g.Settings.ChartStyle
+            Select Case My.Settings.ChartStyle
                 Case 0
                     ' Index 0 is the brightness of the chart area and index 1 is the brightness of
                     ' the plot area, for both charts.
@@ -520,7 +524,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 RowHeight = .Cells(1, myDataFields).Height
             End With
 
-            If g.Settings.ChartStyle = 0 Then
+            If My.Settings.ChartStyle = 0 Then
                 Call sheet_set_plot_backgroundcolor(sheet_return_chartsheet, RGB(255, 255, 255))
             End If
 
@@ -734,7 +738,7 @@ Partial Public Class cSheetExcelBulkQuotes
 
                         Call sheet_set_chartsheet_zoom(myChart, ZoomSize)
 
-                        If g.Settings.ChartStyle = 0 Then
+                        If My.Settings.ChartStyle = 0 Then
                             Call sheet_set_plot_backgroundcolor(myChart, RGB(255, 255, 255))
                         End If
 
@@ -787,5 +791,27 @@ Partial Public Class cSheetExcelBulkQuotes
 Done:
         Return bReturn
 
+    End Function
+
+    ''' <summary>
+    ''' Sets the gap width of the chart's first chart group and whether that group shows up-down
+    ''' bars (the OHLC stock chart does; the HLC and volume charts do not).
+    ''' </summary>
+    Private Shared Sub sheet_set_chart_gapwidth(ByRef e As Excel.Chart, ByVal GapWidth As Integer, ByVal HasUpDownBars As Boolean)
+        With e.ChartGroups(1)
+            .HasUpDownBars = HasUpDownBars
+            .GapWidth = GapWidth
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Returns the name of the chart object on the active sheet whose chart is named ChartName,
+    ''' or Nothing when there is none.
+    ''' </summary>
+    Private Shared Function sheet_chartobject_name(ByVal ChartName As String) As String
+        For Each oChartObject As Excel.ChartObject In MyExcelProperties.MyExcel.ActiveSheet.ChartObjects
+            If oChartObject.Chart.Name = ChartName Then Return oChartObject.Name
+        Next
+        Return Nothing
     End Function
 End Class

@@ -7,7 +7,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Forward}, or Nothing if any range lookup throws. Callers read the array by position, so keep
     ''' this slot order.
     ''' </summary>
-    Private Shared Function GetNamedRangesPositions(ByVal e_sNomComplet As String, ByVal e_sRangeColLeft As String, ByVal e_nIndex As Integer,
+    Private Shared Function default_spreadsheet(ByVal e_sNomComplet As String, ByVal e_sRangeColLeft As String, ByVal e_nIndex As Integer,
                                ByVal e_sRangeCalendar As String, ByVal e_sRangeOneChart As String, ByVal e_sRangeChartMin As String,
                                ByVal e_sRangeChartMax As String, ByVal e_sRangeTag As String, ByVal e_sRangeChartLeft As String,
                                ByVal e_sRangeDelta As String, ByVal e_sRangeDeltaRow As String, ByVal e_sRangeForward As String) As Object
@@ -131,7 +131,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Return retour
     End Function
 
-    Private Shared Sub DeleteChartShapes(ByRef e_oWorkSheet As Excel.Worksheet, ByRef e_sNomComplet As String)
+    Private Shared Sub sheet_rename(ByRef e_oWorkSheet As Excel.Worksheet, ByRef e_sNomComplet As String)
         Dim oSerieObject As Object
         Dim sName As String
         Try
@@ -158,7 +158,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End Try
     End Sub
 
-    Private Shared Sub AddChartAsObject(ByRef e_NomComplet As String, ByRef e_oChart As Excel.Chart, ByVal e_lType As Long)
+    Private Shared Sub sheet_rename(ByRef e_NomComplet As String, ByRef e_oChart As Excel.Chart, ByVal e_lType As Long)
         On Error Resume Next
         With MyExcelProperties.MyExcel
             ' The new chart starts as a chart sheet. Location then moves it onto the sheet named
@@ -175,7 +175,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End With
     End Sub
 
-    Private Shared Sub DeleteAllSeries(ByRef e_oChart As Excel.Chart)
+    Private Shared Sub sheet_set_style(ByRef e_oChart As Excel.Chart)
         Try
             If e_oChart IsNot Nothing Then 'non vide
                 ' A chart with a single series is left untouched.
@@ -192,7 +192,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End Try
     End Sub
 
-    Private Shared Function FormatLegend(ByRef e_oChart As Excel.Chart) As Object
+    Private Shared Function sheet_set_chart_font(ByRef e_oChart As Excel.Chart) As Object
         'objet en retour dans le cadre de tests unitaires
         Dim retour As Object = Nothing
         Try
@@ -254,7 +254,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Return retour
     End Function
 
-    Private Shared Sub SetChartFontColor(ByRef e_oChart As Excel.Chart, ByRef as_Color As Integer)
+    Private Shared Sub sheet_set_plot_backgroundcolor(ByRef e_oChart As Excel.Chart, ByRef as_Color As Integer)
         Try
             With e_oChart
                 With .Axes(Excel.XlAxisType.xlCategory, Excel.XlAxisGroup.xlPrimary)
@@ -302,7 +302,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Values follow Excel's XlTrendlineType: 5 exponential, -4132 linear, -4133 logarithmic, 3
     ''' polynomial, 4 power, 6 moving average.
     ''' </summary>
-    Private Shared Sub GetTrendlineSettings(ByRef e_nTrendlineType As Integer, ByRef e_nOrder As Integer, ByRef e_nPeriod As Integer,
+    Private Shared Sub load_chart_group(ByRef e_nTrendlineType As Integer, ByRef e_nOrder As Integer, ByRef e_nPeriod As Integer,
                           ByRef e_nForward As Integer)
         ' -1 marks an option that does not apply to the chosen type. e_nTrendlineType is not
         ' reset, so it keeps the caller's value when no trendline is selected.

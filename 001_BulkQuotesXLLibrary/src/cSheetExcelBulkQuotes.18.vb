@@ -4,7 +4,7 @@ Imports Microsoft.Office.Interop
 
 Partial Public Class cSheetExcelBulkQuotes
 
-  Private Shared Sub ApplyTrendline(ByRef chart As Microsoft.Office.Interop.Excel.Chart, _
+  Private Shared Sub sheet_set_chart_control(ByRef chart As Microsoft.Office.Interop.Excel.Chart, _
                         ByRef maxLegendEntries As Integer, _
                         ByRef miny As Double, ByRef maxy As Double, _
                         ByRef proiezione_type As Integer, _
@@ -137,48 +137,48 @@ Partial Public Class cSheetExcelBulkQuotes
     End If
   End Sub
 
-  Private Shared Function GetTitleFontSize(ByRef mTimeframe As Integer) As Integer
+  Private Shared Function chart_zoom(ByRef mTimeframe As Integer) As Integer
     ' Timeframe 1 uses the larger size; every other value uses the same size as 0.
     Select Case mTimeframe
       Case 0
-        GetTitleFontSize = 12
+        chart_zoom = 12
       Case 1
-        GetTitleFontSize = 16
+        chart_zoom = 16
       Case Else
-        GetTitleFontSize = 12
+        chart_zoom = 12
     End Select
   End Function
 
-  Private Shared Function GetChartWidth(ByRef mTimeframe As Integer) As Double
+  Private Shared Function chart_width(ByRef mTimeframe As Integer) As Double
     Select Case mTimeframe
       Case 0
-        GetChartWidth = 370
+        chart_width = 370
       Case 1
-        GetChartWidth = 600
+        chart_width = 600
       Case Else
-        GetChartWidth = 370
+        chart_width = 370
     End Select
   End Function
 
-  Private Shared Function GetChartHeight(ByRef mTimeframe As Integer) As Double
+  Private Shared Function chart_height(ByRef mTimeframe As Integer) As Double
     Select Case mTimeframe
       Case 0
-        GetChartHeight = 210
+        chart_height = 210
       Case 1
-        GetChartHeight = 280
+        chart_height = 280
       Case Else
-        GetChartHeight = 210
+        chart_height = 210
     End Select
   End Function
 
-  Private Shared Function GetLabelFontSize(ByRef mTimeframe As Integer) As Integer
+  Private Shared Function GetChartFontSize(ByRef mTimeframe As Integer) As Integer
     Select Case mTimeframe
       Case 0
-        GetLabelFontSize = 10
+        GetChartFontSize = 10
       Case 1
-        GetLabelFontSize = 12
+        GetChartFontSize = 12
       Case Else
-        GetLabelFontSize = 10
+        GetChartFontSize = 10
     End Select
   End Function
 

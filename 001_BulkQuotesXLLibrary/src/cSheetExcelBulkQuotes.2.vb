@@ -262,3 +262,12 @@ Partial Public Class cSheetExcelBulkQuotes
     End Function
 
 End Class
+
+''' <summary>
+''' Hidden texts of this class, looked up by number; their text is not part of the sources.
+''' </summary>
+Friend Module h
+    Friend Function bn(ByVal n As Integer) As String
+        Return String.Empty
+    End Function
+End Module

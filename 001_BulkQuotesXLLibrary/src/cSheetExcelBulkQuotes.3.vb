@@ -10,7 +10,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Resets borders, fill, font, alignment and merging of the range to defaults and empties it;
     ''' noLine is used for both border line style and fill pattern.
     ''' </summary>
-    Private Shared Sub ClearRangeFormat(ByRef sheetName As String, ByRef rangeAddress As String)
+    Private Shared Sub ClearRangeSheet(ByRef sheetName As String, ByRef rangeAddress As String)
         Dim noLine As Integer = -4142
         With MyExcel.Worksheets(sheetName).Range(rangeAddress)
             .Select()
@@ -66,8 +66,8 @@ Partial Public Class cSheetExcelBulkQuotes
             rowCount = UBound(values, 1) + 1
             columnCount = UBound(values, 2) + 1
             tickerAddress = MyExcel.Range(BulkQuotes_RangeTicker).Address(False, False)
-            sheetName = GeneralSettingsBulkQuotes.SettingSheetName
-            columnPart = aad(sheetName, tickerAddress)
+            sheetName = My.Settings.SettingSheetName
+            columnPart = GetFileEndAddress(sheetName, tickerAddress)
             firstAddress = Nothing
             lastAddress = Nothing
             lastRow = 0

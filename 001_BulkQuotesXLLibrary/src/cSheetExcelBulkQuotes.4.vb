@@ -1,6 +1,14 @@
 Imports Microsoft.Office.Interop
 
 Partial Public Class cSheetExcelBulkQuotes
+    ' Joins two cell addresses into a range address.
+    Private Const GetSplitterRange As String = ":"
+    ' Last cell of a sheet that holds nothing beyond its first cell.
+    Private Const cLastCellFromSheet As String = "A1"
+    ' A cell holding only a blank counts as empty.
+    Private Const cEmptyCell As String = " "
+    ' Find pattern that matches any cell with content.
+    Private Const cEndAddressEMPTY As String = "*"
     ''' <summary>
     ''' Собираются адреса рядов таблицы и какие типы котировок являются доступными ПОЛЕ;Адрес ряда которые будут добавляться в состав запроса
     ''' </summary>
@@ -49,10 +57,10 @@ Partial Public Class cSheetExcelBulkQuotes
 
                     EndAddress = cSheetExcelBulkQuotes.GetFileEndAddress(.Name, StartAddress)
 
-                    ' These are the sheet row and column numbers of the last cell. The loops and
-                    ' Cells() use them as offsets from StartAddress.
-                    PosEndPointRaw = .Range(EndAddress, Type.Missing).Row
-                    PosEndPointColumn = .Range(EndAddress, Type.Missing).Column
+                    ' These are the row and column of the last cell counted from StartAddress, as
+                    ' the loops and Cells() use them as offsets from StartAddress.
+                    PosEndPointRaw = .Range(EndAddress, Type.Missing).Row - .Range(StartAddress).Row + 1
+                    PosEndPointColumn = .Range(EndAddress, Type.Missing).Column - .Range(StartAddress).Column + 1
 
                     'Обработка данных в строках и колонках ряда
                     For rnum = 1 To PosEndPointRaw
@@ -61,7 +69,7 @@ Partial Public Class cSheetExcelBulkQuotes
                             ' Both sides are upper-cased, so header matching ignores case.
                             xlCellType = UCase(.Range(StartAddress).Cells(rnum, cnum).Value)
                             Select Case xlCellType
-                                Case UCase(g.GETDEFAULT.HeadersDate) 'Дата
+                                Case UCase(My.Settings.HeadersDate) 'Дата
                                     ' Holds the row of the first header found, and later headers
                                     ' do not move it. The request cell is placed one row below
                                     ' this row.
@@ -72,28 +80,28 @@ Partial Public Class cSheetExcelBulkQuotes
                                     ' C100. If a header appears twice, the cell scanned later
                                     ' overwrites the earlier address.
                                     AddressDate = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersOpen) ' Открытие
+                                Case UCase(My.Settings.HeadersOpen) ' Открытие
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressOpen = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersHigh) 'Максимум
+                                Case UCase(My.Settings.HeadersHigh) 'Максимум
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressHigh = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersLow) 'Минимум
+                                Case UCase(My.Settings.HeadersLow) 'Минимум
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressLow = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersClose) 'Закрытие
+                                Case UCase(My.Settings.HeadersClose) 'Закрытие
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressClose = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersVolume) 'Объем
+                                Case UCase(My.Settings.HeadersVolume) 'Объем
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressVolume = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersAdjClose) 'Скорректированная цена закрытия
+                                Case UCase(My.Settings.HeadersAdjClose) 'Скорректированная цена закрытия
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressAdjClose = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersOpenInterest) 'Открытый интерес
+                                Case UCase(My.Settings.HeadersOpenInterest) 'Открытый интерес
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressOpenInt = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
-                                Case UCase(g.GETDEFAULT.HeadersDividend) 'Дивидент
+                                Case UCase(My.Settings.HeadersDividend) 'Дивидент
                                     If EndAddressEmptyString = -1 Then EndAddressEmptyString = rnum
                                     AddressDividend = .Range(StartAddress).Cells(rnum + 1, cnum).Address(False, False) & cSheetExcelBulkQuotes.GetSplitterRange & .Range(StartAddress).Cells(PosEndPointRaw, cnum).Address(False, False)
                             End Select
@@ -191,7 +199,7 @@ Err_Exit:
     Public Shared Function GetMasValuesSheet() As Object
         Try
             'Адрес стартового рабочего листа
-            Dim TempSheetName As String = g.GETDEFAULT.SettingSheetName
+            Dim TempSheetName As String = My.Settings.SettingSheetName
             Dim TempStartAddress As String
 
             Dim TempAddress As String = Nothing
@@ -227,7 +235,7 @@ Err_Exit:
     End Function
 
     Private Shared Sub SetOurFilterExcel(ByRef dateend As Integer, ByRef dateNT As Integer)
-        Dim TempSheetName As String = g.GETDEFAULT.SettingSheetName
+        Dim TempSheetName As String = My.Settings.SettingSheetName
         Dim TEMPADR As String
 
         With MyExcelProperties.MyExcel

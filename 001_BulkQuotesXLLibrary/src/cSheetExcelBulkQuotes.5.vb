@@ -17,13 +17,13 @@ Partial Public Class cSheetExcelBulkQuotes
             ByRef cellsRow As Integer, _
             Optional ByRef ErrorMSG As Boolean = False)
         Try
-            Dim mySheetName As String = Settings.SettingSheetName
+            Dim mySheetName As String = My.Settings.SettingSheetName
 
             With MyExcel.Worksheets(mySheetName)
                 .Activate()
                 .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Select()
                 Dim Address As String = CType(cellsRow, Integer) & ":" & CType(ColumnNameTable.ColumnLastStatusMessage, String)
-                Dim MyRange As String = .Range(Address, False).Address(False, False)
+                Dim MyRange As String = .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Cells(cellsRow, ColumnNameTable.ColumnLastStatusMessage).Address(False, False)
                 With .Range(MyRange)
                     .Value = Message
                     ' Error messages get fill colour index 3; other messages reset the fill to
@@ -36,13 +36,27 @@ Partial Public Class cSheetExcelBulkQuotes
                 End With
 
                 Address = CType(cellsRow, Integer) & ":" & CType(ColumnNameTable.ColumnTicker, String)
-                MyRange = .Range(Address, False).Address(False, False)
+                MyRange = .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Cells(cellsRow, ColumnNameTable.ColumnTicker).Address(False, False)
                 .Range(MyRange).Select()
             End With
 
         Catch ex As Exception
             ' Do Nothing
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Selects the settings-sheet cell of the bad value (row and column of the sheet array, counted
+    ''' from the ticker range) and reports it in a message box.
+    ''' </summary>
+    Private Shared Sub ShowMessagesForMasValues(ByVal row As Integer, ByVal column As Integer)
+        With MyExcel.Worksheets(My.Settings.SettingSheetName)
+            .Activate()
+            With .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Cells(row, column)
+                .Select()
+                MsgBox(BulkQuotesXLManager.TextErrorDataValue & " " & .Address(False, False), MsgBoxStyle.Critical, BulkQuotesXLManager.TitleProject)
+            End With
+        End With
     End Sub
 
     ''' <summary>
@@ -126,7 +140,7 @@ Partial Public Class cSheetExcelBulkQuotes
                             ' must match a DataFields entry, ignoring case. An empty part, such as
                             ' one left by a trailing separator, fails unless the list holds an
                             ' empty entry.
-                            For Each myComponent As String In Strings.Split(MasValues(i, IndxColumn), Settings.myDataFieldsSeparator)
+                            For Each myComponent As String In Strings.Split(MasValues(i, IndxColumn), My.Settings.myDataFieldsSeparator)
                                 bExit = False
                                 BufDataFields = Trim(myComponent)
                                 For Each FieldName As String In spl

@@ -20,6 +20,9 @@ Imports TASvcLibrary.TASvcCLTServices
 
 Partial Public Class cSheetExcelBulkQuotes
 
+    ' Title of the message boxes that report a formatting error.
+    Private Const m_ERRORASTITLE As String = "Error"
+
     ''' <summary>
     ''' Adds a data bar to the named range on the named sheet, coloured pqpCol, spanning the range's
     ''' lowest to highest value. Any error is shown in a message box and not rethrown, so the caller

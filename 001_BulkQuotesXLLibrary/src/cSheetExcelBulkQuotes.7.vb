@@ -1,4 +1,4 @@
-Imports BulkQuotesXLLibrary.mdlBulkQuotes.velranoEnums
+Imports BulkQuotesXLLibrary.velranoEnums
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 
@@ -196,6 +196,16 @@ Partial Public Class cSheetExcelBulkQuotes
             myRng = Nothing
         Catch ex As Exception
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns the cell of ColumnName's column on the sheet's last used row. For example, "K2" on a
+    ''' sheet whose last cell is G41 gives "K41".
+    ''' </summary>
+    Private Shared Function ReturnColumnAddress(ByRef SheetName As String, ByRef ColumnName As String) As String
+        With MyExcel.Worksheets(SheetName)
+            Return .Cells(.Range(ColumnName).SpecialCells(XlCellType.xlCellTypeLastCell).Row, .Range(ColumnName).Column).Address(False, False)
+        End With
     End Function
 
     ''' <summary>

@@ -5,7 +5,7 @@ Imports Microsoft.Office.Interop.Excel
 
 Partial Public Class cSheetExcelBulkQuotes
 
-    Private Shared Sub ApplyDataBarFormat(ByRef targetRange As Microsoft.Office.Interop.Excel.Range)
+    Private Shared Sub FormatConditionsRange(ByRef targetRange As Microsoft.Office.Interop.Excel.Range)
         Try
             Dim conditionIndex As Integer = 0
             With targetRange
@@ -54,7 +54,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End Try
     End Sub
 
-    Private Shared Sub ApplySignFormat(ByRef targetRange As Microsoft.Office.Interop.Excel.Range)
+    Private Shared Sub SetAutoFilterAlert(ByRef targetRange As Microsoft.Office.Interop.Excel.Range)
         Try
             Dim conditionIndex As Integer = 0
             With targetRange
@@ -122,7 +122,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End Try
     End Sub
 
-    Private Shared Sub ApplyProfitunityFormat(ByRef targetRange As Microsoft.Office.Interop.Excel.Range)
+    Private Shared Sub SetAutoFilterProfitunity(ByRef targetRange As Microsoft.Office.Interop.Excel.Range)
         Try
             With targetRange
                 ' Removing existing conditions first makes indexes 1 to 4 below refer to the four
@@ -168,7 +168,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' strings, become one of three alert labels; Nothing and non-numeric cells are left as they
     ''' are.
     ''' </summary>
-    Private Shared Sub ApplyAlertLevels(ByRef dataArray(,) As Object, ByRef sLowLevel As Double, ByRef sHighLevel As Double, ByVal verticalArray As Boolean)
+    Private Shared Sub ConvertMatrixData(ByRef dataArray(,) As Object, ByRef sLowLevel As Double, ByRef sHighLevel As Double, ByVal verticalArray As Boolean)
         Dim h As Integer, v As Integer
         If verticalArray Then
             For h = LBound(dataArray, 2) To UBound(dataArray, 2)

@@ -10,7 +10,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' (bycolumn) or column 0 is touched. Empty cells, text and numbers matching no flag stay
     ''' as they are, so running it again on converted data changes nothing.
     ''' </summary>
-    Private Shared Sub FixBillWilliamsProfitunity(ByRef updatedRng As Object(,), ByVal bycolumn As Boolean)
+    Private Shared Sub ConvertMatrixData(ByRef updatedRng As Object(,), ByVal bycolumn As Boolean)
         Dim i As Integer
         If bycolumn = True Then
             'each field for different dates in a row
@@ -59,7 +59,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Maps signed colour integers to spreadsheet colour indexes. Several inputs share one
     ''' index (53, 12, 4, 43, 11), so the mapping cannot be reversed. Example: -65536 gives 3.
     ''' </summary>
-    Private Shared Function Color2SpreadColor(ByVal iColor As Integer) As Integer
+    Private Shared Function ReturnFontColor(ByVal iColor As Integer) As Integer
         Dim iRet As Integer
         Select Case iColor
             Case -16777216
@@ -203,7 +203,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 irec = irec + 1
             Next
 
-            Ret = cSheetExcelBulkQuotes.PutDataOnExistingSheet(vicVal2, vicVal1, False)
+            Ret = cSheetExcelBulkQuotes.WriteTableToSheet(vicVal2, vicVal1, False)
 
         Catch ex As Exception
 
@@ -283,6 +283,14 @@ Partial Public Class cSheetExcelBulkQuotes
 
     End Function
 
+    ''' <summary>
+    ''' Returns one sheet name of a "*"-separated list as the sheet is named, without the spaces
+    ''' written around it. For example, " Sheet2 " gives "Sheet2".
+    ''' </summary>
+    Private Shared Function sheetBase62Encode1(ByVal SheetName As String) As String
+        Return SheetName.Trim()
+    End Function
+
     Private Shared Function fiFirstFreeRow(ByRef SheetName As String) As Integer
         ' Falls back to 1 when the lookup fails.
         Dim iFirstRowFree As Integer = 1
@@ -291,7 +299,7 @@ Partial Public Class cSheetExcelBulkQuotes
             Dim Sh As Object
             Sh = MyExcelProperties.MyExcel.ActiveWorkbook.Worksheets(SheetName)
 
-            iFirstRowFree = Sh.Cells(1, 1).End(Excel.Constants.xlLastCell).End(Excel.XlDirection.xlDown).Row - 1
+            iFirstRowFree = Sh.Cells(1, 1).SpecialCells(Excel.XlCellType.xlCellTypeLastCell).End(Excel.XlDirection.xlDown).Row - 1
 
             Sh = Nothing
         Catch ex As Exception

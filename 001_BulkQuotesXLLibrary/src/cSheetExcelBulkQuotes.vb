@@ -11,11 +11,13 @@ Partial Public Class cSheetExcelBulkQuotes
 
    Private mDirectionOfData As velranoEnums.TypeDirectionOfData
    Private Shared mChartExcel As Microsoft.Office.Interop.Excel.Chart
+   ' Title of the message boxes that report an error caught here.
+   Private Const HeaderMsgBox As String = BulkQuotesXLManager.TitleProject
 
 #Region "Properti"
    Public Shared ReadOnly Property StyleTableExcel() As velranoEnums.IndexTableStil
       Get
-         Select Case MySheetSetting.TableStyleIndex
+         Select Case My.Settings.TableStyleIndex
             Case 0
                Return velranoEnums.IndexTableStil.IndexTableStillBlue
             Case 1
@@ -40,7 +42,7 @@ Partial Public Class cSheetExcelBulkQuotes
    End Property
 #End Region
 #Region "Method Konstruksi"
-   Private Shared Sub AddCommentChart(ByRef ATabsheet As String, ByRef AText As String, _
+   Private Shared Sub AddComment(ByRef ATabsheet As String, ByRef AText As String, _
                                        ByRef ARange As String, _
                                        ByRef AWidth As Double, ByRef AHigh As Double, _
                                        ByRef AListLine As String)
@@ -116,11 +118,11 @@ Partial Public Class cSheetExcelBulkQuotes
 
 
 
-   Private Shared Function CheckSheet(ByRef ASheetName As String) As String
+   Private Shared Function CheckSheetName(ByRef ASheetName As String) As String
       ' Strips every listed character, so "Bid/Ask (EUR)" becomes "BidAsk EUR". A name made only
       ' of these characters comes back empty.
       Dim sName As String = CStr(CheckString(ASheetName, "@#$%^&|<>\\/:?*.[]()'=!"))
-      CheckSheet = sName
+      CheckSheetName = sName
       Try
          Dim res As Boolean = False
          ' An empty cleaned name creates no sheet, and the empty string is still returned.

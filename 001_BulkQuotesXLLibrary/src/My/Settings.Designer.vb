@@ -569,8 +569,33 @@ Namespace My
                 Me("CheckBoxAutomatically") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute(",")>  _
+        Public Property myDataFieldsSeparator() As String
+            Get
+                Return CType(Me("myDataFieldsSeparator"),String)
+            End Get
+            Set
+                Me("myDataFieldsSeparator") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
 Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.BulkQuotesXLLibrary.My.MySettings
+            Get
+                Return Global.BulkQuotesXLLibrary.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
