@@ -407,7 +407,12 @@ Namespace Microsoft.Office.Interop.Excel
         Private Function Flatten(source As Object) As Object
             If TypeOf source Is String Then
                 Dim book = mChart.Application.ActiveWorkbook
-                source = Range.Parse(CStr(source), TryCast(book.ActiveSheet, Worksheet), book, True)
+                Try
+                    source = Range.Parse(CStr(source), TryCast(book.ActiveSheet, Worksheet), book, True)
+                Catch ex As System.Runtime.InteropServices.COMException
+                    ' Series formulas may be written in R1C1 style, as Excel accepts.
+                    source = Range.ParseR1C1(CStr(source), TryCast(book.ActiveSheet, Worksheet), book)
+                End Try
             End If
             If TypeOf source Is Range Then source = DirectCast(source, Range).Value
             If Not TypeOf source Is Array Then Return source

@@ -260,7 +260,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("436, 427")>  _
         Public Property ManagerFormSize() As Global.System.Drawing.Size
             Get
                 Return CType(Me("ManagerFormSize"),Global.System.Drawing.Size)
