@@ -247,7 +247,9 @@ Public Class SettingsForm
     ' Only Nothing or an empty string fails. Text made only of spaces passes.
     If String.IsNullOrEmpty(TextBox.Text) Then
       'ATTIVA TAB CONTROLLO DI ERRORE SULLA PAGINA DELLE OPZIONI
-      TabControl1.SelectedIndex = 1
+      For Each page As TabPage In TabControl1.TabPages
+        If page.Contains(TextBox) Then TabControl1.SelectedTab = page
+      Next
 
       ' The DQuotesString placeholder in TextErrorField is replaced by the label caption, so the
       ' message names the field.

@@ -4,10 +4,11 @@ Imports VB = Microsoft.VisualBasic
 Partial Public Class cSheetExcelBulkQuotes
 
     ''' <summary>
-    ''' Writes a downloaded table on SheetName: Section at TargetCell and Data (row 0 its headers)
-    ''' from the next column right, as WriteTableToSheet places them, so a 2-row table written at
-    ''' "A1" leaves "A3" free for the next one. Formats holds one number format per column, in
-    ''' column order. NameColumns are the columns where a side of the table starts (the call and
+    ''' Writes a downloaded table on SheetName, adding the sheet when the workbook has none of that
+    ''' name: Section at TargetCell and Data (row 0 its headers) from the cell below, so the headers
+    ''' are on the block's second row and the first quote on its third, where CreateSummary and
+    ''' TickerHeader read them; a 2-row table written at "A1" fills A1:A3. Formats holds one number
+    ''' format per column, in column order. NameColumns are the columns where a side of the table starts (the call and
     ''' put names); a side runs to the next name column or the table's end, and in a row where its
     ''' name is empty the side is unfilled space. Colors holds two Excel colour indexes per side:
     ''' the font of its filled cells, then the fill of its unfilled cells. HideColumns are hidden.
@@ -17,9 +18,8 @@ Partial Public Class cSheetExcelBulkQuotes
                                             ByVal Formats As ArrayList, ByVal NameColumns As List(Of Integer), ByVal Colors As List(Of Integer),
                                             ByVal HideColumns As List(Of Integer), ByVal AutoFit As Boolean)
         Try
-            If WriteTableToSheet(TargetCell, Section, SheetName, Data, Nothing, AutoFit, StyleTableExcel) Then
-                FormatTableColumns(SheetName, Data, TargetCell, Formats, NameColumns, Colors, HideColumns)
-            End If
+            WriteDownloadTable(SheetName, Data, TargetCell, Section, AutoFit)
+            FormatTableColumns(SheetName, Data, TargetCell, Formats, NameColumns, Colors, HideColumns)
         Catch ex As Exception
             VB.MsgBox(ex.Message)
         End Try
@@ -35,24 +35,21 @@ Partial Public Class cSheetExcelBulkQuotes
     Public Shared Sub ViewOptionClassicToSheetExcel(ByVal SheetName As String, ByVal Data As Object(,), ByVal TargetCell As String, ByVal Section As String,
                                                     ByVal Formats As ArrayList, ByVal NameColumns As List(Of Integer), ByVal HideColumns As List(Of Integer),
                                                     ByVal DateRows As List(Of Integer), ByVal EndRows As List(Of Integer))
-        Dim firstCell As String
         Dim k As Integer
 
         Try
-            If WriteTableToSheet(TargetCell, Section, SheetName, Data, Nothing, True, StyleTableExcel) Then
-                FormatTableColumns(SheetName, Data, TargetCell, Formats, NameColumns, Nothing, HideColumns)
-                If Not DateRows Is Nothing Then
-                    firstCell = MyExcelProperties.MyExcel.Range(TargetCell, Missing.Value).Cells(1, 2).Address(False, False)
-                    With MyExcelProperties.MyExcel.Worksheets(SheetName).Range(firstCell)
-                        For k = 0 To DateRows.Count - 1
-                            ' Table row n is the range's row n + 1.
-                            .Cells(DateRows(k) + 1, 1).Resize(1, UBound(Data, 2) + 1).Font.Bold = True
-                            If EndRows(k) > DateRows(k) Then
-                                .Cells(DateRows(k) + 2, 1).Resize(EndRows(k) - DateRows(k), 1).EntireRow.Group()
-                            End If
-                        Next
-                    End With
-                End If
+            WriteDownloadTable(SheetName, Data, TargetCell, Section, True)
+            FormatTableColumns(SheetName, Data, TargetCell, Formats, NameColumns, Nothing, HideColumns)
+            If Not DateRows Is Nothing Then
+                With MyExcelProperties.MyExcel.Worksheets(SheetName).Range(TargetCell).Cells(2, 1)
+                    For k = 0 To DateRows.Count - 1
+                        ' Table row n is the range's row n + 1.
+                        .Cells(DateRows(k) + 1, 1).Resize(1, UBound(Data, 2) + 1).Font.Bold = True
+                        If EndRows(k) > DateRows(k) Then
+                            .Cells(DateRows(k) + 2, 1).Resize(EndRows(k) - DateRows(k), 1).EntireRow.Group()
+                        End If
+                    Next
+                End With
             End If
         Catch ex As Exception
             VB.MsgBox(ex.Message)
@@ -60,19 +57,33 @@ Partial Public Class cSheetExcelBulkQuotes
     End Sub
 
     ''' <summary>
+    ''' Writes Section and Data as ViewArrayToSheetExcel describes; AutoFit fits the table's columns.
+    ''' A table without columns (no field selected) writes only Section.
+    ''' </summary>
+    Private Shared Sub WriteDownloadTable(ByVal SheetName As String, ByVal Data As Object(,), ByVal TargetCell As String, ByVal Section As String, ByVal AutoFit As Boolean)
+        If SheetName <> String.Empty Then AppendTicker(SheetName)
+        With MyExcelProperties.MyExcel.Worksheets(SheetName)
+            If Not Section Is Nothing Then .Range(TargetCell).Value = Section
+            If UBound(Data, 2) < 0 Then Exit Sub
+            With .Range(TargetCell).Cells(2, 1).Resize(UBound(Data, 1) + 1, UBound(Data, 2) + 1)
+                .Value = Data
+                If AutoFit Then .Columns.AutoFit()
+            End With
+        End With
+    End Sub
+
+    ''' <summary>
     ''' Applies the number formats, side colours and hidden columns described at
-    ''' ViewArrayToSheetExcel to the table that WriteTableToSheet wrote for TargetCell.
+    ''' ViewArrayToSheetExcel to the table that WriteDownloadTable wrote for TargetCell.
     ''' </summary>
     Private Shared Sub FormatTableColumns(ByVal SheetName As String, ByVal Data As Object(,), ByVal TargetCell As String, ByVal Formats As ArrayList,
                                           ByVal NameColumns As List(Of Integer), ByVal Colors As List(Of Integer), ByVal HideColumns As List(Of Integer))
-        Dim firstCell As String
         Dim rowCount, colCount, j, k, sideEnd, i As Integer
 
         rowCount = UBound(Data, 1) + 1
         colCount = UBound(Data, 2) + 1
-        firstCell = MyExcelProperties.MyExcel.Range(TargetCell, Missing.Value).Cells(1, 2).Address(False, False)
 
-        With MyExcelProperties.MyExcel.Worksheets(SheetName).Range(firstCell)
+        With MyExcelProperties.MyExcel.Worksheets(SheetName).Range(TargetCell).Cells(2, 1)
             If Not Formats Is Nothing Then
                 For j = 0 To Formats.Count - 1
                     .Cells(1, j + 1).Resize(rowCount, 1).NumberFormat = Formats(j)

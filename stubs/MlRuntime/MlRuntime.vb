@@ -14,7 +14,7 @@ Namespace MlRuntime
         ''' <summary>
         ''' Raised after the interface language has changed, so open forms reload their texts.
         ''' </summary>
-        Public Shared Event LanguageChanged As EventHandler
+        Public Shared Event LanguageChanged()
 
         ''' <summary>
         ''' The current interface language's text for number: the culture's own file first, then its
@@ -37,7 +37,7 @@ Namespace MlRuntime
         Public Shared Sub ChangeLanguage(ByVal culture As CultureInfo)
             Thread.CurrentThread.CurrentUICulture = culture
             CultureInfo.DefaultThreadCurrentUICulture = culture
-            RaiseEvent LanguageChanged(Nothing, EventArgs.Empty)
+            RaiseEvent LanguageChanged()
         End Sub
 
         ''' <summary>

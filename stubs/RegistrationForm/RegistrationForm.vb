@@ -21,6 +21,7 @@ Namespace RegistrationForm
 
         Private ReadOnly _fields As New List(Of TextBox)
         Private WithEvents _buttonRegister As New Button With {.Text = "Register", .AutoSize = True}
+        Private ReadOnly _buttonClose As New Button With {.Text = "Close", .DialogResult = DialogResult.Cancel, .AutoSize = True}
 
         Public Sub New()
             FormBorderStyle = FormBorderStyle.FixedDialog
@@ -31,15 +32,16 @@ Namespace RegistrationForm
             AutoSizeMode = AutoSizeMode.GrowAndShrink
             Dim table As New TableLayoutPanel With {.ColumnCount = 2, .AutoSize = True, .Padding = New Padding(8)}
             For Each caption As String In {"Name", "E-mail", "Key"}
-                Dim field As New TextBox With {.Width = 260}
+                Dim field As New TextBox With {.Width = 260, .Tag = caption}
                 table.Controls.Add(New Label With {.Text = caption, .AutoSize = True, .Anchor = AnchorStyles.Left})
                 table.Controls.Add(field)
                 _fields.Add(field)
             Next
-            table.Controls.Add(New Label With {.AutoSize = True})
+            table.Controls.Add(_buttonClose)
             table.Controls.Add(_buttonRegister)
             Controls.Add(table)
             AcceptButton = _buttonRegister
+            CancelButton = _buttonClose
         End Sub
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
@@ -50,7 +52,8 @@ Namespace RegistrationForm
         Private Sub ButtonRegister_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _buttonRegister.Click
             For Each field As TextBox In _fields
                 If field.Text.Trim() = String.Empty Then
-                    MsgBox(TextErrorField, MsgBoxStyle.Exclamation, TextTitleProject)
+                    ' The message marks the field name with a pair of double quotes, as in SettingsForm.
+                    MsgBox(Replace(TextErrorField, """""", CStr(field.Tag)), MsgBoxStyle.Exclamation, TextTitleProject)
                     field.Focus()
                     Exit Sub
                 End If
