@@ -27,7 +27,6 @@ Namespace Host
             _excel = New Excel.Application()
             _excel.Workbooks.Add()
             _ribbon = LoadAddIn(_excel)
-            Text = "Excel (host stand-in) - BulkQuotesXL"
             Width = 1000 : Height = 650
             Controls.Add(_grid) : Controls.Add(_sheets) : Controls.Add(_bar)
             For Each tab As RibbonTab In _ribbon.Tabs
@@ -66,6 +65,7 @@ Namespace Host
 
         Private Sub ShowWorkbook()
             Dim book = _excel.ActiveWorkbook
+            Text = book.Name & " - Excel (host stand-in) - BulkQuotesXL"
             Dim active As String = book.ActiveSheet.Name
             _sheets.TabPages.Clear()
             For Each sheet As Excel.Worksheet In book.Worksheets
