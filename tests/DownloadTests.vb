@@ -81,7 +81,7 @@ Public Class DownloadTests
 
     <Fact>
     Public Sub DownloadDataWritesEachRowWhereTheSheetSaysAndItsStatus()
-        AddRow("AAA", "YAHOO", "A1")
+        AddRow("AAA", "YAHOO", "A1", "nosuchmacro")
         AddRow("CCC", "YAHOOOPTIONS", "A10")
         AddRow("ZZZ", "YAHOO", "A30")
 
@@ -94,7 +94,8 @@ Public Class DownloadTests
         Assert.Equal("CCC240216P95", Out.Range("I13").Value)
         Assert.Equal(1.1D, CDec(Out.Range("J13").Value))
         Assert.Null(Out.Range("A30").Value)
-        Assert.EndsWith(BulkQuotesXLManager.textDataDownloaded, CStr(Settings.Range("K3").Value))
+        Assert.Contains(BulkQuotesXLManager.textDataDownloaded, CStr(Settings.Range("K3").Value))
+        Assert.Equal(3, CInt(Settings.Range("K3").Interior.ColorIndex))
         Assert.EndsWith(BulkQuotesXLManager.textDataDownloaded, CStr(Settings.Range("K4").Value))
         Assert.StartsWith("The remote server returned an error: (404) Not Found.ZZZ", CStr(Settings.Range("K5").Value))
         Assert.Equal(3, CInt(Settings.Range("K5").Interior.ColorIndex))
