@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports VB = Microsoft.VisualBasic
-
 Partial Public Class cSheetExcelBulkQuotes
 
     ''' <summary>
@@ -21,7 +18,7 @@ Partial Public Class cSheetExcelBulkQuotes
             WriteDownloadTable(SheetName, Data, TargetCell, Section, AutoFit)
             FormatTableColumns(SheetName, Data, TargetCell, Formats, NameColumns, Colors, HideColumns)
         Catch ex As Exception
-            VB.MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -52,7 +49,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 End With
             End If
         Catch ex As Exception
-            VB.MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -1,7 +1,5 @@
 ' Stands in for the maker's About box (AboutLibrary.AboutForm): it shows the assembly information
 ' it is given.
-Imports System.Windows.Forms
-Imports Microsoft.VisualBasic.ApplicationServices
 
 Namespace AboutLibrary
 

@@ -2,10 +2,6 @@
 ' the add-in names in URLHomeVersion: the version file is read from the location in the
 ' environment variable ABOUTLIB_VERSION_URL (a local path, a file:// URL or an http URL on this
 ' machine); without it the check fails.
-Imports System.IO
-Imports System.Net
-Imports System.Reflection
-Imports System.Runtime.CompilerServices
 
 Namespace AboutLibrary
 

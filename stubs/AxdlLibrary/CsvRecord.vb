@@ -1,5 +1,4 @@
 ' Stands in for the maker's quote loader (AxdlLibrary), which reads local CSV files here: one line of such a file.
-Imports System.Globalization
 
 Namespace AxdlLibrary
 

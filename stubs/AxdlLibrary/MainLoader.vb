@@ -1,10 +1,4 @@
 ' Stands in for the maker's quote loader (AxdlLibrary.MainLoader), which reads local CSV files here instead of calling the quote servers.
-Imports System.IO
-Imports System.Net
-Imports System.Threading.Tasks
-Imports AxdlLibrary.Api.Data
-Imports AxdlLibrary.Api.Requests
-Imports AxdlLibrary.Api.Responses
 
 Namespace AxdlLibrary
 

@@ -1,5 +1,4 @@
 ' Stands in for the maker's quote loader (AxdlLibrary), which reads local CSV files here: the answers to its requests.
-Imports AxdlLibrary.Api.Data
 
 Namespace AxdlLibrary.Api.Responses
 

@@ -1,5 +1,4 @@
 ' Stands in for the maker's quote loader (AxdlLibrary), which reads local CSV files here: its number helper.
-Imports System.Globalization
 
 Namespace AxdlLibrary
 

@@ -1,9 +1,6 @@
 ' Stands in for the maker's multi-language runtime (MlRuntime.MlRuntime): the add-in's one text
 ' lookup. The texts of a language are in <folder of this assembly>/<culture name>/MlRuntime.txt,
 ' one "number=text" line each (UTF-8).
-Imports System.Globalization
-Imports System.IO
-Imports System.Threading
 
 Namespace MlRuntime
 

@@ -1,6 +1,5 @@
 ' Stands in for the maker's range-address box (RefEditControl.Excel2010RefEdit): a text box that
 ' holds a range address.
-Imports System.Windows.Forms
 
 Namespace RefEditControl
 

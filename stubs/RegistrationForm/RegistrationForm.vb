@@ -1,6 +1,5 @@
 ' Stands in for the maker's registration dialogs (RegistrationForm.RegistrationForm and
 ' RegistrationInfoForm). No key is ever accepted: registering always fails.
-Imports System.Windows.Forms
 
 Namespace RegistrationForm
 

@@ -6,7 +6,6 @@
 ' High row and unchanged issues from the Low row, the slots their callers fill first, second and third; those that
 ' take one series read it as the net advances (advancing less declining issues) of each bar.
 
-Imports System.Math
 
 Namespace TA4Net
 

@@ -1,7 +1,5 @@
 ' Stands in for the VSTO runtime: the ribbon, its factory and its controls (Microsoft.Office.Tools.Ribbon),
 ' the add-in base (Microsoft.Office.Tools.AddInBase) and Excel's factory (Microsoft.Office.Tools.Excel).
-Imports System.ComponentModel
-Imports System.Drawing
 
 Namespace Microsoft.Office.Tools.Ribbon
 
