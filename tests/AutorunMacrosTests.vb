@@ -1,4 +1,4 @@
-''' <summary>J11: the autorun macros and the tool functions (issue 5).</summary>
+''' <summary>The autorun macros and the tool functions.</summary>
 Public Class AutorunMacrosTests
     Private Const Rows As Integer = 40
 
@@ -236,7 +236,7 @@ Public Class AutorunMacrosTests
     <Fact>
     Public Sub ExportDataWritesTheTickersFile()
         NewHistory()
-        Dim folder = Path.Combine(Path.GetTempPath(), "t5-export-" & Guid.NewGuid().ToString("N"))
+        Dim folder = Path.Combine(Path.GetTempPath(), "export-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Try
             Assert.True(cSheetExcelBulkQuotes.ExportData("IBM", "ibm", "A1", velranoEnums.typeDataFormatExportData.CSV, folder, "daily"))

@@ -1,8 +1,8 @@
-''' <summary>J3 Download Data and J4 Selective Download (issue 4), behind the licence check.</summary>
+''' <summary>Download Data and Selective Download, behind the licence check.</summary>
 Public Class DownloadTests
     Implements IDisposable
 
-    Private ReadOnly mData As String = Path.Combine(Path.GetTempPath(), "t4-quotes-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mData As String = Path.Combine(Path.GetTempPath(), "quotes-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly mManager As New BulkQuotesXLManager()
     Private ReadOnly mApp As Excel.Application
 

@@ -1,5 +1,5 @@
 
-''' <summary>J1 New Download Project and J2 Run Wizard: the settings sheet and the wizard (issue 3).</summary>
+''' <summary>New Download Project and Run Wizard: the settings sheet and the wizard.</summary>
 Public Class NewProjectAndWizardTests
     ''' <summary>Runs the test body and puts every library setting back as it was, saved ones too.</summary>
     Private Shared Sub WithSettingsKept(body As Action)

@@ -1,5 +1,5 @@
 
-''' <summary>J0: the host loads the add-in as VSTO does.</summary>
+''' <summary>The start: the host loads the add-in as VSTO does.</summary>
 Public Class StartTests
     Private Shared ReadOnly AddInFolder As String = Path.GetDirectoryName(GetType(BulkQuotesXLPackage2010.ThisAddIn).Assembly.Location)
 

@@ -1,4 +1,4 @@
-''' <summary>J5 to J10: the Tools menu (issue 6).</summary>
+''' <summary>The Tools menu: settings, templates, help, registration, the update check and About.</summary>
 Public Class ToolsMenuTests
     Private Shared ReadOnly AddInFolder As String = Path.GetDirectoryName(GetType(BulkQuotesXLPackage2010.ThisAddIn).Assembly.Location)
 
@@ -94,7 +94,7 @@ Public Class ToolsMenuTests
     <Fact>
     Public Sub HelpStartsTheViewerNamedInMonoHelpViewerOnTheHelpFileOrSaysItCannot()
         Dim ribbon = LoadRibbon()
-        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "t6-help-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "help-" & Guid.NewGuid().ToString("N"))).FullName
         Dim viewer = Path.Combine(folder, "viewer")
         Dim argument = Path.Combine(folder, "argument")
         File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > " & argument & ".part && mv " & argument & ".part " & argument & vbLf)
