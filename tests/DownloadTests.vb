@@ -14,6 +14,7 @@ Public Class DownloadTests
         Directory.CreateDirectory(Path.Combine(mData, "Yahoo"))
         Directory.CreateDirectory(Path.Combine(mData, "Google"))
         Directory.CreateDirectory(Path.Combine(mData, "YahooOptions"))
+        Directory.CreateDirectory(Path.Combine(mData, "CBOE"))
         File.WriteAllText(Path.Combine(mData, "Yahoo", "AAA.csv"),
                           "Date,Open,High,Low,Close,Volume,AdjClose" & vbLf & "2024-01-02,10,11,9,10,1000,5" & vbLf &
                           "2024-01-03,12,13,11,12,2000,9" & vbLf & "2024-01-04,14,15,13,14,3000,7" & vbLf)
@@ -24,6 +25,16 @@ Public Class DownloadTests
                           "Type,Expiration,Strike,Symbol,Last,Change,Bid,Ask,Volume,OpenInterest" & vbLf &
                           "Call,2024-02-16,95,CCC240216C95,6.5,0.5,6.4,6.6,120,1000" & vbLf &
                           "Put,2024-02-16,95,CCC240216P95,1.2,-0.1,1.1,1.3,80,900" & vbLf)
+        ' Puts at strikes no call has: above the calls of the first date and of the last date; a chain of puts only.
+        Dim chain = "Date,Price,Change,Bid,Ask,Size,Volume" & vbLf & "2024-01-05,100,1,99,101,10,5000" & vbLf &
+                    "Type,Expiration,Strike,Symbol,Last,Change,Bid,Ask,Volume,OpenInterest" & vbLf
+        File.WriteAllLines(Path.Combine(mData, "YahooOptions", "PPP.csv"),
+                           {chain & "Call,2024-02-16,100,C1-100,1,0,1,1,1,1", "Call,2024-02-16,110,C1-110,1,0,1,1,1,1",
+                            "Call,2024-03-15,100,C2-100,1,0,1,1,1,1", "Call,2024-03-15,110,C2-110,1,0,1,1,1,1", "Call,2024-03-15,120,C2-120,1,0,1,1,1,1",
+                            "Put,2024-02-16,100,P1-100,1,0,1,1,1,1", "Put,2024-02-16,120,P1-120,1,0,1,1,1,1",
+                            "Put,2024-03-15,100,P2-100,1,0,1,1,1,1", "Put,2024-03-15,130,P2-130,1,0,1,1,1,1"})
+        File.WriteAllText(Path.Combine(mData, "YahooOptions", "QQQ.csv"), chain & "Put,2024-02-16,100,Q-100,1,0,1,1,1,1" & vbLf)
+        File.Copy(Path.Combine(mData, "YahooOptions", "CCC.csv"), Path.Combine(mData, "CBOE", "DDD.csv"))
         Environment.SetEnvironmentVariable("AXDL_DATA_DIR", mData)
         mApp = Ui.NewExcel()
         BulkQuotesXLManager.LoadAllConstantLanguage()
@@ -102,15 +113,48 @@ Public Class DownloadTests
         Assert.Equal(0, CInt(Settings.Range("K4").Interior.ColorIndex))
     End Sub
 
+    ''' <summary>Calls and puts merge into one row per date and strike, in date and strike order.</summary>
+    <Fact>
+    Public Sub OptionChainMergesPutsWithoutCallsInOrder()
+        AddRow("PPP", "YAHOOOPTIONS", "A1")
+        AddRow("QQQ", "YAHOOOPTIONS", "A20")
+
+        RunStep("SetupQuotesData")
+
+        Assert.EndsWith(BulkQuotesXLManager.textDataDownloaded, CStr(Settings.Range("K3").Value))
+        Assert.EndsWith(BulkQuotesXLManager.textDataDownloaded, CStr(Settings.Range("K4").Value))
+        ' Rows 4 to 6 hold the first date, row 7 heads the second date.
+        Dim rows = {4, 5, 6, 8, 9, 10, 11}
+        Assert.Equal({"C1-100", "C1-110", Nothing, "C2-100", "C2-110", "C2-120", Nothing}, rows.Select(Function(r) Out.Cells(r, 1).Value))
+        Assert.Equal({"P1-100", Nothing, "P1-120", "P2-100", Nothing, Nothing, "P2-130"}, rows.Select(Function(r) Out.Cells(r, 9).Value))
+        Assert.Equal({Nothing, "Q-100"}, {Out.Range("A23").Value, Out.Range("I23").Value})
+    End Sub
+
+    ''' <summary>A CBOE chain that cannot be written is the row's download error, and the next row runs.</summary>
+    <Fact>
+    Public Sub AFailedOptionChainIsReportedAndTheNextRowRuns()
+        AddRow("DDD", "CBOEOPTIONS", "A1")
+        AddRow("AAA", "YAHOO", "A30")
+
+        RunStep("SetupQuotesData")
+
+        Assert.EndsWith(BulkQuotesXLManager.textDownloadError, CStr(Settings.Range("K3").Value))
+        Assert.Equal(3, CInt(Settings.Range("K3").Interior.ColorIndex))
+        Assert.EndsWith(BulkQuotesXLManager.textDataDownloaded, CStr(Settings.Range("K4").Value))
+    End Sub
+
     <Fact>
     Public Sub SelectiveDownloadRunsOnlyTheTickedRows()
         AddRow("AAA", "YAHOO", "A1")
         AddRow("CCC", "YAHOOOPTIONS", "A10")
+        Settings.Range("B4").Value = #2024-01-03#
+        Dim shownDate As Object = Nothing
 
         Dim shown = RunStep("SetupQuotesDataSelective",
                             Sub(form)
                                 Dim selective = DirectCast(form, SelectiveDownloadForm)
                                 selective.BeginInvoke(Sub()
+                                                          shownDate = selective.DataGridTicker.Rows(2).Cells(1).Value
                                                           selective.DataGridTicker.ClearSelection()
                                                           selective.DataGridTicker.Rows(2).Selected = True
                                                           selective.ButtonRun.PerformClick()
@@ -119,6 +163,7 @@ Public Class DownloadTests
                             End Sub)
 
         Assert.Empty(shown)
+        Assert.Equal("03.01.2024", shownDate)
         Assert.Null(Out.Range("A1").Value)
         Assert.Equal("CCC240216C95", Out.Range("A13").Value)
         Assert.Null(Settings.Range("K3").Value)

@@ -1951,12 +1951,14 @@ Public Class BulkQuotesXLManager
                     .DecimalPlaceFormat = My.Settings.BulkQuotesDecimalPlaces
                     .typeViewOptions = CType(My.Settings.ComboBoxViewOptions, velranoEnums.TypeViewOptions)
                     .ShowDialog()
+                    .Dispose()
                 End With
 
                 myDownloadForm = Nothing
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, TitleProject)
         End Try
     End Sub 'Excel Manager
     Private Sub SetupQuotesDataSelective()
@@ -1987,9 +1989,11 @@ Public Class BulkQuotesXLManager
                 ' and default rows.
                 .MasValues = myArray
                 .ShowDialog()
+                .Dispose()
             End With
             myForm = Nothing
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, TitleProject)
         End Try
     End Sub 'Excel Manager
 
@@ -2013,6 +2017,7 @@ Public Class BulkQuotesXLManager
         Dim myFormManager As New ManagerForm
         With myFormManager
             .ShowDialog()
+            .Dispose()
         End With
         myFormManager = Nothing
     End Sub

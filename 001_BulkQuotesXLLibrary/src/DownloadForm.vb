@@ -1899,6 +1899,7 @@ Public Class DownloadForm
             NextIndexQueonstQuotes()
 
         Catch err As Exception
+            PassCBEODate()
         End Try
     End Sub
 #End Region
@@ -1906,7 +1907,8 @@ Public Class DownloadForm
 #Region "Пропускаем CBEO"
     ''' <summary>
     ''' Records the current ticker as a download error and starts the next one. Used for
-    ''' expiration-date responses and for empty option chains.
+    ''' expiration-date responses, for empty option chains and for option chains that fail to be
+    ''' written.
     ''' </summary>
     Private Sub PassCBEODate()
         Dim lmessage As String
@@ -2423,6 +2425,7 @@ Public Class DownloadForm
             NextIndexQueonstQuotes()
 
         Catch err As Exception
+            PassCBEODate()
         End Try
     End Sub
 #End Region
@@ -2730,8 +2733,9 @@ Public Class DownloadForm
             ' Сопоставляем опционы PUT по дате и страйку
             For Each putOption In yahooOption.PutOptions
                 ' Same expiration as the current row, so the strike decides where the put goes:
-                ' into this row, into a later row, or into a new row before this one.
-                If rows(idx).ExpirationDate = putOption.ExpirationDate Then
+                ' into this row, into a later row, or into a new row before this one. Once idx
+                ' has passed the last row, the put goes to a new row at the end.
+                If idx <= UBound(rows) AndAlso rows(idx).ExpirationDate = putOption.ExpirationDate Then
                     ' Exact date and strike: the put fills the put side and both cursors step on
                     ' by one row.
                     If rows(idx).Strike = putOption.Strike Then
@@ -2800,7 +2804,7 @@ Public Class DownloadForm
                         idx = idx + 1
                         putIndex = putIndex + 1
                     End If
-                ElseIf rows(idx).ExpirationDate < putOption.ExpirationDate Then
+                ElseIf idx <= UBound(rows) AndAlso rows(idx).ExpirationDate < putOption.ExpirationDate Then
                     ' The current row belongs to an earlier expiration, so later rows are searched
                     ' for the put's date and strike, the same way as in the lower-strike case.
                     idx = idx + 1
@@ -2831,8 +2835,9 @@ Public Class DownloadForm
                         putIndex = putIndex + 1
                     End If
                 Else
-                    ' The current row has a later expiration than the put, so no call exists for
-                    ' the put's date at this point. A put-only row is inserted in front of it.
+                    ' The current row has a later expiration than the put, or there is no current
+                    ' row, so no call exists for the put's date at this point. A put-only row is
+                    ' inserted in front of it, or appended.
                     upperRow = upperRow + 1
                     InsertOptionRow(rows, idx, upperRow)
                     putIndex = idx
@@ -2898,8 +2903,8 @@ Public Class DownloadForm
     Private Function FindOptionRow(ByRef rows() As OptionStrikeRow, ByRef position As Integer, ByVal expirationDate As Date, ByVal strike As Decimal) As Boolean
         ' Scans forward from position through rows sorted by date and strike, and returns True
         ' only for an exact date and strike match. When it stops early without a match, position
-        ' is left either on the first same-date row with a higher strike or on the row before the
-        ' first later date. When the scan runs out, position is unchanged.
+        ' is left either on the first same-date row with a higher strike or on the first later
+        ' date. When the scan runs out, position is just past the last row.
         Dim found As Boolean = False
         Dim i As Integer
 
@@ -2919,10 +2924,11 @@ Public Class DownloadForm
             ElseIf rows(i).ExpirationDate > expirationDate Then
                 ' A later date ends the search, because rows for the wanted date can only come
                 ' before it.
-                position = i - 1
+                position = i
                 Exit For
             End If
         Next
+        If i > UBound(rows) Then position = i
 
         Return found
     End Function

@@ -317,12 +317,13 @@ Public Class ManagerForm
             Dim oForm As New CalendarForm
             With oForm
                 .CurrentDate = currDate
-                ' The offsets are 20 from the form's left and 220 below the button. A form at X
-                ' 100 with the button at Y 50 places the calendar at (120, 270).
+                ' The offsets are 20 from the form's left and 220 below the button. A form at
+                ' (100, 100) with the button at Y 50 places the calendar at (120, 370).
                 .FormLocationValue = New Point(Me.Location.X + 20, _
-                                               btn.Location.Y + 220)
+                                               Me.Location.Y + btn.Location.Y + 220)
                 .ShowDialog()
                 calendarForm = .CurrentDate
+                .Dispose()
 
             End With
             oForm = Nothing
@@ -337,15 +338,16 @@ Public Class ManagerForm
 
         With datafieldsForm
             .DataFields = Me.TextBoxDataFields.Text
-            ' This uses the same scheme as the calendar with offsets 60 and 40. A form at X 100
-            ' with the button at Y 50 gives (160, 90).
+            ' This uses the same scheme as the calendar with offsets 60 and 40. A form at
+            ' (100, 100) with the button at Y 50 gives (160, 190).
             .FormLocationValue = New Point(Me.Location.X + 60, _
-                                           Me.ButtonDataFields.Location.Y + 40)
+                                           Me.Location.Y + Me.ButtonDataFields.Location.Y + 40)
             ' The fields dialog is told the current source type so it can offer that source's
             ' fields.
             .WebDataSourse = Me.typeWebRequest
             .ShowDialog()
             Me.TextBoxDataFields.Text = .DataFields
+            .Dispose()
         End With
         datafieldsForm = Nothing
     End Sub
@@ -376,6 +378,7 @@ Public Class ManagerForm
                                            Me.Location.Y + 40)
             .ShowDialog()
             Me.TextBoxAutorunMacro.Text = .AutorumMacro
+            .Dispose()
         End With
         autoRunMacroForm = Nothing
     End Sub
@@ -537,7 +540,7 @@ Public Class ManagerForm
                 blResult = True
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, BulkQuotesXLManager.TextErrorProgram)
         End Try
         Return blResult
     End Function

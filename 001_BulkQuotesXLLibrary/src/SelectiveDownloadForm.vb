@@ -62,7 +62,7 @@ Public Class SelectiveDownloadForm
                         ' The two columns after the first hold dates and are shown as
                         ' day.month.year.
                         If LBound(MasValues, 2) + 1 <= j And j <= LBound(MasValues, 2) + 2 Then
-                            .Item(j - 1, .RowCount - 1).Value = Format(MasValues(i, j), "DD.MM.YYYY")
+                            .Item(j - 1, .RowCount - 1).Value = Format(MasValues(i, j), "dd.MM.yyyy")
                         Else
                             .Item(j - 1, .RowCount - 1).Value = MasValues(i, j)
                         End If
@@ -77,7 +77,7 @@ Public Class SelectiveDownloadForm
                 End If
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, BulkQuotesXLManager.TitleProject)
         End Try
 
     End Sub
@@ -125,6 +125,7 @@ Public Class SelectiveDownloadForm
                 .DecimalPlaceFormat = My.Settings.BulkQuotesDecimalPlaces
                 .typeViewOptions = CType(My.Settings.ComboBoxViewOptions, velranoEnums.TypeViewOptions)
                 .ShowDialog()
+                .Dispose()
             End With
         End If
 
