@@ -94,6 +94,39 @@ Public Class AutorunMacrosTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Average gains and average changes are two indicators with their own headers; on a falling
+    ''' series the average gain is a real 0 right after its warm-up, not a blank.
+    ''' </summary>
+    <Fact>
+    Public Sub AverageGainsAndAverageChangesKeepTheirOwnHeadersAndWarmUp()
+        Dim sheet = NewHistory()
+        For i = 0 To Rows - 1
+            sheet.Cells(i + 3, 5).Value = 200 - i
+        Next
+
+        RunMacro("averagepositivechanges 3;averagechanges 3")
+
+        Assert.Equal({"AverageGains:3,", "AverageChanges:3,"}, {sheet.Range("H2").Value, sheet.Range("I2").Value})
+        Assert.True(String.IsNullOrEmpty(CStr(sheet.Range("H5").Value)))
+        Assert.Equal(Of Object)(0.0, sheet.Range("H6").Value)
+        Assert.Equal(-1.0, CDbl(sheet.Range("I6").Value))
+    End Sub
+
+    ''' <summary>The data bar goes on the result even where the column already has a conditional format.</summary>
+    <Fact>
+    Public Sub DataBarFormatsTheResultOverAnEarlierCondition()
+        Dim sheet = NewHistory()
+        sheet.Range("H3:H42").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlEqual, "0")
+
+        Dim shown = Ui.Run(Sub() RunMacro("movavg 5"))
+
+        Assert.Empty(shown)
+        Dim bar As Object = sheet.Range("H3:H42").FormatConditions(1)
+        Assert.True(CBool(bar.ShowValue))
+        Assert.Equal(5287936, CInt(bar.BarColor.Color))
+    End Sub
+
     <Fact>
     Public Sub RunOnlyMacrosWritesEachRowsStatusWithExcelsErrorForAnUnknownMacro()
         Dim sheet = NewHistory()
@@ -244,6 +277,14 @@ Public Class AutorunMacrosTests
             Dim lines = File.ReadAllLines(Path.Combine(folder, "IBM.D.csv"))
             Assert.Equal(40, lines.Length)
             Assert.Equal("01/01/2024'99.5'101'99'100'1000", lines(0))
+
+            ' A row whose date cell is empty keeps every later field in its place.
+            MyExcelProperties.MyExcel.Worksheets("IBM").Range("A5").Value = Nothing
+            Assert.True(cSheetExcelBulkQuotes.ExportData("IBM", "ibm", "A1", velranoEnums.typeDataFormatExportData.Metastock, folder, "daily"))
+            Dim rows = File.ReadAllLines(Path.Combine(folder, "IBM.D.txt")).Skip(1).Select(Function(line) line.Split("'"c)).ToList()
+            Assert.Equal(40, rows.Count)
+            Assert.All(rows, Sub(fields) Assert.Equal(10, fields.Length))
+            Assert.Equal({"NULL", ""}, rows(2).Skip(2).Take(2))
         Finally
             Directory.Delete(folder, True)
         End Try
@@ -256,8 +297,14 @@ Public Class AutorunMacrosTests
         sheet.Name = "Transposed"
         Dim dates = {New Date(2024, 1, 1), New Date(2024, 1, 2), New Date(2024, 1, 3)}
 
-        Assert.True(cSheetExcelBulkQuotes.TransposeData("IBM", "Transposed", "C2", "TimePeriod", dates, {1.5, 2.5, 3.5}))
-        Assert.True(cSheetExcelBulkQuotes.TransposeData("MSFT", "Transposed", "C3", "TimePeriod2", dates, {7.0, 8.0, 9.0}))
+        Dim shown = Ui.Run(Sub()
+                               Assert.True(cSheetExcelBulkQuotes.TransposeData("IBM", "Transposed", "C2", "TimePeriod", dates, {1.5, 2.5, 3.5}))
+                               Assert.True(cSheetExcelBulkQuotes.TransposeData("MSFT", "Transposed", "C3", "TimePeriod2", dates, {7.0, 8.0, 9.0}))
+                           End Sub)
+
+        ' The default table style colours the dates in its own colours.
+        Assert.Empty(shown)
+        Assert.Equal(Drawing.ColorTranslator.ToOle(Drawing.Color.FromArgb(&H5, &H8D, &HC7)), CInt(sheet.Range("D1:F1").Interior.Color))
 
         Assert.Equal(New Date(2024, 1, 1), CDate(sheet.Range("D1").Value))
         Assert.Equal(New Date(2024, 1, 3), CDate(sheet.Range("F1").Value))
@@ -271,12 +318,16 @@ Public Class AutorunMacrosTests
         Dim sheet = NewHistory()
         Dim d = "A3:A42", o = "B3:B42", h = "C3:C42", l = "D3:D42", c = "E3:E42", v = "F3:F42"
 
-        Assert.True(cSheetExcelBulkQuotes.StockChart("IBM", "A1", 8, "OHLC", 0, 0, sheet, d, o, h, l, c, v, Nothing, Nothing, Nothing))
+        Assert.True(cSheetExcelBulkQuotes.StockChart("IBM", "A1", 8, "OHLC", 15, 30, sheet, d, o, h, l, c, v, Nothing, Nothing, Nothing))
 
         Dim charts = sheet.ChartObjects()
         Assert.Equal(2, charts.Count)
         Dim price As Excel.Chart = charts(1).Chart
         Assert.Equal(Excel.XlChartType.xlStockOHLC, price.ChartType)
         Assert.Equal(4, price.SeriesCollection().Count)
+        ' The left and top offsets move the price chart from below row 1; it is drawn without a legend.
+        Dim a1 = sheet.Range("A1")
+        Assert.Equal({CDbl(a1.Left) + 15, CDbl(a1.Top) + CDbl(a1.Height) + 30}, {CDbl(charts(1).Left), CDbl(charts(1).Top)})
+        Assert.False(price.HasLegend)
     End Sub
 End Class

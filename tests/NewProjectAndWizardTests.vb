@@ -47,9 +47,41 @@ Public Class NewProjectAndWizardTests
                 Dim asked = Ui.Run(Sub() Ui.CallPrivate(New BulkQuotesXLManager(), "SetupBulkQuotesProject"), DialogResult.No)
                 Assert.Single(asked)
                 Assert.Equal("IBM", sheet.Range("A3").Value)
-                Ui.Run(Sub() Ui.CallPrivate(New BulkQuotesXLManager(), "SetupBulkQuotesProject"), DialogResult.Yes)
+                ' Yes rebuilds it while another sheet is the active one, too.
+                sheet.Application.ActiveWorkbook.Worksheets("Sheet1").Activate()
+                asked = Ui.Run(Sub() Ui.CallPrivate(New BulkQuotesXLManager(), "SetupBulkQuotesProject"), DialogResult.Yes)
+                Assert.Single(asked)
                 Assert.Null(sheet.Range("A3").Value)
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ASettingsSheetNameWithASpaceGetsItsTickerRange()
+        WithSettingsKept(
+            Sub()
+                Ui.Settings.SettingSheetName = "My Settings"
+                Dim sheet = NewProject()
+
+                Assert.Equal("My Settings", sheet.Application.ActiveWorkbook.Names.Item(BulkQuotesXLManager.BulkQuotes_RangeTicker).RefersToRange.Worksheet.Name)
+            End Sub)
+    End Sub
+
+    ''' <summary>The autorun macro dialog adds nothing while no function is picked, and takes a new language.</summary>
+    <Fact>
+    Public Sub AutorunMacroDialogAddsOnlyAPickedFunctionAndFollowsTheLanguage()
+        Ui.NewExcel()
+        BulkQuotesXLManager.LoadAllConstantLanguage()
+        Using dialog As New AutoRunMacroForm()
+            dialog.Show()
+            Application.DoEvents()
+            dialog.ListBoxFunctions.ClearSelected()
+            dialog.ButtonRight.PerformClick()
+            Assert.Empty(dialog.ListBoxMacroFunctions.Items)
+
+            dialog.RichTextBoxDescription.Clear()
+            MlRuntime.MlRuntime.ChangeLanguage(CultureInfo.CurrentUICulture)
+            Assert.Equal(MyML.Manager(5, "Q165"), dialog.RichTextBoxDescription.Text)
+        End Using
     End Sub
 
     <Fact>

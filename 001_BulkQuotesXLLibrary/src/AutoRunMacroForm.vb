@@ -111,8 +111,8 @@ Public Class AutoRunMacroForm
     ''' <remarks></remarks>
     Private Sub DoubleClick()
         Dim SelectedValue As String = ListBoxFunctions.SelectedItem
-        ' The same function can be added more than once.
-        ListBoxMacroFunctions.Items.Add(SelectedValue)
+        ' The same function can be added more than once; with no function selected nothing is added.
+        If SelectedValue IsNot Nothing Then ListBoxMacroFunctions.Items.Add(SelectedValue)
         ButtonStatus()
     End Sub
     ''' <summary>
@@ -204,7 +204,7 @@ Public Class AutoRunMacroForm
     Private Function ReturnMacroString() As String
         Dim ReturnString As String = Nothing
         Try
-            Dim MacroString As String = Nothing
+            Dim MacroString As String = String.Empty
             Dim TotalAutoRunMacro As Integer = 0
             Dim MacroFunctionCode As String = Nothing
 
@@ -286,7 +286,7 @@ Public Class AutoRunMacroForm
         LabelCategory.Text = MyML.Manager(2, "Q161")
         LabelDescription.Text = MyML.Manager(4, "Q164")
         LabelFunction.Text = MyML.Manager(3, "Q163")
-        RichTextBoxDescription.Lines(0) = MyML.Manager(5, "Q165")
+        RichTextBoxDescription.Text = MyML.Manager(5, "Q165")
     End Sub
     Private Sub Form_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         RemoveHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls

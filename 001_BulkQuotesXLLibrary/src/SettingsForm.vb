@@ -74,18 +74,18 @@ Public Class SettingsForm
     TabPage2.Text = ml_string(67, TabPage2String)
     TabPage3.Text = ml_string(72, TabPage3String)
     TabPage4.Text = ml_string(88, TabPage4String)
-    TextBoxAdjClose.Lines(0) = ml_string(82, TextBoxAdjCloseString)
-    TextBoxClose.Lines(0) = ml_string(84, TextBoxCloseString)
+    TextBoxAdjClose.Text = ml_string(82, TextBoxAdjCloseString)
     TextBoxClose.Text = ml_string(84, TextBoxCloseString)
-    TextBoxDate.Lines(0) = ml_string(10, TextBoxDateString)
-    TextBoxDividend.Lines(0) = ml_string(18, TextBoxDividendtring)
-    TextBoxHigh.Lines(0) = ml_string(86, TextBoxHighString)
-    TextBoxLow.Lines(0) = ml_string(85, TextBoxLowString)
-    TextBoxOpen.Lines(0) = ml_string(87, TextBoxOpenString)
+    TextBoxClose.Text = ml_string(84, TextBoxCloseString)
+    TextBoxDate.Text = ml_string(10, TextBoxDateString)
+    TextBoxDividend.Text = ml_string(18, TextBoxDividendtring)
+    TextBoxHigh.Text = ml_string(86, TextBoxHighString)
+    TextBoxLow.Text = ml_string(85, TextBoxLowString)
     TextBoxOpen.Text = ml_string(87, TextBoxOpenString)
-    TextBoxOpenInt.Lines(0) = ml_string(83, TextBoxOpenIntString)
-    TextBoxSettingSheetName.Lines(0) = ml_string(66, TextBoxSettingSheetNameString)
-    TextBoxVolume.Lines(0) = ml_string(15, TextBoxVolumeString)
+    TextBoxOpen.Text = ml_string(87, TextBoxOpenString)
+    TextBoxOpenInt.Text = ml_string(83, TextBoxOpenIntString)
+    TextBoxSettingSheetName.Text = ml_string(66, TextBoxSettingSheetNameString)
+    TextBoxVolume.Text = ml_string(15, TextBoxVolumeString)
   End Sub
 
 
@@ -338,9 +338,11 @@ Public Class SettingsForm
 
   ''' <summary>
   ''' Only Polynomial enables Order, and only MovingAverage enables Period and disables the forecast
-  ''' panel. If no button is checked, nothing changes.
+  ''' panel. If no button is checked, or the trendline option is off, nothing changes.
   ''' </summary>
   Private Sub SubGroupBoxes()
+    ' The regression type matters only while the trendline option is on.
+    If Not CheckBoxAddTrendline.Checked Then Exit Sub
 
     If RadioButtonExponential.Checked = True Then
       LabelOrder.Enabled = False

@@ -574,7 +574,7 @@ Partial Public Class cRumMacros
                 Case velranoEnums.keyFunctions.keyAroonUp
                     res = "AroonUp"
                 Case velranoEnums.keyFunctions.keyAverageChanges
-                    res = "AverageGains"
+                    res = "AverageChanges"
                 Case velranoEnums.keyFunctions.keyAverageNegativeChanges
                     res = "AverageLosses"
                 Case velranoEnums.keyFunctions.keyAverageOfVolumeROC

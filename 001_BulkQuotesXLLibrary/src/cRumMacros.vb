@@ -291,12 +291,12 @@ Partial Public Class cRumMacros
                 Else
                   Proverka = ProverkakeyTool_ClearRNG(SheetName, ClearRangeAddress)
                 End If
-              Case "RunMacro"
+              Case "runmacro"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 ' Exit Try leaves the For Each as well. Macros after this one in the list are not
                 ' run, and the function returns at once.
                 Exit Try
-              Case "CopyData"
+              Case "copydata"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 form = velranoEnums.keyFunctions.keyTool_CopyData
                 ' StartAddressOutputTemp, intFieldToolFifth and the two array parameter strings
@@ -308,13 +308,13 @@ Partial Public Class cRumMacros
                 Else
                   Proverka = ProverkakeyTool_CopyData(intFieldToolFifth, ArrayParametersFieldToolFirst, ArrayParametersFieldToolSecond, StartAddressOutputTemp)
                 End If
-              Case "TickerHeader"
+              Case "tickerheader"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 form = velranoEnums.keyFunctions.keyTool_TickerHeader
                 ' Takes no arguments of its own. Ticker, start address and field list come from
                 ' the RunMacro caller.
                 Proverka = keyTool_HeaderTicker(SheetName, Ticker, StartAddressOutput, DataFields)
-              Case "CreateSummary"
+              Case "createsummary"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 form = velranoEnums.keyFunctions.keyTool_CreateSummary
                 ' Cleared first, so only this macro's validator call can set the summary field.
@@ -323,7 +323,7 @@ Partial Public Class cRumMacros
                 ' holds after the call.
                 ProverkaStringParameters(FieldToolFirst, SummaryField, "F")
                 Proverka = ProverkakeyTool_CreateSummary(SheetName, Ticker, StartAddressOutput, Order, SummaryField)
-              Case "ExportData"
+              Case "exportdata"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 form = velranoEnums.keyFunctions.keyTool_ExportData
                 ' The file name starts as the user's Documents folder path and goes to the
@@ -342,7 +342,7 @@ Partial Public Class cRumMacros
                 Else
                   Proverka = ProverkakeyTool_ExportData(SheetName, Ticker, StartAddressOutput, DataExportType, DataExportFormat, Periodicity)
                 End If
-              Case "TransposeData"
+              Case "transposedata"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 form = velranoEnums.keyFunctions.keyTool_TransposeData
                 If Not fReturnHLOCV(FieldToolFirst, FieldToolSecond, FieldToolThird, OrderField, StochasticField, LiterField, "Near", "Far", "TimePeriod") Then
@@ -367,7 +367,7 @@ Partial Public Class cRumMacros
                     Proverka = Macro_VectorTranspose(SheetName, Ticker, OrderField, StochasticField, LiterField, DataFields, daterng, closerng, highrng, lowrng, openrng, RateofChangefield, volumerng, absrng, Order)
                   End If
                 End If
-              Case "StockChart"
+              Case "stockchart"
                 key = velranoEnums.EnumTypeFunctionsTA.Run
                 form = velranoEnums.keyFunctions.keyTool_StockChart
                 TickerHighLevel = Nothing

@@ -25,14 +25,15 @@ Partial Public Class cSheetExcelBulkQuotes
                 sw = New System.IO.StreamWriter(pszfile)
                 For i = 1 To pnrig
                     val = String.Empty
-                    ' An empty date cell adds neither the date nor pszxlr, so that record is two
-                    ' lines shorter than the others. A reader cannot rely on a fixed number of
-                    ' lines per record.
+                    ' An empty date cell writes NULL in place of the date, so every record has
+                    ' the same number of lines.
                     If Not parydata(i, 1) Is Nothing Then
                         adata = CDate(parydata(i, 1))
                         ' The "/" in a custom format is replaced by the current culture's date
                         ' separator, so the output is not always slash-separated.
                         val = val & adata.ToString("dd/MM/yyyy") & cr & pszxlr.ToUpper & cr
+                    Else
+                        val = val & "NULL" & cr & pszxlr.ToUpper & cr
                     End If
                     If Not paryselloghi Is Nothing Then
                         If Not paryselloghi(i, 1) Is Nothing Then
@@ -95,6 +96,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 exportdati = True
             End If
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
         End Try
 
     End Function
@@ -121,11 +123,13 @@ Partial Public Class cSheetExcelBulkQuotes
 
                 For i = 1 To pnrig
                     val = String.Empty
-                    ' An empty date cell drops both the date and its apostrophe, which moves every
-                    ' following field one position to the left.
+                    ' An empty date cell writes NULL in place of the date, so the following fields
+                    ' keep their positions.
                     If Not parydata(i, 1) Is Nothing Then
                         adata = CDate(parydata(i, 1))
                         val = val & adata.ToString("dd/MM/yyyy") & cr
+                    Else
+                        val = val & "NULL" & cr
                     End If
                     If Not paryselloghi Is Nothing Then
                         If Not paryselloghi(i, 1) Is Nothing Then
@@ -182,6 +186,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 exportdaticsv = True
             End If
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
 
         End Try
 
@@ -213,14 +218,15 @@ Partial Public Class cSheetExcelBulkQuotes
                     val = pszxlr & aszsqr & pszseller & aszsqr
                     ' When the whole date array is Nothing, the row gets "NULL" followed directly
                     ' by today's date, with no separator between them. When only this row's cell
-                    ' is empty, both the date and the empty field after it are left out, so later
-                    ' fields shift by two positions.
+                    ' is empty, NULL stands in place of the date, so later fields keep their places.
                     If Not parydata Is Nothing Then
                         If Not parydata(i, 1) Is Nothing Then
                             adata = CDate(parydata(i, 1))
                             ' The "" between two separators writes an empty second field after the
                             ' date.
                             val = val & adata.ToString("dd/MM/yyyy") & aszsqr & "" & aszsqr
+                        Else
+                            val = val & "NULL" & aszsqr & "" & aszsqr
                         End If
                     Else
                         val = val & "NULL" & Today.ToString("dd/MM/yyyy") & aszsqr & "" & aszsqr
@@ -294,6 +300,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 exportdati = True
             End If
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
 
         End Try
 
@@ -322,11 +329,13 @@ Partial Public Class cSheetExcelBulkQuotes
                 For i = 1 To pnrig
                     aszdati = String.Empty
                     ' A date array that is Nothing yields "NULL" joined to today's date. An empty
-                    ' cell drops the date and the empty field that follows it.
+                    ' cell writes NULL in place of the date.
                     If Not parydata Is Nothing Then
                         If Not parydata(i, 1) Is Nothing Then
                             adata = CDate(parydata(i, 1))
                             aszdati = aszdati & adata.ToString("dd/MM/yyyy") & asz & "" & asz
+                        Else
+                            aszdati = aszdati & "NULL" & asz & "" & asz
                         End If
                     Else
                         aszdati = aszdati & "NULL" & Today.ToString("dd/MM/yyyy") & asz & "" & asz
@@ -387,6 +396,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 ret = True
             End If
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
 
         End Try
 
@@ -419,6 +429,8 @@ Partial Public Class cSheetExcelBulkQuotes
                         If Not parydata(i, 1) Is Nothing Then
                             adata = CDate(parydata(i, 1))
                             aszdati = aszdati & adata.ToString("dd/MM/yyyy") & asz
+                        Else
+                            aszdati = aszdati & "NULL" & asz
                         End If
                     Else
                         ' Here "NULL" and today's date come right after pszxlr, with no separator
@@ -481,6 +493,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 ret = True
             End If
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
 
         End Try
         exportdati = ret
@@ -511,11 +524,13 @@ Partial Public Class cSheetExcelBulkQuotes
                     aszdati = String.Empty
 
                     ' When the date array is Nothing, "NULL" and today's date are joined without a
-                    ' separator. An empty date cell leaves the row holding only the price.
+                    ' separator. An empty date cell writes NULL in place of the date.
                     If Not parydata Is Nothing Then
                         If Not parydata(i, 1) Is Nothing Then
                             adata = CDate(parydata(i, 1))
                             aszdati = aszdati & adata.ToString("dd/MM/yyyy") & asz
+                        Else
+                            aszdati = aszdati & "NULL" & asz
                         End If
                     Else
                         aszdati = aszdati & "NULL" & Today.ToString("dd/MM/yyyy") & asz
@@ -538,6 +553,7 @@ Partial Public Class cSheetExcelBulkQuotes
             End If
 
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
 
         End Try
 
@@ -574,6 +590,8 @@ Partial Public Class cSheetExcelBulkQuotes
                         If Not parydata(i, 1) Is Nothing Then
                             adata = CDate(parydata(i, 1))
                             aszdati = aszdati & adata.ToString("dd/MM/yyyy") & asz
+                        Else
+                            aszdati = aszdati & "NULL" & asz
                         End If
                     Else
                         aszdati = aszdati & "NULL" & Today.ToString("dd/MM/yyyy") & asz
@@ -621,10 +639,9 @@ Partial Public Class cSheetExcelBulkQuotes
 
                     If Not parymatricoli Is Nothing Then
                         If Not parymatricoli(i, 1) Is Nothing Then
-                            ' A present code keeps its trailing line break, and WriteLine then
-                            ' adds an empty line after it. The "NULL" placeholder has no break, so
-                            ' records with a missing code are one line shorter.
-                            aszdati = aszdati & parymatricoli(i, 1) & asz
+                            ' The code closes the record without a separator, like the "NULL"
+                            ' placeholder, since WriteLine supplies the line end.
+                            aszdati = aszdati & parymatricoli(i, 1)
                         Else
                             aszdati = aszdati & "NULL"
                         End If
@@ -637,6 +654,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 ret = True
             End If
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
 
         End Try
 
@@ -665,12 +683,14 @@ Partial Public Class cSheetExcelBulkQuotes
                 For i = 1 To pnrig
                     aszdati = String.Empty
                     ' If the whole date array is Nothing, "NULL" and today's date fill the first
-                    ' field. An empty cell drops the date and its apostrophe, so the row has five
-                    ' fields instead of six.
+                    ' field. An empty cell writes NULL in place of the date, so the row keeps its
+                    ' six fields.
                     If Not parydata Is Nothing Then
                         If Not parydata(i, 1) Is Nothing Then
                             adata = CDate(parydata(i, 1))
                             aszdati = aszdati & adata.ToString("dd/MM/yyyy") & asz
+                        Else
+                            aszdati = aszdati & "NULL" & asz
                         End If
                     Else
                         aszdati = aszdati & "NULL" & Today.ToString("dd/MM/yyyy") & asz
@@ -733,6 +753,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 ret = True
             End If
         Catch ex As Exception
+            If Not sw Is Nothing Then sw.Close()
 
         End Try
 

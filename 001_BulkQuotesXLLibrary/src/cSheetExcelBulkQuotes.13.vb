@@ -77,6 +77,7 @@ Partial Public Class cSheetExcelBulkQuotes
             ' the result False.
             bReturn = True
         Catch ex As Exception
+            If Not s Is Nothing Then s.Close()
         End Try
 
         TraceBulkQuotesTableData = bReturn
@@ -119,11 +120,13 @@ Partial Public Class cSheetExcelBulkQuotes
                 InLineString = Chr(34) & file & Chr(34) & strSep
 
                 If Not (Dates) Is Nothing Then
-                    ' When a row's date cell is empty nothing is appended here, so that row's
-                    ' later fields sit one column to the left of rows that have a date.
+                    ' When a row's date cell is empty an empty field stands in its place, so that
+                    ' row's later fields stay in their columns.
                     If Not Dates(i, 1) Is Nothing Then
                         dt = CDate(Dates(i, 1))
                         InLineString = InLineString & Chr(34) & dt.ToString("") & Chr(34) & strSep
+                    Else
+                        InLineString = InLineString & strSep
                     End If
                 Else
                     InLineString = InLineString & "" & Today.ToString("") & Chr(34) & strSep
@@ -197,6 +200,7 @@ Partial Public Class cSheetExcelBulkQuotes
             s.Close()
             bReturn = True
         Catch ex As Exception
+            If Not s Is Nothing Then s.Close()
         End Try
 
         TraceBulkQuotesTableData = bReturn
@@ -240,6 +244,8 @@ Partial Public Class cSheetExcelBulkQuotes
                     If Not Dates(i, 1) Is Nothing Then
                         dt = CDate(Dates(i, 1))
                         InLineString = InLineString & dt.ToString("") & strSep
+                    Else
+                        InLineString = InLineString & strSep
                     End If
                 Else
                     ' When Dates is Nothing, a semicolon comes before today's date, so the date
@@ -313,6 +319,7 @@ Partial Public Class cSheetExcelBulkQuotes
             s.Close()
             bReturn = True
         Catch ex As Exception
+            If Not s Is Nothing Then s.Close()
         End Try
 
         TraceBulkQuotesTableDataPlain = bReturn
@@ -362,6 +369,8 @@ Partial Public Class cSheetExcelBulkQuotes
                         ' Each dated row gets an empty field after the date, so close lands one
                         ' column later than in the other plain layout.
                         line = line & dt.ToString("") & Sep & "" & Sep
+                    Else
+                        line = line & Sep & "" & Sep
                     End If
                 Else
                     line = line & ";" & Today.ToString("") & Sep & "" & Sep
@@ -433,6 +442,7 @@ Partial Public Class cSheetExcelBulkQuotes
             s.Close()
             bReturn = True
         Catch ex As Exception
+            If Not s Is Nothing Then s.Close()
         End Try
 
         TraceBulkQuotesTableDataPlain = bReturn

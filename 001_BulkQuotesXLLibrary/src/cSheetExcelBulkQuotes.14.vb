@@ -50,8 +50,9 @@ Partial Public Class cSheetExcelBulkQuotes
                                 Case Else
                                     colors = VB.Split("202020:FFFFFF", ":")
                             End Select
-                            .Interior.ColorIndex = colors(0)
-                            .Font.ColorIndex = colors(1)
+                            ' The colours are RRGGBB hex texts, not palette indexes.
+                            .Interior.Color = ColorTranslator.ToOle(ColorTranslator.FromHtml("#" & colors(0)))
+                            .Font.Color = ColorTranslator.ToOle(ColorTranslator.FromHtml("#" & colors(1)))
                             With .Borders(Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeLeft) 'Place borders on the left face of selected cells
                                 .LineStyle = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous 'Continous line
                                 .Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin 'Thin border

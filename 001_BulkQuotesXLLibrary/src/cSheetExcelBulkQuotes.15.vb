@@ -248,7 +248,7 @@ Partial Public Class cSheetExcelBulkQuotes
                     GapWidth = 0
                 End If
 
-                Call sheet_set_chart_gapwidth(sheet_return_chartsheet, 0, False)
+                Call sheet_set_chart_gapwidth(sheet_return_chartsheet, GapWidth, False)
 
                 ' For HLC the axis maximum comes from series 1 (high) and the minimum from series
                 ' 2 (low).
@@ -530,10 +530,10 @@ Partial Public Class cSheetExcelBulkQuotes
 
             With sheet_return_chartsheet
                 With .Parent
-                    .Left = ChartLeft
+                    .Left = ChartLeft + DopLeft
                     ' The chart top sits one row height below the top of row 1, shifted down by
-                    ' DopLeft points.
-                    .Top = CellTop + RowHeight + DopLeft
+                    ' DopTop points.
+                    .Top = CellTop + RowHeight + DopTop
                     .Height = heightChart
                     .Width = widthChart
                     ' The volume chart sits flush to the right with the same top and height. Its

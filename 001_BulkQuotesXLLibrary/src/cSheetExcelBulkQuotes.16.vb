@@ -152,8 +152,8 @@ Partial Public Class cSheetExcelBulkQuotes
                         .ChartTitle.Text = ChartTitle
                     End If
                 End If
-                ' The legend is shown exactly when NoLegend is True.
-                .HasLegend = NoLegend
+                ' The legend is shown exactly when NoLegend is False.
+                .HasLegend = Not NoLegend
             End If
         End With
         Return retval

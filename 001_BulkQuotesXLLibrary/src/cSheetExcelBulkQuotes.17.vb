@@ -138,8 +138,8 @@ Partial Public Class cSheetExcelBulkQuotes
             ' delete current orphan object
             For Each oSerieObject In e_oWorkSheet.Shapes
                 ' Charts are matched by title text only, ignoring case. Every embedded chart on
-                ' the sheet with that title is deleted.
-                If oSerieObject.Chart.ChartArea.Parent.HasTitle = True Then
+                ' the sheet with that title is deleted; other shapes are passed over.
+                If oSerieObject.HasChart AndAlso oSerieObject.Chart.ChartArea.Parent.HasTitle = True Then
 
                     sName = oSerieObject.Chart.ChartArea.Parent.ChartTitle.Text.ToString
                     ' Any error inside the loop ends the scan for the remaining shapes.

@@ -12,6 +12,8 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' </summary>
     Private Shared Sub ClearRangeSheet(ByRef sheetName As String, ByRef rangeAddress As String)
         Dim noLine As Integer = -4142
+        ' A range can be selected only on the active sheet.
+        MyExcel.Worksheets(sheetName).Activate()
         With MyExcel.Worksheets(sheetName).Range(rangeAddress)
             .Select()
             .Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = noLine
@@ -74,9 +76,9 @@ Partial Public Class cSheetExcelBulkQuotes
             With MyExcel.Worksheets(sheetName)
                 lastRow = CInt(.Range(tickerAddress & ":" & columnPart).Rows.Count)
                 ' The table starts on the first row below the ticker block, e.g. ticker A2 and a
-                ' 10-row block A2:A11 give A12.
+                ' 10-row block A2:A11 give A12, and spans every row and column of values.
                 firstAddress = .Range(tickerAddress).Cells(lastRow + 1, 1).Address(False, False)
-                lastAddress = .Range(firstAddress).Cells(1, columnCount).Address(False, False)
+                lastAddress = .Range(firstAddress).Cells(rowCount, columnCount).Address(False, False)
                 tableAddress = firstAddress & ":" & lastAddress
                 With .Range(tableAddress)
                     .Value = values
@@ -124,8 +126,8 @@ Partial Public Class cSheetExcelBulkQuotes
             End If
 
             ' Address defaults to absolute, so the name refers to a fixed block such as
-            ' R2C1:R10C3.
-            MyExcel.ActiveWorkbook.Names.Add(Name:=addressName, RefersToR1C1:="=" & SheetName & "!" & r1c1Address)
+            ' R2C1:R10C3. The sheet name is quoted, as a name with spaces needs.
+            MyExcel.ActiveWorkbook.Names.Add(Name:=addressName, RefersToR1C1:="='" & SheetName & "'!" & r1c1Address)
             result = True
         Catch ex As Exception
 

@@ -245,8 +245,8 @@ Err_Exit:
 
             ' dateend is the field, the column index within the ticker range. dateNT is the
             ' criterion.
-            TEMPADR = xlWorkSheets.Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).AutoFilter(dateend, dateNT).Address(False, False)
-            xlWorkSheets.Range(TEMPADR).RemoveAllFilters()
+            TEMPADR = xlWorkSheets.Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Address(False, False)
+            xlWorkSheets.Range(TEMPADR).AutoFilter(dateend, dateNT)
             xlWorkSheets = Nothing
         End With
 

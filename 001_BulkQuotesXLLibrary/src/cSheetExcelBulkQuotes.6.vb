@@ -44,6 +44,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 .FormatConditions(NewRuleDTSQ).SetFirstPriority()
                 ' SetFirstPriority moves the new rule to index 1, which is why index 1 is used
                 ' from here on.
+                NewRuleDTSQ = 1
                 With .FormatConditions(1)
                     ' Bar length scales from the range's lowest to its highest value rather than
                     ' from zero.
@@ -99,7 +100,8 @@ Partial Public Class cSheetExcelBulkQuotes
                 NewRuleDTSQ = 1
                 ' A value of 3 gives a three-point scale with low, middle and high criteria.
                 .FormatConditions.AddColorScale(colorScaleType:=3)
-                .FormatConditions(NewRuleDTSQ).SetFirstPriority()
+                ' The new scale is the last rule; first priority moves it to index 1.
+                .FormatConditions(.FormatConditions.Count).SetFirstPriority()
                 .FormatConditions(NewRuleDTSQ).ColorScaleCriteria(1).Type = Excel.XlConditionValueTypes.xlConditionValueLowestValue
                 With .FormatConditions(NewRuleDTSQ).ColorScaleCriteria(1).FormatColor
                     .Color = &H7BBE63

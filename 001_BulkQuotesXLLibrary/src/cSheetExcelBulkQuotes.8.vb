@@ -11,9 +11,9 @@ Partial Public Class cSheetExcelBulkQuotes
             With targetRange
                 conditionIndex = 1
                 .FormatConditions.AddDatabar()
-                .FormatConditions(conditionIndex).ShowValue = True
-                ' Gives this data bar first priority among the range's conditions.
-                .FormatConditions(conditionIndex).SetFirstPriority()
+                ' The new data bar is the last condition until first priority moves it to index 1.
+                .FormatConditions(.FormatConditions.Count).ShowValue = True
+                .FormatConditions(.FormatConditions.Count).SetFirstPriority()
                 With .FormatConditions(conditionIndex)
                     .MinPoint.Modify(NewType:=XlConditionValueTypes.xlConditionValueLowestValue)
                     .MaxPoint.Modify(NewType:=XlConditionValueTypes.xlConditionValueHighestValue)

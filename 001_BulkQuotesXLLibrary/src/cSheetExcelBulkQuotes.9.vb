@@ -316,7 +316,7 @@ Partial Public Class cSheetExcelBulkQuotes
             Dim Sh As Object
             Sh = MyExcelProperties.MyExcel.ActiveWorkbook.Worksheets(SheetName)
 
-            iFirstRowFree = Sh.Cells(1, 1).End(Excel.Constants.xlLastCell).End(Excel.XlDirection.xlToRight).Row
+            iFirstRowFree = Sh.Cells(1, 1).SpecialCells(Excel.XlCellType.xlCellTypeLastCell).End(Excel.XlDirection.xlToRight).Row
 
             Sh = Nothing
         Catch ex As Exception

@@ -107,6 +107,19 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Function IsMissing(o As Object) As Boolean
             Return o Is Nothing OrElse TypeOf o Is System.Reflection.Missing
         End Function
+        ''' <summary>A colour index Excel takes: 1 to 56 of the palette, 0, xlNone or xlAutomatic; anything else fails.</summary>
+        Friend Function PaletteIndex(value As Object) As Integer
+            Dim number As Double
+            If TypeOf value Is String Then
+                If Not Double.TryParse(CStr(value), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, number) Then Throw Fail()
+            ElseIf TypeOf value Is IConvertible Then
+                number = Convert.ToDouble(value)
+            Else
+                Throw Fail()
+            End If
+            If number <> Math.Floor(number) OrElse Not ((number >= 0 AndAlso number <= 56) OrElse number = -4142 OrElse number = -4105) Then Throw Fail()
+            Return CInt(number)
+        End Function
     End Module
 
     Public Class Workbooks

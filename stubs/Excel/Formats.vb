@@ -5,7 +5,15 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Background As Object
         Public Property Bold As Object
         Public Property Color As Object
+        Private mColorIndex As Object
         Public Property ColorIndex As Object
+            Get
+                Return mColorIndex
+            End Get
+            Set(value As Object)
+                mColorIndex = XlErr.PaletteIndex(value)
+            End Set
+        End Property
         Public Property FontStyle As Object
         Public Property Italic As Object
         Public Property Name As Object
@@ -21,7 +29,15 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Class Interior
         Public Property Color As Object
+        Private mColorIndex As Object
         Public Property ColorIndex As Object
+            Get
+                Return mColorIndex
+            End Get
+            Set(value As Object)
+                mColorIndex = XlErr.PaletteIndex(value)
+            End Set
+        End Property
         Public ReadOnly Property Gradient As Object = New LinearGradient
         Public Property Pattern As Object
         Public Property PatternColorIndex As Object
@@ -92,6 +108,11 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Width As Object
         Public Property Height As Object
         Public ReadOnly Property OLEFormat As New OLEFormat
+        Public ReadOnly Property HasChart As Microsoft.Office.Core.MsoTriState
+            Get
+                Return If(mChartObject Is Nothing, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoTrue)
+            End Get
+        End Property
         Public ReadOnly Property Chart As Chart
             Get
                 If mChartObject Is Nothing Then Throw XlErr.Fail()

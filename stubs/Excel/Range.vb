@@ -295,6 +295,8 @@ Namespace Microsoft.Office.Interop.Excel
         Private Shared ReadOnly ColumnPattern As New Regex("^\$?([A-Z]{1,3})$", RegexOptions.IgnoreCase)
         Private Shared ReadOnly RowPattern As New Regex("^\$?([0-9]{1,7})$")
         Private Shared ReadOnly R1C1Pattern As New Regex("^R([0-9]+)C([0-9]+)$", RegexOptions.IgnoreCase)
+        ' A sheet name Excel reads without quotes; any other name must be in single quotes.
+        Private Shared ReadOnly PlainSheetPattern As New Regex("^(\[[^\]]+\])?[\p{L}_][\p{L}\p{N}_.]*$")
 
         ''' <summary>Splits "Sheet1!A1" or "'My Sheet'!A1" (an optional leading "=" and "[Book]" dropped) into the sheet and the rest.</summary>
         Private Shared Function SplitSheet(text As String, sheet As Worksheet, book As Workbook, ByRef rest As String) As Worksheet
@@ -305,7 +307,11 @@ Namespace Microsoft.Office.Interop.Excel
             If bang < 0 Then Return sheet
             Dim sheetText = s.Substring(0, bang)
             rest = s.Substring(bang + 1)
-            If sheetText.StartsWith("'") AndAlso sheetText.EndsWith("'") AndAlso sheetText.Length >= 2 Then sheetText = sheetText.Substring(1, sheetText.Length - 2).Replace("''", "'")
+            If sheetText.StartsWith("'") AndAlso sheetText.EndsWith("'") AndAlso sheetText.Length >= 2 Then
+                sheetText = sheetText.Substring(1, sheetText.Length - 2).Replace("''", "'")
+            ElseIf Not PlainSheetPattern.IsMatch(sheetText) Then
+                Throw XlErr.Fail()
+            End If
             If sheetText.StartsWith("[") AndAlso sheetText.Contains("]") Then sheetText = sheetText.Substring(sheetText.IndexOf("]"c) + 1)
             For Each ws As Worksheet In book.Worksheets
                 If String.Equals(ws.Name, sheetText, StringComparison.OrdinalIgnoreCase) Then Return ws
@@ -522,8 +528,9 @@ Namespace Microsoft.Office.Interop.Excel
             Return New Range(Sheet, t, l, b, r)
         End Function
 
+        ''' <summary>As in Excel, a range can be selected only on the active sheet.</summary>
         Public Sub [Select]()
-            Sheet.Activate()
+            If Application.ActiveSheet IsNot Sheet Then Throw XlErr.Fail()
         End Sub
         Public Sub Activate()
             Sheet.Activate()
