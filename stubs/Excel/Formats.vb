@@ -1,9 +1,8 @@
 ' Stand-in for Excel's object model (Microsoft.Office.Interop.Excel) used by the add-in: cell formats, comments, validation and conditional formats, which keep what is set and draw nothing.
 Namespace Microsoft.Office.Interop.Excel
 
-    Public Class Font
-        Public Property Background As Object
-        Public Property Bold As Object
+    ''' <summary>What a font and a fill share: a colour, and a colour index that must be one Excel takes.</summary>
+    Public MustInherit Class CellColor
         Public Property Color As Object
         Private mColorIndex As Object
         Public Property ColorIndex As Object
@@ -14,6 +13,12 @@ Namespace Microsoft.Office.Interop.Excel
                 mColorIndex = XlErr.PaletteIndex(value)
             End Set
         End Property
+    End Class
+
+    Public Class Font
+        Inherits CellColor
+        Public Property Background As Object
+        Public Property Bold As Object
         Public Property FontStyle As Object
         Public Property Italic As Object
         Public Property Name As Object
@@ -28,16 +33,7 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Interior
-        Public Property Color As Object
-        Private mColorIndex As Object
-        Public Property ColorIndex As Object
-            Get
-                Return mColorIndex
-            End Get
-            Set(value As Object)
-                mColorIndex = XlErr.PaletteIndex(value)
-            End Set
-        End Property
+        Inherits CellColor
         Public ReadOnly Property Gradient As Object = New LinearGradient
         Public Property Pattern As Object
         Public Property PatternColorIndex As Object
