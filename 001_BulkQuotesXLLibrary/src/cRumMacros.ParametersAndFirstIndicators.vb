@@ -2,7 +2,6 @@ Imports System.Data
 Imports System.Data.Odbc
 Imports Microsoft.Office.Interop
 Imports System.Windows.Forms
-Imports BulkQuotesXLLibrary.GlobalSettings
 Imports BulkQuotesXLLibrary.velranoEnums
 Imports BulkQuotesXLLibrary.BulkQuotesXLManager
 Imports BulkQuotesXLLibrary.cSheetExcelBulkQuotes

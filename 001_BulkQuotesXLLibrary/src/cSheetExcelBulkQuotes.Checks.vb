@@ -1,10 +1,7 @@
 Option Explicit On
 
 Imports BulkQuotesXLLibrary.MyExcelProperties
-Imports BulkQuotesXLLibrary.g
 Imports BulkQuotesXLLibrary.velranoEnums
-Imports BulkQuotesXLLibrary.MyXL
-Imports BulkQuotesXLLibrary.cFun
 
 Partial Public Class cSheetExcelBulkQuotes
 

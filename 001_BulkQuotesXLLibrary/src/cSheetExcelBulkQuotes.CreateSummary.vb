@@ -1,8 +1,4 @@
 Imports System.Runtime.InteropServices
-Imports BulkQuotesXLLibrary.ReutersLib
-Imports BulkQuotesXLLibrary.cSheetExcelBQ
-Imports BulkQuotesXLLibrary.Statistical
-Imports BulkQuotesXLLibrary.Valuation
 
 Partial Public Class cSheetExcelBulkQuotes
 

@@ -3,20 +3,8 @@ Imports System.Drawing
 Imports System.Windows.Forms
 Imports Microsoft.Office.Core
 Imports BulkQuotesXLLibrary.MyExcelProperties
-Imports BulkQuotesXLLibrary.GlobalEnums
-Imports BulkQuotesXLLibrary.dlLibrary
-Imports ProvidersQuotesLibrary
-Imports ProvidersFinancialFunctionsLib
-Imports QuotesLists
-Imports ProviderParams
-Imports ProvidersOptionsParams
-Imports ProvidersOnlineTAHelp
-Imports BulkQuotesXLLibrary.cDataTableBulkQuotes
 Imports System.ServiceModel
 Imports System.ServiceModel.Description
-Imports System.Deployment.Application
-Imports BulkQuotesXLLibrary.TAEngine
-Imports TASvcLibrary.TASvcCLTServices
 
 Partial Public Class cSheetExcelBulkQuotes
 

@@ -5,7 +5,6 @@ Option Explicit On
 Imports System.IO
 Imports System.Threading.Thread
 Imports System.Xml.Serialization
-Imports BulkQuotesXLLibrary.ModModuleExportSheets
 Imports Microsoft.VisualBasic.FileIO
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel

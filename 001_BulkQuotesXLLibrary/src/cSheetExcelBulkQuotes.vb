@@ -2,10 +2,6 @@ Imports System.Data.OleDb
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 
-Imports BulkQuotesXLLibrary.Siget
-Imports TASC.TAIEC.TA4Net.BlackBox.Interactive
-Imports TASC.TAIEC.TA4Net.BlackBox.Tick
-Imports TASC.TAIEC.TA4Net.HistoricalData
 
 Partial Public Class cSheetExcelBulkQuotes
 
