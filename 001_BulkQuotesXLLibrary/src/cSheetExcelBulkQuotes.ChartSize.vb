@@ -128,7 +128,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End If
       End If
 
-      With CType(chart, Microsoft.Office.Interop.Excel._Chart)
+      With chart
         With .Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary)
           .MinimumScale = miny
           .MaximumScale = maxy
@@ -189,12 +189,12 @@ Partial Public Class cSheetExcelBulkQuotes
   Private Shared Function TrimLegendEntries(ByRef chart As Microsoft.Office.Interop.Excel.Chart, ByVal maxLegendEntries As Integer) As Object
     Dim i As Integer
     Try
-      With CType(chart, Microsoft.Office.Interop.Excel._Chart).Legend
+      With chart.Legend
         If maxLegendEntries > 0 Then
-          If CType(.LegendEntries(), Object).Count > maxLegendEntries Then
+          If .LegendEntries().Count > maxLegendEntries Then
             ' Deletes backwards so the lower indices still point at the same entries after each
             ' delete. The entry at index Count is never deleted.
-            For i = CType(.LegendEntries(), Object).Count - 1 To 1 Step -1
+            For i = .LegendEntries().Count - 1 To 1 Step -1
               .LegendEntries(i).Delete()
             Next
           End If

@@ -19,7 +19,6 @@ Partial Public Class cSheetExcelBulkQuotes
             With MyExcel.Worksheets(mySheetName)
                 .Activate()
                 .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Select()
-                Dim Address As String = CType(cellsRow, Integer) & ":" & CType(ColumnNameTable.ColumnLastStatusMessage, String)
                 Dim MyRange As String = .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Cells(cellsRow, ColumnNameTable.ColumnLastStatusMessage).Address(False, False)
                 With .Range(MyRange)
                     .Value = Message
@@ -32,7 +31,6 @@ Partial Public Class cSheetExcelBulkQuotes
                     End If
                 End With
 
-                Address = CType(cellsRow, Integer) & ":" & CType(ColumnNameTable.ColumnTicker, String)
                 MyRange = .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker).Cells(cellsRow, ColumnNameTable.ColumnTicker).Address(False, False)
                 .Range(MyRange).Select()
             End With

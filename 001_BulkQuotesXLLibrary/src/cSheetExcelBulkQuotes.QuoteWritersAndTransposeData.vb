@@ -535,11 +535,11 @@ Partial Public Class cSheetExcelBulkQuotes
                 objDT = CType(fromDateToRange(DT), Object(,))
                 WriteTableToSheet(strRange, String.Empty, TransposeDataSheet, objDT, Nothing, False, StyleTableExcel)
 
-                objCL = CType(fromDoubleToRange(CL), Object(,))
+                objCL = fromDoubleToRange(CL)
                 WriteTableToSheet(TransposeDataCell, Ticker, TransposeDataSheet, objCL, TransposeDataFormat, False, velranoEnums.IndexTableStil.IndexTableStillNone)
             Else
 
-                objCL = CType(fromDoubleToRange(CL), Object(,))
+                objCL = fromDoubleToRange(CL)
                 WriteTableToSheet(TransposeDataCell, Ticker, TransposeDataSheet, objCL, TransposeDataFormat, False, velranoEnums.IndexTableStil.IndexTableStillNone)
             End If
 
@@ -590,7 +590,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 data(0, j) = C
                 j = j + 1
             Next
-            fromDateToRange = CType(data, Object)
+            fromDateToRange = data
         Catch ex As Exception
 
         End Try
