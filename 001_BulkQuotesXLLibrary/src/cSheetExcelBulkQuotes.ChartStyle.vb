@@ -299,8 +299,7 @@ Partial Public Class cSheetExcelBulkQuotes
     End Sub
 
     ''' <summary>
-    ''' Values follow Excel's XlTrendlineType: 5 exponential, -4132 linear, -4133 logarithmic, 3
-    ''' polynomial, 4 power, 6 moving average.
+    ''' Values follow Excel's XlTrendlineType.
     ''' </summary>
     Private Shared Sub load_chart_group(ByRef e_nTrendlineType As Integer, ByRef e_nOrder As Integer, ByRef e_nPeriod As Integer,
                           ByRef e_nForward As Integer)
@@ -312,25 +311,25 @@ Partial Public Class cSheetExcelBulkQuotes
         With My.Settings
             If .CheckBoxAddTrendline = True Then
                 If .RadioButtonExponential = True Then
-                    e_nTrendlineType = 5
+                    e_nTrendlineType = Excel.XlTrendlineType.xlExponential
                     e_nForward = .NumericUpDownForward
                 ElseIf .RadioButtonLinear = True Then
-                    e_nTrendlineType = -4132
+                    e_nTrendlineType = Excel.XlTrendlineType.xlLinear
                     e_nForward = .NumericUpDownForward
                 ElseIf .RadioButtonLogarithmic = True Then
-                    e_nTrendlineType = -4133
+                    e_nTrendlineType = Excel.XlTrendlineType.xlLogarithmic
                     e_nForward = .NumericUpDownForward
                 ElseIf .RadioButtonPolynomial = True Then
-                    e_nTrendlineType = 3
+                    e_nTrendlineType = Excel.XlTrendlineType.xlPolynomial
                     e_nOrder = .NumericUpDownOrder
                     e_nForward = .NumericUpDownForward
                 ElseIf .RadioButtonPower = True Then
-                    e_nTrendlineType = 4
+                    e_nTrendlineType = Excel.XlTrendlineType.xlPower
                     e_nForward = .NumericUpDownForward
                 ElseIf .RadioButtonMovingAverage = True Then
                     ' A moving average uses a period and no forward projection, so e_nForward
                     ' stays -1.
-                    e_nTrendlineType = 6
+                    e_nTrendlineType = Excel.XlTrendlineType.xlMovingAvg
                     e_nPeriod = .NumericUpDownPeriod
                 End If
             End If

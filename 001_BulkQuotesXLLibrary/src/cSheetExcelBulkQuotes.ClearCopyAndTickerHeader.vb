@@ -154,11 +154,11 @@ Partial Public Class cSheetExcelBulkQuotes
                 iRet = 21
             Case -1
                 iRet = 2
-            ' -4142 is xlColorIndexNone. Both it and any value not listed map to no colour.
-            Case -4142
-                iRet = -4142
+            ' Both xlColorIndexNone and any value not listed map to no colour.
+            Case Excel.XlColorIndex.xlColorIndexNone
+                iRet = Excel.XlColorIndex.xlColorIndexNone
             Case Else
-                iRet = -4142
+                iRet = Excel.XlColorIndex.xlColorIndexNone
 
         End Select
 

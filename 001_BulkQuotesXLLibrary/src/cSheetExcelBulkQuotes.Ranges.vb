@@ -11,7 +11,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' noLine is used for both border line style and fill pattern.
     ''' </summary>
     Private Shared Sub ClearRangeSheet(ByRef sheetName As String, ByRef rangeAddress As String)
-        Dim noLine As Integer = -4142
+        Dim noLine As Integer = Excel.Constants.xlNone
         ' A range can be selected only on the active sheet.
         MyExcel.Worksheets(sheetName).Activate()
         With MyExcel.Worksheets(sheetName).Range(rangeAddress)

@@ -136,8 +136,16 @@ Namespace Microsoft.Office.Interop.Excel
     End Enum
 
     Public Enum XlTrendlineType
+        xlExponential = 5
         xlLinear = -4132
+        xlLogarithmic = -4133
         xlPolynomial = 3
+        xlPower = 4
+        xlMovingAvg = 6
+    End Enum
+
+    Public Enum XlColorIndex
+        xlColorIndexNone = -4142
     End Enum
 
     Public Enum XlUnderlineStyle
