@@ -1649,9 +1649,9 @@ Public Class BulkQuotesXLManager
         Dim myArrayToParameters As Object(,)
         Dim myArrayToParametersPeriodicity As Object(,)
         Dim myArrayToHeader As Object(,)
-        ' CheckeSheetName returning True means the settings sheet already exists. In that case the
+        ' CheckSheetExists returning True means the settings sheet already exists. In that case the
         ' user must answer Yes before it is rebuilt; No leaves the sheet as it is.
-        If cSheetExcelBulkQuotes.CheckeSheetName(My.Settings.SettingSheetName) Then
+        If cSheetExcelBulkQuotes.CheckSheetExists(My.Settings.SettingSheetName) Then
             If MsgBox(TextErrorNotDefaultSheetName, MsgBoxStyle.Information + MsgBoxStyle.YesNo, TitleProject) = MsgBoxResult.No Then Exit Sub
         End If
 
@@ -1875,7 +1875,7 @@ Public Class BulkQuotesXLManager
     Private Sub SetupQuotesData()
         ' Downloads need an existing settings sheet and a valid ticker range; either failure stops
         ' here with a message.
-        If cSheetExcelBulkQuotes.CheckeSheetName(My.Settings.SettingSheetName) = False Then
+        If cSheetExcelBulkQuotes.CheckSheetExists(My.Settings.SettingSheetName) = False Then
             MsgBox(TextErrorSheetName, MsgBoxStyle.Critical, TitleProject)
             Exit Sub
         End If
@@ -1962,7 +1962,7 @@ Public Class BulkQuotesXLManager
         End Try
     End Sub 'Excel Manager
     Private Sub SetupQuotesDataSelective()
-        If cSheetExcelBulkQuotes.CheckeSheetName(My.Settings.SettingSheetName) = False Then
+        If cSheetExcelBulkQuotes.CheckSheetExists(My.Settings.SettingSheetName) = False Then
             MsgBox(TextErrorSheetName, MsgBoxStyle.Critical, TitleProject)
             Exit Sub
         End If
@@ -2002,7 +2002,7 @@ Public Class BulkQuotesXLManager
         ' A missing settings sheet is built without asking, because SetupBulkQuotesProject only
         ' prompts when the sheet already exists. An existing sheet with a bad ticker range stops
         ' the command before the manager form opens.
-        If cSheetExcelBulkQuotes.CheckeSheetName(My.Settings.SettingSheetName) = False Then
+        If cSheetExcelBulkQuotes.CheckSheetExists(My.Settings.SettingSheetName) = False Then
             SetupBulkQuotesProject()
         ElseIf cSheetExcelBulkQuotes.ErrorRange(BulkQuotes_RangeTicker) = True Then
             MsgBox(TextErrorRange, MsgBoxStyle.Critical, TitleProject)

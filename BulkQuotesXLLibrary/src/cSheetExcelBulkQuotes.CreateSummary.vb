@@ -184,7 +184,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Adds a worksheet named SheetName to the active workbook when it has none of that name.
     ''' </summary>
     Private Shared Sub AppendTicker(ByVal SheetName As String)
-        If Not CheckeSheetName(SheetName) Then MyExcelProperties.MyExcel.ActiveWorkbook.Worksheets.Add().Name = SheetName
+        If Not CheckSheetExists(SheetName) Then MyExcelProperties.MyExcel.ActiveWorkbook.Worksheets.Add().Name = SheetName
     End Sub
 
     ''' <summary>

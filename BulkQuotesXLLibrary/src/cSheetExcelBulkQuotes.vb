@@ -95,8 +95,8 @@ Partial Public Class cSheetExcelBulkQuotes
          MsgBox(ex.Message, MsgBoxStyle.OkOnly, HeaderMsgBox)
       End Try
    End Sub
-   Public Shared Function CheckeSheetName(ByRef SheetName As String) As Boolean
-      CheckeSheetName = False
+   Public Shared Function CheckSheetExists(ByRef SheetName As String) As Boolean
+      CheckSheetExists = False
       Try
          Dim Sht As Excel.Sheets
          Dim lrg As Int32

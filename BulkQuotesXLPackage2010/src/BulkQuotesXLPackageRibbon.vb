@@ -130,7 +130,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles cboxLanguage.
 
         ' The new language is applied first, then the index and culture are saved so the next load
         ' restores the same choice.
-        Call LanguageManager.ChangeInterfaceLangugae(cboxLanguage.SelectedItem.Tag)
+        Call LanguageManager.ChangeInterfaceLanguage(cboxLanguage.SelectedItem.Tag)
         My.Settings.LanguageIndex = cboxLanguage.SelectedItemIndex
         My.Settings.Language = cboxLanguage.SelectedItem.Tag
         My.Settings.Save()
@@ -194,7 +194,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles cboxLanguage.
         ' The saved index is restored as is. It is only meaningful while the set and order of
         ' culture folders stay the same as when it was saved.
         cboxLanguage.SelectedItemIndex = My.Settings.LanguageIndex
-        Call LanguageManager.ChangeInterfaceLangugae(cboxLanguage.SelectedItem.Tag)
+        Call LanguageManager.ChangeInterfaceLanguage(cboxLanguage.SelectedItem.Tag)
         cboxLanguage.Visible = False
     End Sub
 

@@ -3,7 +3,7 @@
 ''' Open forms re-label themselves on MlRuntime's LanguageChanged event.
 ''' </summary>
 Public NotInheritable Class LanguageManager
-    Public Shared Sub ChangeInterfaceLangugae(ByVal culture As System.Globalization.CultureInfo)
+    Public Shared Sub ChangeInterfaceLanguage(ByVal culture As System.Globalization.CultureInfo)
         ' A drop-down item without a culture folder carries no culture; the current language stays.
         If culture Is Nothing Then Exit Sub
         MlRuntime.MlRuntime.ChangeLanguage(culture)
