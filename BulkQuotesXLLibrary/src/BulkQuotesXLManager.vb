@@ -1637,9 +1637,7 @@ Public Class BulkQuotesXLManager
     ''' ArrayGroupFunctions for everyone.
     ''' </summary>
     Public Shared Function ReturnAllGroips() As String()
-        Dim mylist() As String
-        mylist = ArrayGroupFunctions
-        Return mylist
+        Return ArrayGroupFunctions
     End Function
 
     Private Sub SetupBulkQuotesProject()
