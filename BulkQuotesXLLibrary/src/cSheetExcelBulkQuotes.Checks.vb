@@ -221,47 +221,48 @@ Partial Public Class cSheetExcelBulkQuotes
         Dim IndxRowAdjust As Integer = 1
         CheckStartEndDate = False
         If IsArray(MasValues) Then
-            If LBound(MasValues, 2) <= 2 And 2 <= UBound(MasValues, 2) And (LBound(MasValues, 2) <= 3 And 3 <= UBound(MasValues, 2)) Then
+            If LBound(MasValues, 2) <= ColumnNameTable.ColumnStartDate And ColumnNameTable.ColumnStartDate <= UBound(MasValues, 2) And
+                (LBound(MasValues, 2) <= ColumnNameTable.ColumnEndDate And ColumnNameTable.ColumnEndDate <= UBound(MasValues, 2)) Then
                 Dim StartDate, EndDate As DateTime
                 For i = LBound(MasValues, 1) + IndxRowAdjust To UBound(MasValues, 1)
-                    If Not MasValues(i, 2) Is Nothing Then
-                        If Len(Trim(MasValues(i, 2))) = 0 Then
+                    If Not MasValues(i, ColumnNameTable.ColumnStartDate) Is Nothing Then
+                        If Len(Trim(MasValues(i, ColumnNameTable.ColumnStartDate))) = 0 Then
                             ' A blank start date falls back to the default row. A value that is
                             ' not a date makes CType throw InvalidCastException, which is not
                             ' caught here.
-                            StartDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, 2), DateTime)
+                            StartDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, ColumnNameTable.ColumnStartDate), DateTime)
                         Else
-                            StartDate = CType(MasValues(i, 2), DateTime)
+                            StartDate = CType(MasValues(i, ColumnNameTable.ColumnStartDate), DateTime)
                         End If
                     Else
-                        StartDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, 2), DateTime)
+                        StartDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, ColumnNameTable.ColumnStartDate), DateTime)
                     End If
 
-                    If Not MasValues(i, 3) Is Nothing Then
-                        If Len(Trim(MasValues(i, 3))) = 0 Then
-                            EndDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, 3), DateTime)
+                    If Not MasValues(i, ColumnNameTable.ColumnEndDate) Is Nothing Then
+                        If Len(Trim(MasValues(i, ColumnNameTable.ColumnEndDate))) = 0 Then
+                            EndDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, ColumnNameTable.ColumnEndDate), DateTime)
                         Else
-                            EndDate = CType(MasValues(i, 3), DateTime)
+                            EndDate = CType(MasValues(i, ColumnNameTable.ColumnEndDate), DateTime)
                         End If
                     Else
-                        EndDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, 3), DateTime)
+                        EndDate = CType(MasValues(LBound(MasValues, 1) + IndxRowAdjust, ColumnNameTable.ColumnEndDate), DateTime)
                     End If
 
                     ' CDate(Nothing) is the default Date value, which a Nothing cell converts to.
                     ' This catches a start date missing in both the row and the default row.
                     If StartDate = CDate(Nothing) Then
-                        ShowMessagesForMasValues(i, 2)
+                        ShowMessagesForMasValues(i, ColumnNameTable.ColumnStartDate)
                         Throw New BulkQuotesXLFunParametersNotValidException()
                     End If
 
                     If EndDate = CDate(Nothing) Then
-                        ShowMessagesForMasValues(i, 3)
+                        ShowMessagesForMasValues(i, ColumnNameTable.ColumnEndDate)
                         Throw New BulkQuotesXLFunParametersNotValidException()
                     End If
 
                     ' A reversed range is reported on the start-date column.
                     If StartDate > EndDate Then
-                        ShowMessagesForMasValues(i, 2)
+                        ShowMessagesForMasValues(i, ColumnNameTable.ColumnStartDate)
                         Throw New BulkQuotesXLFunParametersNotValidException()
                     End If
 
@@ -272,7 +273,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 LastKnownSymbol = LBound(MasValues, 1) + IndxRowAdjust
 
 
-                Const IndxColumn As Integer = 2
+                Const IndxColumn As Integer = ColumnNameTable.ColumnStartDate
                 ' LastKnownSymbol never moves. Any blank start date is rejected when the default
                 ' row's start date is blank too, and the error is reported on the default row.
                 For i = LBound(MasValues, 1) + IndxRowAdjust + 1 To UBound(MasValues, 1)
@@ -303,20 +304,20 @@ Partial Public Class cSheetExcelBulkQuotes
             Dim LastKnownStartQuotesArray As Integer
             If IsArray(MasValues) Then
                 LastKnownStartQuotesArray = LBound(MasValues, 1) + 1
-                RepeatField = MasValues(LBound(MasValues, 1) + 1, 6)
+                RepeatField = MasValues(LBound(MasValues, 1) + 1, ColumnNameTable.ColumnDataLocation)
                 For i = LBound(MasValues, 1) + 2 To UBound(MasValues, 1)
                     ' Starts one past the first column, so the first column is never filled from
                     ' defaults. Example: with LBound 1, a blank cell in row 5 column 3 takes the
                     ' value of row 2 column 3.
                     For j = LBound(MasValues, 2) + 1 To UBound(MasValues, 2)
                         If Len(Trim(MasValues(i, j))) = 0 Then
-                            If j = 6 Then
-                                ' Column 6 is never kept as typed. When the default row's column 6
-                                ' equals ContinueSeries (case-insensitive), each row takes its own
-                                ' column 1 value; otherwise it takes the default row's value. This
+                            If j = ColumnNameTable.ColumnDataLocation Then
+                                ' The data location is never kept as typed. When the default row's
+                                ' location equals ContinueSeries (case-insensitive), each row takes
+                                ' its own ticker; otherwise it takes the default row's value. This
                                 ' applies to blank and filled cells alike.
                                 If StrComp(RepeatField, My.Resources.ContinueSeries, CompareMethod.Text) = 0 Then
-                                    MasValues(i, j) = MasValues(i, 1)
+                                    MasValues(i, j) = MasValues(i, ColumnNameTable.ColumnTicker)
                                 Else
                                     MasValues(i, j) = MasValues(LastKnownStartQuotesArray, j)
                                 End If
@@ -324,9 +325,9 @@ Partial Public Class cSheetExcelBulkQuotes
                                 MasValues(i, j) = MasValues(LastKnownStartQuotesArray, j)
                             End If
                         Else
-                            If j = 6 Then
+                            If j = ColumnNameTable.ColumnDataLocation Then
                                 If StrComp(RepeatField, My.Resources.ContinueSeries, CompareMethod.Text) = 0 Then
-                                    MasValues(i, j) = MasValues(i, 1)
+                                    MasValues(i, j) = MasValues(i, ColumnNameTable.ColumnTicker)
                                 Else
                                     MasValues(i, j) = MasValues(LastKnownStartQuotesArray, j)
                                 End If
@@ -335,9 +336,9 @@ Partial Public Class cSheetExcelBulkQuotes
                             End If
                         End If
                     Next
-                    ' Column 11 receives the row's index in this array. With fewer than 11 columns
-                    ' this throws, the catch swallows it and the function returns False.
-                    MasValues(i, 11) = i
+                    ' The status-message column receives the row's index in this array. With fewer
+                    ' columns this throws, the catch swallows it and the function returns False.
+                    MasValues(i, ColumnNameTable.ColumnLastStatusMessage) = i
                 Next
                 ModificationMas = True
             End If
