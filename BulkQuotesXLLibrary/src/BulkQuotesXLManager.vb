@@ -1912,9 +1912,9 @@ Public Class BulkQuotesXLManager
             End If
             ' These checks run in order and stop at the first failure. Here they return False
             ' without a message, so any message must come from the check itself.
-            If Not cSheetExcelBulkQuotes.CheckCorrectnesTableFields(myArray, 4, PeriodicityValues, 1) Then Exit Function 'check Periodicity in the data
-            If Not cSheetExcelBulkQuotes.CheckCorrectnesTableFields(myArray, 5, DataDirectionValues, 1) Then Exit Function 'check Data Direction in the data
-            If Not cSheetExcelBulkQuotes.CheckCorrectnesTableFields(myArray, 8, DataSourceValues, 1) Then Exit Function 'check Data Source in the data
+            If Not cSheetExcelBulkQuotes.CheckCorrectnesTableFields(myArray, velranoEnums.ColumnNameTable.ColumnPeriodicity, PeriodicityValues, 1) Then Exit Function 'check Periodicity in the data
+            If Not cSheetExcelBulkQuotes.CheckCorrectnesTableFields(myArray, velranoEnums.ColumnNameTable.ColumnDataDirection, DataDirectionValues, 1) Then Exit Function 'check Data Direction in the data
+            If Not cSheetExcelBulkQuotes.CheckCorrectnesTableFields(myArray, velranoEnums.ColumnNameTable.ColumnDataSource, DataSourceValues, 1) Then Exit Function 'check Data Source in the data
             If Not cSheetExcelBulkQuotes.CheckDataFields(myArray) Then Exit Function
             If Not cSheetExcelBulkQuotes.CheckDataBeginning(myArray) Then Exit Function
 

@@ -60,7 +60,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' data rows.
     ''' </summary>
     Public Shared Function CheckTickers(ByRef MasValues(,) As Object) As Boolean
-        Dim IndxColumn As Integer = 1
+        Dim IndxColumn As Integer = ColumnNameTable.ColumnTicker
         Dim IndxRow As Integer = 2
         CheckTickers = False
         If IsArray(MasValues) Then
@@ -86,7 +86,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' reported and aborts with BulkQuotesXLFunParametersNotValidException.
     ''' </summary>
     Public Shared Function CheckDataBeginning(ByRef MasValues(,) As Object) As Boolean
-        Dim IndxColumn As Integer = 7
+        Dim IndxColumn As Integer = ColumnNameTable.ColumnDataBeginning
         Dim IndxRow As Integer = 1
         CheckDataBeginning = False
         If IsArray(MasValues) Then
@@ -120,7 +120,7 @@ Partial Public Class cSheetExcelBulkQuotes
     End Function
 
     Public Shared Function CheckDataFields(ByRef MasValues(,) As Object) As Boolean
-        Const IndxColumn As Integer = 9
+        Const IndxColumn As Integer = ColumnNameTable.ColumnDataFields
         Dim IndxRow As Integer = 1
         Dim spl() As String = Strings.Split(BulkQuotesXLManager.DataFields, BulkQuotesXLManager.myExcelListSeparator)
         Dim BufDataFields As String = Nothing
