@@ -18,7 +18,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Styles the primary axes of a chart. Any exception ends the remaining steps silently, so a
     ''' failure on the category axis leaves the value axis unstyled.
     ''' </summary>
-    Private Shared Function sheet_select(ByRef e As Excel.Chart, ByVal AutoScaleFont As Boolean) As Object
+    Private Shared Function FormatPrimaryAxes(ByRef e As Excel.Chart, ByVal AutoScaleFont As Boolean) As Object
         Dim retval As Object = Nothing
 
         Dim xValObj As Object
@@ -81,7 +81,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Left 25, Height 277 and Width 367. Its bottom edge meets the chart area's bottom and its
     ''' right edge stops 8 short.
     ''' </summary>
-    Private Shared Function sheet_select_plot_area(ByRef e As Excel.Chart, ByRef ChartAreaLeft As Integer, ByRef ChartAreaTop As Integer) As Object
+    Private Shared Function PositionPlotArea(ByRef e As Excel.Chart, ByRef ChartAreaLeft As Integer, ByRef ChartAreaTop As Integer) As Object
         Dim retval As Object = Nothing
         Dim ChartAreaRight As Integer = 15
         Dim ChartAreaBottom As Integer = 18
@@ -160,7 +160,7 @@ Partial Public Class cSheetExcelBulkQuotes
 
     End Function
 
-    Private Shared Function sheet_set_legend_font_size(ByRef e As Excel.Chart, ByVal AxisFont As Integer) As Object
+    Private Shared Function SetValueAxisFont(ByRef e As Excel.Chart, ByVal AxisFont As Integer) As Object
         Dim retval As Object = Nothing
 
         Try
@@ -191,7 +191,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Throws and changes nothing when the chart has no title, so it belongs after
     ''' Title_Chart.
     ''' </summary>
-    Private Shared Function sheet_set_chartsheet_zoom(ByRef e As Excel.Chart, ByVal TitleFontSize As Integer) As Object
+    Private Shared Function SetTitleFont(ByRef e As Excel.Chart, ByVal TitleFontSize As Integer) As Object
         Dim retval As Object = Nothing
 
         Try
@@ -219,7 +219,7 @@ Partial Public Class cSheetExcelBulkQuotes
 
     End Function
 
-    Private Shared Function QuoteSheet_AddChartLegendFont(ByRef e As Excel.Chart, ByVal LineWeight As Integer, ByVal NoLegend As Boolean) As Object
+    Private Shared Function StyleFirstChartGroup(ByRef e As Excel.Chart, ByVal LineWeight As Integer, ByVal NoLegend As Boolean) As Object
         Dim retval As Object = Nothing
 
         Try

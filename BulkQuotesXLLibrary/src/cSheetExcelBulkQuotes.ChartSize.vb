@@ -4,7 +4,7 @@ Imports Microsoft.Office.Interop
 
 Partial Public Class cSheetExcelBulkQuotes
 
-  Private Shared Sub sheet_set_chart_control(ByRef chart As Microsoft.Office.Interop.Excel.Chart, _
+  Private Shared Sub AddTrendline(ByRef chart As Microsoft.Office.Interop.Excel.Chart, _
                         ByRef maxLegendEntries As Integer, _
                         ByRef miny As Double, ByRef maxy As Double, _
                         ByRef proiezione_type As Integer, _
@@ -137,15 +137,15 @@ Partial Public Class cSheetExcelBulkQuotes
     End If
   End Sub
 
-  Private Shared Function chart_zoom(ByRef mTimeframe As Integer) As Integer
+  Private Shared Function GetTitleFontSize(ByRef mTimeframe As Integer) As Integer
     ' Timeframe 1 uses the larger size; every other value uses the same size as 0.
     Select Case mTimeframe
       Case 0
-        chart_zoom = 12
+        GetTitleFontSize = 12
       Case 1
-        chart_zoom = 16
+        GetTitleFontSize = 16
       Case Else
-        chart_zoom = 12
+        GetTitleFontSize = 12
     End Select
   End Function
 

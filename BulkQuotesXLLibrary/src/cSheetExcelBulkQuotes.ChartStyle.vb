@@ -131,7 +131,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Return retour
     End Function
 
-    Private Shared Sub sheet_rename(ByRef e_oWorkSheet As Excel.Worksheet, ByRef e_sNomComplet As String)
+    Private Shared Sub DeleteChartsTitled(ByRef e_oWorkSheet As Excel.Worksheet, ByRef e_sNomComplet As String)
         Dim oSerieObject As Object
         Dim sName As String
         Try
@@ -158,7 +158,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End Try
     End Sub
 
-    Private Shared Sub sheet_rename(ByRef e_NomComplet As String, ByRef e_oChart As Excel.Chart, ByVal e_lType As Long)
+    Private Shared Sub AddEmbeddedChart(ByRef e_NomComplet As String, ByRef e_oChart As Excel.Chart, ByVal e_lType As Long)
         On Error Resume Next
         With MyExcelProperties.MyExcel
             ' The new chart starts as a chart sheet. Location then moves it onto the sheet named
@@ -175,7 +175,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End With
     End Sub
 
-    Private Shared Sub sheet_set_style(ByRef e_oChart As Excel.Chart)
+    Private Shared Sub DeleteAllSeries(ByRef e_oChart As Excel.Chart)
         Try
             If e_oChart IsNot Nothing Then 'non vide
                 ' A chart with a single series is left untouched.
@@ -192,7 +192,7 @@ Partial Public Class cSheetExcelBulkQuotes
         End Try
     End Sub
 
-    Private Shared Function sheet_set_chart_font(ByRef e_oChart As Excel.Chart) As Object
+    Private Shared Function FormatLegend(ByRef e_oChart As Excel.Chart) As Object
         'objet en retour dans le cadre de tests unitaires
         Dim retour As Object = Nothing
         Try
@@ -254,7 +254,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Return retour
     End Function
 
-    Private Shared Sub sheet_set_plot_backgroundcolor(ByRef e_oChart As Excel.Chart, ByRef as_Color As Integer)
+    Private Shared Sub SetChartTextColor(ByRef e_oChart As Excel.Chart, ByRef as_Color As Integer)
         Try
             With e_oChart
                 With .Axes(Excel.XlAxisType.xlCategory, Excel.XlAxisGroup.xlPrimary)
@@ -301,7 +301,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' <summary>
     ''' Values follow Excel's XlTrendlineType.
     ''' </summary>
-    Private Shared Sub load_chart_group(ByRef e_nTrendlineType As Integer, ByRef e_nOrder As Integer, ByRef e_nPeriod As Integer,
+    Private Shared Sub LoadTrendlineSettings(ByRef e_nTrendlineType As Integer, ByRef e_nOrder As Integer, ByRef e_nPeriod As Integer,
                           ByRef e_nForward As Integer)
         ' -1 marks an option that does not apply to the chosen type. e_nTrendlineType is not
         ' reset, so it keeps the caller's value when no trendline is selected.

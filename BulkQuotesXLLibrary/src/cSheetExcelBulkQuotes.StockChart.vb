@@ -2,7 +2,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 Partial Public Class cSheetExcelBulkQuotes
 
-    ' The chart StockChart builds: sheet_rename sets it to the new embedded chart and every
+    ' The chart StockChart builds: AddEmbeddedChart sets it to the new embedded chart and every
     ' main-chart step reads it.
     Private Shared sheet_return_chartsheet As Excel.Chart
 
@@ -34,7 +34,7 @@ Partial Public Class cSheetExcelBulkQuotes
         Dim ExcelVersion As Decimal
         Dim SeriesCountOffset As Integer
         Dim MouseWheelZoom As Boolean
-        Dim lastColumnImageLeft As Integer
+        Dim trendForward As Integer
         Dim widthChart As Double
         Dim ChartColorIndex As Integer
         Dim DisplayUnitValue As Integer
@@ -56,11 +56,11 @@ Partial Public Class cSheetExcelBulkQuotes
         Dim MyThemeColor1 As Microsoft.Office.Core.MsoThemeColorIndex
         Dim MyThemeColor2 As Microsoft.Office.Core.MsoThemeColorIndex
         Dim myChartName As String
-        Dim lastRow As Integer
-        Dim OCGroupRecord As Integer
-        Dim underChartGrid As Integer
+        Dim trendType As Integer
+        Dim trendOrder As Integer
+        Dim trendPeriod As Integer
         Dim ShowVolume As Boolean
-        Dim ZoomSize As Integer
+        Dim TitleFontSize As Integer
         Dim heightChart As Double
         Dim DataBeginColumn As Integer
         Dim VolumeWidth As Double
@@ -87,17 +87,17 @@ Partial Public Class cSheetExcelBulkQuotes
             MyThemeColor2 = Microsoft.Office.Core.MsoThemeColorIndex.msoThemeColorAccent1
             MyThemeColor1 = Microsoft.Office.Core.MsoThemeColorIndex.msoThemeColorBackground1
             AddressDataBeginning = "A1"
-            lastRow = -1
-            OCGroupRecord = -1
-            underChartGrid = 14
-            lastColumnImageLeft = -1
+            trendType = -1
+            trendOrder = -1
+            trendPeriod = 14
+            trendForward = -1
             MouseWheelZoom = True
             ShowVolume = My.Settings.ShowVolume
             heightChart = chart_height(My.Settings.ChartSize)
             widthChart = chart_width(My.Settings.ChartSize)
-            ZoomSize = chart_zoom(My.Settings.ChartSize)
+            TitleFontSize = GetTitleFontSize(My.Settings.ChartSize)
 
-            Call load_chart_group(lastRow, OCGroupRecord, underChartGrid, lastColumnImageLeft)
+            Call LoadTrendlineSettings(trendType, trendOrder, trendPeriod, trendForward)
 
             ' Only styles 0 and 1 fill ColorGradientArray. Any other value leaves it Nothing, so
             ' the chart area fill below throws and the code goes to the Catch.
@@ -179,20 +179,20 @@ Partial Public Class cSheetExcelBulkQuotes
                 End If
             End If
 
-            Call sheet_rename(myWorksheet, mySheet)
-            Call sheet_rename(myWorksheet.Name, sheet_return_chartsheet, 4)
+            Call DeleteChartsTitled(myWorksheet, mySheet)
+            Call AddEmbeddedChart(myWorksheet.Name, sheet_return_chartsheet, Excel.XlChartType.xlLine)
 
             MyExcel = MyExcelProperties.MyExcel
 
             If myChartType = "CANDLESTICK" Then
 
-                ' SeriesCountOffset is the series count handed to sheet_set_chart_control: 3 for
+                ' SeriesCountOffset is the series count handed to AddTrendline: 3 for
                 ' HLC, 4 for OHLC and 1 for single-line charts.
                 SeriesCountOffset = 3
                 myChartName = MyTicker & " Candlestick"
 
                 If Val(ExcelVersion) >= 12 Then
-                    Call sheet_set_style(sheet_return_chartsheet)
+                    Call DeleteAllSeries(sheet_return_chartsheet)
                 End If
 
                 For f = 1 To 3
@@ -262,7 +262,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 myChartName = MyTicker & " OHLC"
 
                 If Val(ExcelVersion) >= 12 Then
-                    Call sheet_set_style(sheet_return_chartsheet)
+                    Call DeleteAllSeries(sheet_return_chartsheet)
                 End If
 
                 For f = 1 To 4
@@ -365,7 +365,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 SeriesName = myWorksheet.Cells(MyValueArray(f)(0), MyValueArray(f)(2)).Text
 
                 If Val(ExcelVersion) >= 12 Then
-                    Call sheet_set_style(sheet_return_chartsheet)
+                    Call DeleteAllSeries(sheet_return_chartsheet)
                 End If
 
                 If sheet_return_chartsheet.SeriesCollection().Count < 1 Then
@@ -418,8 +418,8 @@ Partial Public Class cSheetExcelBulkQuotes
                 End With
             End With
 
-            ' ValueCount counts only the numeric values. The chart-control decision below compares
-            ' it with underChartGrid.
+            ' ValueCount counts only the numeric values. The trendline decision below compares it
+            ' with trendPeriod.
             ValueCount = CInt(MyExcel.Application.WorksheetFunction.Count(sheet_return_chartsheet.SeriesCollection(MinSeriesIndex).Values))
 
             MinValue = MyExcel.Application.WorksheetFunction.Min(sheet_return_chartsheet.SeriesCollection(MinSeriesIndex).Values)
@@ -460,15 +460,15 @@ Partial Public Class cSheetExcelBulkQuotes
 
             End With
 
-            Call sheet_select(sheet_return_chartsheet, True)
+            Call FormatPrimaryAxes(sheet_return_chartsheet, True)
 
-            Call sheet_set_legend_font_size(sheet_return_chartsheet, 8)
+            Call SetValueAxisFont(sheet_return_chartsheet, 8)
 
             With sheet_return_chartsheet.Legend
                 .Position = Excel.XlLegendPosition.xlLegendPositionTop
             End With
 
-            Call sheet_select_plot_area(sheet_return_chartsheet, 0, 0)
+            Call PositionPlotArea(sheet_return_chartsheet, 0, 0)
 
             If myChartType = "LINE" Or myChartType = "CP" Or _
                     myChartType = "HIGH" Or myChartType = "HILO" Or _
@@ -489,7 +489,7 @@ Partial Public Class cSheetExcelBulkQuotes
 
             End If
 
-            Call sheet_set_chartsheet_zoom(sheet_return_chartsheet, ZoomSize)
+            Call SetTitleFont(sheet_return_chartsheet, TitleFontSize)
 
             With sheet_return_chartsheet.ChartTitle
                 .Left = 18
@@ -497,7 +497,7 @@ Partial Public Class cSheetExcelBulkQuotes
                 .AutoScaleFont = True
             End With
 
-            Call sheet_set_chart_font(sheet_return_chartsheet)
+            Call FormatLegend(sheet_return_chartsheet)
 
             ' The volume column can widen lastColumn even when no volume chart is drawn.
             If MyValueArray(6) IsNot Nothing Then
@@ -525,7 +525,7 @@ Partial Public Class cSheetExcelBulkQuotes
             End With
 
             If My.Settings.ChartStyle = 0 Then
-                Call sheet_set_plot_backgroundcolor(sheet_return_chartsheet, RGB(255, 255, 255))
+                Call SetChartTextColor(sheet_return_chartsheet, RGB(255, 255, 255))
             End If
 
             With sheet_return_chartsheet
@@ -552,16 +552,16 @@ Partial Public Class cSheetExcelBulkQuotes
                 .MaximumScale = MaxValue
             End With
 
-            ' There are three cases. With group record 1, grid -1 and mouse-wheel zoom on, no
-            ' control is added. A positive grid adds one only when there are more values than the
-            ' grid. Any other case always adds one.
-            If OCGroupRecord = 1 And underChartGrid = -1 And MouseWheelZoom = True Then
-            ElseIf underChartGrid > 0 Then
-                If underChartGrid < ValueCount Then
-                    Call sheet_set_chart_control(sheet_return_chartsheet, SeriesCountOffset, MinValue, MaxValue, lastRow, OCGroupRecord, underChartGrid, lastColumnImageLeft)
+            ' There are three cases. With trend order 1, trend period -1 and mouse-wheel zoom on, no
+            ' trendline is added. A positive period adds one only when there are more values than
+            ' the period. Any other case always adds one.
+            If trendOrder = 1 And trendPeriod = -1 And MouseWheelZoom = True Then
+            ElseIf trendPeriod > 0 Then
+                If trendPeriod < ValueCount Then
+                    Call AddTrendline(sheet_return_chartsheet, SeriesCountOffset, MinValue, MaxValue, trendType, trendOrder, trendPeriod, trendForward)
                 End If
             Else
-                Call sheet_set_chart_control(sheet_return_chartsheet, SeriesCountOffset, MinValue, MaxValue, lastRow, OCGroupRecord, underChartGrid, lastColumnImageLeft)
+                Call AddTrendline(sheet_return_chartsheet, SeriesCountOffset, MinValue, MaxValue, trendType, trendOrder, trendPeriod, trendForward)
             End If
 
             With sheet_return_chartsheet
@@ -581,15 +581,15 @@ Partial Public Class cSheetExcelBulkQuotes
 
                     f = 6
 
-                    Call sheet_rename(myWorksheet, myTickerGrid)
+                    Call DeleteChartsTitled(myWorksheet, myTickerGrid)
 
                     ' All three parts of the volume triple must be positive, or no volume chart is
                     ' built and the call still returns True.
                     If MyValueArray(f)(0) > 0 And MyValueArray(f)(1) > 0 And MyValueArray(f)(2) > 0 Then
 
-                        Call sheet_rename(myWorksheet.Name, myChart, 51)
+                        Call AddEmbeddedChart(myWorksheet.Name, myChart, Excel.XlChartType.xlColumnClustered)
 
-                        If Val(ExcelVersion) >= 12 Then Call sheet_set_style(myChart)
+                        If Val(ExcelVersion) >= 12 Then Call DeleteAllSeries(myChart)
 
                         If myChart.SeriesCollection().Count < 1 Then
                             myChart.SeriesCollection().NewSeries()
@@ -724,11 +724,11 @@ Partial Public Class cSheetExcelBulkQuotes
 
                         End With
 
-                        Call sheet_select(myChart, False)
+                        Call FormatPrimaryAxes(myChart, False)
 
-                        Call sheet_set_legend_font_size(myChart, 8)
+                        Call SetValueAxisFont(myChart, 8)
 
-                        Call sheet_select_plot_area(myChart, 10, 10)
+                        Call PositionPlotArea(myChart, 10, 10)
 
                         With myChart.ChartTitle
                             .Left = 28
@@ -736,10 +736,10 @@ Partial Public Class cSheetExcelBulkQuotes
                             .AutoScaleFont = False
                         End With
 
-                        Call sheet_set_chartsheet_zoom(myChart, ZoomSize)
+                        Call SetTitleFont(myChart, TitleFontSize)
 
                         If My.Settings.ChartStyle = 0 Then
-                            Call sheet_set_plot_backgroundcolor(myChart, RGB(255, 255, 255))
+                            Call SetChartTextColor(myChart, RGB(255, 255, 255))
                         End If
 
                         With myChart
@@ -781,8 +781,8 @@ Partial Public Class cSheetExcelBulkQuotes
         ' bReturn is only set to True after the last step succeeds.
         Try
             If Err Then
-                Call sheet_rename(myWorksheet, mySheet)
-                Call sheet_rename(myWorksheet, myTickerGrid)
+                Call DeleteChartsTitled(myWorksheet, mySheet)
+                Call DeleteChartsTitled(myWorksheet, myTickerGrid)
             End If
         Catch ex As Exception
         End Try
