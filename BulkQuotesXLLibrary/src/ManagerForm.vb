@@ -485,12 +485,12 @@ Public Class ManagerForm
                     ' For options sources, the dates, data option and macro are sent as Nothing.
                     ' Periodicity and direction are still read from the disabled combo boxes.
                     If .typeWebRequest = velranoEnums.TypeManagerRequest.CBOEOptions Or .typeWebRequest = velranoEnums.TypeManagerRequest.YahooOptions Then
-                        aTicker = .TextBoxTicker.Text.Trim.ToString()
+                        aTicker = .TextBoxTicker.Text.Trim
                         aStartDate = Nothing
                         aEndDate = Nothing
                         aPeriodicity = .ComboBoxPeriodicity.Text.ToString()
                         aDataDirection = .ComboBoxDataDirection.Text.ToString()
-                        aDataLocation = .TextBoxDataLocation.Text.Trim.ToString()
+                        aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue
                         ' The source key from GetDataOption goes in as aDataFields, and the text
@@ -505,32 +505,32 @@ Public Class ManagerForm
                     ' Dividend records carry dates, fields and macro, but no periodicity or
                     ' direction.
                     ElseIf .typeWebRequest = velranoEnums.TypeManagerRequest.YahooDividends Then
-                        aTicker = .TextBoxTicker.Text.Trim.ToString
-                        aStartDate = .TextBoxStartDate.Text.Trim.ToString
-                        aEndDate = .TextBoxEndDate.Text.Trim.ToString
+                        aTicker = .TextBoxTicker.Text.Trim
+                        aStartDate = .TextBoxStartDate.Text.Trim
+                        aEndDate = .TextBoxEndDate.Text.Trim
                         aPeriodicity = Nothing
                         aDataDirection = Nothing
-                        aDataLocation = .TextBoxDataLocation.Text.Trim.ToString
+                        aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue
                         aDataFields = GetDataOption()
-                        aDataOption = .TextBoxDataFields.Text.Trim.ToString
-                        aAutorunMacro = .TextBoxAutorunMacro.Text.Trim.ToString
+                        aDataOption = .TextBoxDataFields.Text.Trim
+                        aAutorunMacro = .TextBoxAutorunMacro.Text.Trim
                         cSheetExcelBulkQuotes.AddNewRecordToSheet(aTicker, aStartDate, aEndDate, aPeriodicity, aDataDirection, _
                                                                   aDataLocation, aRangeAddress, aDataFields, aDataOption, aAutorunMacro)
                         ref.RefEditValue = aRangeAddress
                     Else
-                        aTicker = .TextBoxTicker.Text.Trim.ToString
-                        aStartDate = .TextBoxStartDate.Text.Trim.ToString
-                        aEndDate = .TextBoxEndDate.Text.Trim.ToString
+                        aTicker = .TextBoxTicker.Text.Trim
+                        aStartDate = .TextBoxStartDate.Text.Trim
+                        aEndDate = .TextBoxEndDate.Text.Trim
                         aPeriodicity = .ComboBoxPeriodicity.Text.ToString
                         aDataDirection = .ComboBoxDataDirection.Text.ToString
-                        aDataLocation = .TextBoxDataLocation.Text.Trim.ToString
+                        aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue
                         aDataFields = GetDataOption()
-                        aDataOption = .TextBoxDataFields.Text.Trim.ToString
-                        aAutorunMacro = .TextBoxAutorunMacro.Text.Trim.ToString
+                        aDataOption = .TextBoxDataFields.Text.Trim
+                        aAutorunMacro = .TextBoxAutorunMacro.Text.Trim
                         cSheetExcelBulkQuotes.AddNewRecordToSheet(aTicker, aStartDate, aEndDate, aPeriodicity, aDataDirection, _
                                                                   aDataLocation, aRangeAddress, aDataFields, aDataOption, aAutorunMacro)
                         ref.RefEditValue = aRangeAddress

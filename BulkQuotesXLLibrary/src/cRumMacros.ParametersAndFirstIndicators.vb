@@ -64,7 +64,6 @@ Partial Public Class cRumMacros
     ''' </summary>
     Private Shared Function ProverkakeyFunAddMethod(ByRef TypeCoreFunction As keyFunctions, ByVal MinPeriod As Integer, ByVal MaxPeriod As Integer) As Integer
         Dim TmpMinPeriod As Integer = 0
-        Dim tmpSetting As My.MySettings = My.Settings
         Select Case TypeCoreFunction
             Case keyFunctions.keyAcceleration
                 ' Two passes each use up Period - 1 rows, so MinPeriod 10 needs 19 rows.
@@ -107,7 +106,6 @@ Partial Public Class cRumMacros
             ' Keys not listed here return 0, meaning no minimum length is enforced.
             Case Else
         End Select
-        tmpSetting = Nothing
         Return TmpMinPeriod
 
     End Function
@@ -410,7 +408,6 @@ Partial Public Class cRumMacros
     ''' </summary>
     Private Shared Function fReturnHLOCV(ByRef StrHigh As String, ByRef StrLow As String, ByRef StrAddrHigh As String, ByRef StrAddrLow As String, ByRef TitleHigh As String, ByRef TitleLow As String) As Boolean
         Dim mOK As Boolean = False
-        Dim tmpAddr As String = Nothing
         Try
             ' Low given without High matches no branch, so the call returns False and both
             ' addresses stay unchanged.
@@ -419,11 +416,11 @@ Partial Public Class cRumMacros
                 StrAddrLow = TitleLow
                 mOK = True
             ElseIf Not StrHigh Is Nothing And Not StrLow Is Nothing Then
-                StrAddrHigh = StrHigh.Trim.ToString
-                StrAddrLow = StrLow.Trim.ToString
+                StrAddrHigh = StrHigh.Trim
+                StrAddrLow = StrLow.Trim
                 mOK = True
             ElseIf Not StrHigh Is Nothing Then
-                StrAddrHigh = StrHigh.Trim.ToString
+                StrAddrHigh = StrHigh.Trim
                 StrAddrLow = TitleLow
                 mOK = True
             End If
@@ -440,7 +437,6 @@ Partial Public Class cRumMacros
     ''' </summary>
     Private Shared Function fReturnHLOCV(ByRef StrHigh As String, ByRef StrLow As String, ByRef StrClose As String, ByRef StrAddrHigh As String, ByRef StrAddrLow As String, ByRef StrAddrClose As String, ByRef TitleHigh As String, ByRef TitleLow As String, ByRef TitleClose As String) As Boolean
         Dim mOK As Boolean = False
-        Dim tmpAddr As String = Nothing
         Try
             If StrHigh Is Nothing And StrLow Is Nothing And StrClose Is Nothing Then
                 StrAddrHigh = TitleHigh
@@ -448,17 +444,17 @@ Partial Public Class cRumMacros
                 StrAddrClose = TitleClose
                 mOK = True
             ElseIf Not StrHigh Is Nothing And Not StrLow Is Nothing And Not StrClose Is Nothing Then
-                StrAddrHigh = StrHigh.Trim.ToString
-                StrAddrLow = StrLow.Trim.ToString
-                StrAddrClose = StrClose.Trim.ToString
+                StrAddrHigh = StrHigh.Trim
+                StrAddrLow = StrLow.Trim
+                StrAddrClose = StrClose.Trim
                 mOK = True
             ElseIf Not StrHigh Is Nothing And Not StrLow Is Nothing Then
-                StrAddrHigh = StrHigh.Trim.ToString
-                StrAddrLow = StrLow.Trim.ToString
+                StrAddrHigh = StrHigh.Trim
+                StrAddrLow = StrLow.Trim
                 StrAddrClose = TitleClose
                 mOK = True
             ElseIf Not StrHigh Is Nothing Then
-                StrAddrHigh = StrHigh.Trim.ToString
+                StrAddrHigh = StrHigh.Trim
                 StrAddrLow = TitleLow
                 StrAddrClose = TitleClose
                 mOK = True
@@ -506,14 +502,13 @@ Partial Public Class cRumMacros
     Private Shared Function fReturnStrTitle(ByRef StrTitle As String, ByRef TitleDefault As String, ByRef TitleOutput As String) As Boolean
         Dim mOK As Boolean = False
         Try
-            Dim tmpAddr As String = Nothing
             If StrTitle Is Nothing Then
                 TitleOutput = EncodedStrings.GetString(-977705130)
             Else
                 ' An address that fails CheckRangeAddress leaves TitleOutput as it was passed in,
                 ' and the function still returns True.
                 If CheckRangeAddress(StrTitle) Then
-                    TitleOutput = StrTitle.Trim.ToString
+                    TitleOutput = StrTitle.Trim
                 End If
             End If
             mOK = True
@@ -531,7 +526,7 @@ Partial Public Class cRumMacros
             If StrSoc Is Nothing Then
                 StrSocAddr = Default_Soc
             Else
-                StrSocAddr = StrSoc.Trim.ToString
+                StrSocAddr = StrSoc.Trim
             End If
             mOK = True
         Catch ex As Exception

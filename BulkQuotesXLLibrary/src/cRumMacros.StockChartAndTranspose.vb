@@ -174,11 +174,9 @@ Partial Public Class cRumMacros
     Private Shared Function ProverkaStringDefaultChart() As String
 
 
-        Dim loSettings As My.MySettings = My.Settings
-
         ' Setting values 0 to 2 select a chart type. Any other value falls through to the LINES
         ' default below.
-        Select Case loSettings.TypeChart
+        Select Case My.Settings.TypeChart
             Case 0
                 Return "LINES"
             Case 1
@@ -187,20 +185,18 @@ Partial Public Class cRumMacros
                 Return "BARS"
         End Select
 
-        loSettings = Nothing
-
         Return "LINES"
     End Function
 
 
-    Private Shared Function SMA(ByRef psDummy As String, ByRef psData As String, ByRef pdNumPeriods As Integer, ByRef pdrOrder As velranoEnums.Order) As Double()
+    Private Shared Function LagSeries(ByRef psDummy As String, ByRef psData As String, ByRef pdNumPeriods As Integer, ByRef pdrOrder As velranoEnums.Order) As Double()
         Dim lrRetVal() As Double = Nothing
         Try
             Dim logarray() As Double = Nothing
             Dim lrArray() As Double = Nothing
             ' Returns Nothing when the data cannot be prepared or the shift throws.
             If cSheetExcelBulkQuotes.PrepareData(logarray, psDummy, psData, pdrOrder) Then
-                lrArray = SMA(logarray, CLng(pdNumPeriods))
+                lrArray = LagSeries(logarray, pdNumPeriods)
                 lrRetVal = lrArray
             End If
         Catch ex As Exception
@@ -210,7 +206,7 @@ Partial Public Class cRumMacros
         Return lrRetVal
     End Function
 
-    Private Shared Function SMA(ByVal pdArray() As Double, ByVal pdNumPeriods As Long) As Double()
+    Private Shared Function LagSeries(ByVal pdArray() As Double, ByVal pdNumPeriods As Long) As Double()
 
         Dim ldCount As Long
         Dim lrRetVal() As Double = Nothing

@@ -15,7 +15,6 @@ Partial Public Class cRumMacros
     ' Neither is reset per macro in the tool branch.
     Dim form As velranoEnums.keyFunctions
     Dim key As velranoEnums.EnumTypeFunctionsTA
-    Dim WorkBook As String = Nothing
     Dim Macro As String
     Dim LocalValue As String
     Dim FieldToolOne As String
@@ -56,7 +55,6 @@ Partial Public Class cRumMacros
     Dim intFieldToolTwelve As Integer
     Dim intFieldToolThirteen As Integer
     Dim stringGroupMacros() As String
-    Dim result As String
     Dim result22 As String
     Dim tempResult22 As String
     Dim ToolFunction As String
@@ -111,7 +109,6 @@ Partial Public Class cRumMacros
       FieldToolEighteen = Nothing
       FieldToolNineteen = Nothing
       FieldToolTwenty = Nothing
-      result = Nothing
       ToolFunction = Nothing
       result22 = Nothing
       ' These two doubles are zeroed only here, once per call, not per macro. A macro that sets
@@ -1171,7 +1168,7 @@ Partial Public Class cRumMacros
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
                     intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
-                    Value = SMA(SheetName, closerng, intFieldToolTen, Order)
+                    Value = LagSeries(SheetName, closerng, intFieldToolTen, Order)
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                   End If
                 ' Any name not listed is run with Application.Run as a macro of the open
@@ -1266,7 +1263,7 @@ Partial Public Class cRumMacros
       ' original exception type and stack trace are not passed on.
       Throw New BulkQuotesXLFunParametersNotValidException(ex.Message)
     End Try
-    Return WorkBook
+    Return Nothing
   End Function
 
 End Class

@@ -254,13 +254,13 @@ Partial Public Class cSheetExcelBulkQuotes
                 Case velranoEnums.typeDataFormatExportData.ASCII
                     ' Names follow DestinationPath\TICKER.P.ext, where P is the first letter of
                     ' Periodicity. For example, "msft" with "daily" gives MSFT.D.asc.
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString() & "." & Left(Periodicity.ToUpper(), 1) & ".asc"
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & "." & Left(Periodicity.ToUpper(), 1) & ".asc"
                     ' exportdati is overloaded. The number and types of the arguments pick which
                     ' writer runs, so changing the argument list can switch the file format.
                     If Not exportdati(Ticker, intUbound, sFSO, _
                                 dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.SC_4
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString &
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() &
                                                         "." & Left(Periodicity.ToUpper(), 1) & ".sc4"
                     If Not exportdatitxt(Ticker, intUbound, sFSO, _
                                 dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
@@ -268,63 +268,63 @@ Partial Public Class cSheetExcelBulkQuotes
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
 
                     sFSO = DestinationPath & "\" & _
-                                Ticker.ToUpper().ToString & "." & i & ".txt"
+                                Ticker.ToUpper() & "." & i & ".txt"
                     If Not exportdati(Ticker, intUbound, sFSO, i, dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Metastock_m
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
 
                     sFSO = DestinationPath & "\" & _
-                                Ticker.ToUpper().ToString & "." & i & ".m"
+                                Ticker.ToUpper() & "." & i & ".m"
                     If Not exportdaticsv(Ticker, intUbound, sFSO, _
                                 dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Metastock_d
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
 
                     sFSO = DestinationPath & "\" & _
-                                Ticker.ToUpper().ToString & "." & i & ".dat"
+                                Ticker.ToUpper() & "." & i & ".dat"
                     ' Metastock_d and Metastock_r write the same .dat name, so one format
                     ' overwrites the other for the same ticker and period.
                     If Not exportdati(Ticker, intUbound, sFSO, i, dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Metastock_r
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
 
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & _
                                 "." & i & ".dat"
                     If Not exportdati(intUbound, sFSO, dirD, dirC) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.tsv
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & _
                                                             "." & i & ".tsv"
                     If Not exportdati(intUbound, sFSO, _
                                                     dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.CSV
                     Dim I0 As String = Left(Periodicity.ToUpper(), 1)
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & _
                                                             "." & I0 & ".csv"
                     If Not exportdaticsv(intUbound, sFSO, _
                                                   dirD, dirO, dirH, dirL, dirC, dirV) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Quicken
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & _
                                                             "." & i & ".csv"
                     ' Quicken and CSV share the .csv name and overwrite each other.
                     If Not TraceBulkQuotesTableData(Ticker, intUbound, sFSO, dirD, dirC) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Excel
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & _
                                             "." & i & ".xls"
                     If Not TraceBulkQuotesTableData(Ticker, intUbound, sFSO, _
                                                 dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
                 Case velranoEnums.typeDataFormatExportData.Walmaster
                     Dim i As String = Left(Periodicity.ToUpper(), 1)
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & _
                                             "." & i & ".wef"
                     If Not TraceBulkQuotesTableDataPlain(Ticker, intUbound, sFSO, _
                     dirD, dirO, dirH, dirL, dirC, dirV, dirCA) Then Exit Try
 
                 Case velranoEnums.typeDataFormatExportData.Metastock_db
                     Dim period As String = Left(Periodicity.ToUpper(), 1)
-                    sFSO = DestinationPath & "\" & Ticker.ToUpper().ToString & _
+                    sFSO = DestinationPath & "\" & Ticker.ToUpper() & _
                                             "." & period & ".daily"
 
                     If Not TraceBulkQuotesTableDataPlain(Ticker, intUbound, sFSO, period, _

@@ -516,7 +516,7 @@ Partial Public Class cSheetExcelBulkQuotes
             dCurrentCols = 1
             ' The address is "C" followed by whatever fromColumnCellToColumnRow returned, and its
             ' size decides the branch below.
-            strRange = colStr + Convert.ToString(strCurCell)
+            strRange = colStr + strCurCell
             rngCurCell = Nothing
 
             dCurrentRows = MyExcelProperties.MyExcel.Range(strRange).Rows.Count

@@ -36,7 +36,6 @@ Partial Public Class cSheetExcelBulkQuotes
         Dim MouseWheelZoom As Boolean
         Dim trendForward As Integer
         Dim widthChart As Double
-        Dim ChartColorIndex As Integer
         Dim DisplayUnitValue As Integer
         Dim myChartObjectName As String
         Dim myWorksheetParent As Integer
@@ -254,7 +253,6 @@ Partial Public Class cSheetExcelBulkQuotes
                 ' 2 (low).
                 MaxSeriesIndex = 1
                 MinSeriesIndex = 2
-                ChartColorIndex = 4
 
             ElseIf myChartType = "OHLC" Then
 
@@ -312,7 +310,6 @@ Partial Public Class cSheetExcelBulkQuotes
                 ' OHLC has open first, so high is series 2 and low is series 3.
                 MaxSeriesIndex = 2
                 MinSeriesIndex = 3
-                ChartColorIndex = 5
             Else
 
                 If myChartType = "LINE" Or myChartType = "CP" Then
@@ -391,7 +388,6 @@ Partial Public Class cSheetExcelBulkQuotes
                 ' The single series supplies both the axis minimum and the axis maximum.
                 MaxSeriesIndex = 1
                 MinSeriesIndex = 1
-                ChartColorIndex = 2
 
             End If
 
