@@ -69,7 +69,7 @@ Partial Public Class cSheetExcelBulkQuotes
             columnCount = UBound(values, 2) + 1
             tickerAddress = MyExcel.Range(BulkQuotes_RangeTicker).Address(False, False)
             sheetName = My.Settings.SettingSheetName
-            columnPart = GetFileEndAddress(sheetName, tickerAddress)
+            columnPart = GetTableEndAddress(sheetName, tickerAddress)
             firstAddress = Nothing
             lastAddress = Nothing
             lastRow = 0

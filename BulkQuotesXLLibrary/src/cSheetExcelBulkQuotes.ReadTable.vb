@@ -55,7 +55,7 @@ Partial Public Class cSheetExcelBulkQuotes
                     'Определение конечного диапазона
                     TextError = BulkQuotesXLManager.TextErrorAddres
 
-                    EndAddress = cSheetExcelBulkQuotes.GetFileEndAddress(.Name, StartAddress)
+                    EndAddress = cSheetExcelBulkQuotes.GetTableEndAddress(.Name, StartAddress)
 
                     ' These are the row and column of the last cell counted from StartAddress, as
                     ' the loops and Cells() use them as offsets from StartAddress.
@@ -137,10 +137,10 @@ Partial Public Class cSheetExcelBulkQuotes
         End Try
     End Function
 
-    Private Shared Function GetFileEndAddress(ByVal SheetName As String, ByVal StartAddress As String) As String
+    Private Shared Function GetTableEndAddress(ByVal SheetName As String, ByVal StartAddress As String) As String
         ' This is the default result. If anything fails, Err_Exit leaves the last value assigned,
         ' which is StartAddress unless a later assignment ran.
-        GetFileEndAddress = StartAddress
+        GetTableEndAddress = StartAddress
 
         'Определение диапазона таблицы
         On Error GoTo Err_Exit
@@ -159,11 +159,11 @@ Partial Public Class cSheetExcelBulkQuotes
         With xlWorkSheets
             ' Relative A1-style address with no $ signs, so it can be joined with the splitter and
             ' passed to Range.
-            EndAddress = .Range(StartAddress).SpecialCells(xlCellType).Address(False, False, 1, Type.Missing, Type.Missing)
+            EndAddress = .Range(StartAddress).SpecialCells(xlCellType).Address(False, False, Excel.XlReferenceStyle.xlA1, Type.Missing, Type.Missing)
             Dim ValueLastCell As String = .Range(EndAddress, Type.Missing).Value
 
             If EndAddress = cSheetExcelBulkQuotes.cLastCellFromSheet Then
-                GetFileEndAddress = EndAddress
+                GetTableEndAddress = EndAddress
             ElseIf ValueLastCell = String.Empty Or ValueLastCell = cSheetExcelBulkQuotes.cEmptyCell Then
                 'Определение адреса последней ячейки если она была заканчивается пустой ячейкой
                 PosEndPointRaw = .Cells.Find(cSheetExcelBulkQuotes.cEndAddressEMPTY,
@@ -176,10 +176,10 @@ Partial Public Class cSheetExcelBulkQuotes
                                                 Type.Missing, Type.Missing,
                                                 SearchOrder:=xlDirectionTypeSearch2,
                                                 SearchDirection:=xlSearchDirectionTypePrevious).Column
-                GetFileEndAddress = .Cells(PosEndPointRaw, PosEndPointColumn).Address(False, False)
+                GetTableEndAddress = .Cells(PosEndPointRaw, PosEndPointColumn).Address(False, False)
             Else
                 'Определение адреса последней ячейки если она нормально была обозначена
-                GetFileEndAddress = .Range(StartAddress).SpecialCells(xlCellType).Address(False, False, 1, Type.Missing, Type.Missing)
+                GetTableEndAddress = .Range(StartAddress).SpecialCells(xlCellType).Address(False, False, Excel.XlReferenceStyle.xlA1, Type.Missing, Type.Missing)
             End If
         End With
         xlWorkSheets = Nothing
@@ -205,17 +205,17 @@ Err_Exit:
             Dim TempAddress As String = Nothing
             ' The end corner of the ticker table is the last cell found from the ticker range
             ' start.
-            TempStartAddress = cSheetExcelBulkQuotes.GetFileEndAddress(TempSheetName, BulkQuotesXLManager.BulkQuotes_RangeTicker) 'Start_Address
+            TempStartAddress = cSheetExcelBulkQuotes.GetTableEndAddress(TempSheetName, BulkQuotesXLManager.BulkQuotes_RangeTicker) 'Start_Address
 
             Dim PosEndPointRaw As Integer = 0
-            ' The array is always 11 columns wide, whatever the used width is.
-            Dim PosEndPointColumn As Integer = 11
+            ' The array always runs to the status-message column, whatever the used width is.
+            Dim PosEndPointColumn As Integer = velranoEnums.ColumnNameTable.ColumnLastStatusMessage
             Dim ColxlDirection As Excel.Range = Nothing
             Dim TempSheetLoadLastAddress As String = Nothing
             Dim Temp_Value As Object(,) = Nothing
 
             With MyExcelProperties.MyExcel
-                TempAddress = .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker, Type.Missing).Address(False, False, 1, Type.Missing, Type.Missing)
+                TempAddress = .Range(BulkQuotesXLManager.BulkQuotes_RangeTicker, Type.Missing).Address(False, False, Excel.XlReferenceStyle.xlA1, Type.Missing, Type.Missing)
                 Dim xlWorkSheets = .Worksheets(TempSheetName)
                 ColxlDirection = xlWorkSheets.Range(TempAddress & cSheetExcelBulkQuotes.GetSplitterRange & TempStartAddress)
                 'получение размера массива 
