@@ -12,14 +12,14 @@ Partial Public Class cSheetExcelBulkQuotes
 
         Dim returnValue As Boolean = False
         Try
-            AppendTicker(SheetNameCreateSummary)
+            AddSheetIfMissing(SheetNameCreateSummary)
 
             Dim AddressTickers As String = "M9"
-            Dim SheetNameTickers As String = GetSheetNameFromTitle(SheetNameCreateSummary, AddressTickers)
+            Dim TickersEndAddress As String = GetCurrentRegionEndAddress(SheetNameCreateSummary, AddressTickers)
             Dim R As Integer = 1
             Dim C As Integer = 1
             ' Chr(58) is ":", so this yields a "M9:<end>" block address.
-            Dim totalRange As String = AddressTickers & Chr(58) & SheetNameTickers
+            Dim totalRange As String = AddressTickers & Chr(58) & TickersEndAddress
             Dim arSummary(,) As Object = Nothing
             Dim currentCol As Integer
             Dim currentRow As Integer
@@ -36,7 +36,7 @@ Partial Public Class cSheetExcelBulkQuotes
 
                 R = .Range(totalRange).Rows.Count
                 C = .Range(totalRange).Columns.Count
-                Dim totalRangeOutput As String = GetSheetNameFromTitle(SheetName, StartAddressOutput)
+                Dim totalRangeOutput As String = GetCurrentRegionEndAddress(SheetName, StartAddressOutput)
                 Dim totalRangeOutputModified As String = StartAddressOutput & Chr(58) & totalRangeOutput
                 Dim arOutput(,) As Object = .Worksheets(SheetName).Range(totalRangeOutputModified).Value
 
@@ -166,8 +166,8 @@ Partial Public Class cSheetExcelBulkQuotes
                 End If
 
                 ' The end address is read again because the block may have grown.
-                SheetNameTickers = GetSheetNameFromTitle(SheetNameCreateSummary, AddressTickers)
-                .Worksheets(SheetNameCreateSummary).Range(AddressTickers & Chr(58) & SheetNameTickers).Columns.AutoFit()
+                TickersEndAddress = GetCurrentRegionEndAddress(SheetNameCreateSummary, AddressTickers)
+                .Worksheets(SheetNameCreateSummary).Range(AddressTickers & Chr(58) & TickersEndAddress).Columns.AutoFit()
             End With
             returnValue = True
 
@@ -183,7 +183,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' <summary>
     ''' Adds a worksheet named SheetName to the active workbook when it has none of that name.
     ''' </summary>
-    Private Shared Sub AppendTicker(ByVal SheetName As String)
+    Private Shared Sub AddSheetIfMissing(ByVal SheetName As String)
         If Not CheckSheetExists(SheetName) Then MyExcelProperties.MyExcel.ActiveWorkbook.Worksheets.Add().Name = SheetName
     End Sub
 
@@ -191,7 +191,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' Returns the address of the bottom-right cell of the block of filled cells around StartAddress
     ''' on SheetName; StartAddress itself when it stands alone.
     ''' </summary>
-    Private Shared Function GetSheetNameFromTitle(ByVal SheetName As String, ByVal StartAddress As String) As String
+    Private Shared Function GetCurrentRegionEndAddress(ByVal SheetName As String, ByVal StartAddress As String) As String
         With MyExcelProperties.MyExcel.Worksheets(SheetName).Range(StartAddress).CurrentRegion
             Return .Cells(.Rows.Count, .Columns.Count).Address(False, False)
         End With

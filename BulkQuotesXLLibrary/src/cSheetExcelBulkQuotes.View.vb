@@ -58,7 +58,7 @@ Partial Public Class cSheetExcelBulkQuotes
     ''' A table without columns (no field selected) writes only Section.
     ''' </summary>
     Private Shared Sub WriteDownloadTable(ByVal SheetName As String, ByVal Data As Object(,), ByVal TargetCell As String, ByVal Section As String, ByVal AutoFit As Boolean)
-        If SheetName <> String.Empty Then AppendTicker(SheetName)
+        If SheetName <> String.Empty Then AddSheetIfMissing(SheetName)
         With MyExcelProperties.MyExcel.Worksheets(SheetName)
             If Not Section Is Nothing Then .Range(TargetCell).Value = Section
             If UBound(Data, 2) < 0 Then Exit Sub
