@@ -81,10 +81,10 @@ Partial Public Class cRumMacros
     Dim lowrng As String
     Dim closerng As String
     Dim volumerng As String
-    Dim RateofChangefield As String
-    Dim absrng As String
-    Dim unitrng As String
-    Dim ticksrng As String
+    Dim adjcloserng As String
+    Dim openintrng As String
+    Dim emptyrng As String
+    Dim dividendrng As String
     Dim OutputAddress As String
     Dim ClearRangeAddress As String
 
@@ -142,10 +142,10 @@ Partial Public Class cRumMacros
       lowrng = Nothing
       closerng = Nothing
       volumerng = Nothing
-      RateofChangefield = Nothing
-      absrng = Nothing
-      unitrng = Nothing
-      ticksrng = Nothing
+      adjcloserng = Nothing
+      openintrng = Nothing
+      emptyrng = Nothing
+      dividendrng = Nothing
       OutputAddress = Nothing
       ClearRangeAddress = Nothing
       tempResult22 = Nothing
@@ -348,7 +348,7 @@ Partial Public Class cRumMacros
                 Else
                   ' The sheet is scanned for its price columns before transposing. A non-Nothing
                   ' return becomes the exception message.
-                  tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, RateofChangefield, absrng, unitrng, ticksrng)
+                  tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, adjcloserng, openintrng, emptyrng, dividendrng)
                   If Not tempResult22 Is Nothing Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":"
                     If Not tempResult22 Is Nothing Then
@@ -361,7 +361,7 @@ Partial Public Class cRumMacros
                   Else
                     ' Runs only when the lookup returned Nothing, with the range variables as they
                     ' stand after it.
-                    Proverka = Macro_VectorTranspose(SheetName, Ticker, OrderField, StochasticField, LiterField, DataFields, daterng, closerng, highrng, lowrng, openrng, RateofChangefield, volumerng, absrng, Order)
+                    Proverka = Macro_VectorTranspose(SheetName, Ticker, OrderField, StochasticField, LiterField, DataFields, daterng, closerng, highrng, lowrng, openrng, adjcloserng, volumerng, openintrng, Order)
                   End If
                 End If
               Case "stockchart"
@@ -373,7 +373,7 @@ Partial Public Class cRumMacros
                 dblFieldToolNine = 0.0
 
                 ' The column lookup must succeed before the chart type is even read.
-                tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, RateofChangefield, absrng, unitrng, ticksrng)
+                tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, adjcloserng, openintrng, emptyrng, dividendrng)
                 If Not tempResult22 Is Nothing Then
                   ToolFunction = ProverkaStringKeyTools(form) + ":"
                   If Not tempResult22 Is Nothing Then
@@ -391,10 +391,10 @@ Partial Public Class cRumMacros
                     Case "OHLC", "HLC", "CANDLESTICK"
                       ' These three types repeat the column lookup right before charting. ROC
                       ' charts with the ranges from the first lookup.
-                      tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, RateofChangefield, absrng, unitrng, ticksrng)
-                      Proverka = ProverkakeyTool_StockChart(SheetName, Ticker, StartAddressOutput, DataFields, TickerHighLevel, dblFieldToolEight, dblFieldToolNine, daterng, openrng, highrng, lowrng, closerng, volumerng, RateofChangefield, absrng, ticksrng)
+                      tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, adjcloserng, openintrng, emptyrng, dividendrng)
+                      Proverka = ProverkakeyTool_StockChart(SheetName, Ticker, StartAddressOutput, DataFields, TickerHighLevel, dblFieldToolEight, dblFieldToolNine, daterng, openrng, highrng, lowrng, closerng, volumerng, adjcloserng, openintrng, dividendrng)
                     Case "ROC"
-                      Proverka = ProverkakeyTool_StockChart(SheetName, Ticker, StartAddressOutput, DataFields, TickerHighLevel, dblFieldToolEight, dblFieldToolNine, daterng, openrng, highrng, lowrng, closerng, volumerng, RateofChangefield, absrng, ticksrng)
+                      Proverka = ProverkakeyTool_StockChart(SheetName, Ticker, StartAddressOutput, DataFields, TickerHighLevel, dblFieldToolEight, dblFieldToolNine, daterng, openrng, highrng, lowrng, closerng, volumerng, adjcloserng, openintrng, dividendrng)
                     Case Else
                       ' Any other chart type sets Proverka False. With no Value, the check after
                       ' the Select throws with the invalid-parameters text, since tempResult22 is
@@ -409,7 +409,7 @@ Partial Public Class cRumMacros
             ' Nothing first. A non-Nothing return skips the whole Select below and leaves Value
             ' Nothing and Proverka False. The check after the Select then throws with the returned
             ' text.
-            tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, RateofChangefield, absrng, unitrng, ticksrng)
+            tempResult22 = cSheetExcelBulkQuotes.ObrabotkaActiveWorkBookWorkSheet(SheetName, StartAddressOutput, daterng, openrng, highrng, lowrng, closerng, volumerng, adjcloserng, openintrng, emptyrng, dividendrng)
             If tempResult22 Is Nothing Then
               ' keyNone remains when the name is not an indicator, which is the case for a
               ' workbook macro.
@@ -420,7 +420,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyAcceleration
                   ' The validator's return is not checked in the single-period cases. The
                   ' calculation uses whatever intFieldToolTen holds after the call.
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAcceleration(SheetName, closerng, intFieldToolTen, Order)
                   ' Header label for a period of 14: "<tool name>:14,". Every label that carries
@@ -429,7 +429,7 @@ Partial Public Class cRumMacros
                 Case "accumulationdistribution"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAccumulationDistribution
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   ' No period argument is read here, yet intFieldToolTen is still passed to
                   ' ProverkakeyFunAddMethod with whatever it holds from earlier.
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
@@ -439,14 +439,14 @@ Partial Public Class cRumMacros
                 Case "advancedeclinelineindicator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAdvanceDeclineLine
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAdvancedeclineline(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "aroondown"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAroonDown
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   ' Aroon down reads only the low column. Aroon up reads only the high column, and
                   ' the oscillator reads both.
@@ -455,49 +455,49 @@ Partial Public Class cRumMacros
                 Case "aroonoscillator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAroonOscillator
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAroonOscillator(SheetName, highrng, lowrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "aroonup"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAroonUp
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAroonUp(SheetName, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageChanges
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagenegativechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageNegativeChanges
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageNegativeChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averageofvolumeroc"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageOfVolumeROC
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageOfVolumeROC(SheetName, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagepositivechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAveragePositiveChanges
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAveragePositiveChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "averagetruerange"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyAverageTrueRange
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyAverageTrueRange(SheetName, highrng, lowrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -505,7 +505,7 @@ Partial Public Class cRumMacros
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyBalanceOfPower
                   ' The third argument is the moving-average type, read into intFieldToolSeven.
-                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   ' A moving-average type of 0 is rejected before any calculation. The value is
                   ' cast to TA4Net's axltaMovingAverageType for both the calculation and the
                   ' label.
@@ -523,7 +523,7 @@ Partial Public Class cRumMacros
                   ' told a different output kind.
                   key = velranoEnums.EnumTypeFunctionsTA.BillWilliamsProfitunity
                   form = velranoEnums.keyFunctions.keyBillWilliamsProfitunity
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   ' PrintOutput receives 0 here in place of a ProverkakeyFunAddMethod result.
                   intFieldToolSix = 0
                   Value = RUMBillWilliamsProfitunity(SheetName, highrng, lowrng, volumerng, Order)
@@ -534,7 +534,7 @@ Partial Public Class cRumMacros
                   ' Reads the period into intFieldToolTen, a second integer into intFieldToolNine
                   ' and the moving-average type into intFieldToolSeven. Only the type is checked
                   ' afterwards.
-                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, intFieldToolSeven, 14, 7)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolNine, intFieldToolSeven, 14, 7)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -549,7 +549,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.KeyBollingerBandPercent
                   ' Here the validator's return is checked, and False stops the list, unlike the
                   ' single-period cases that carry on regardless.
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -560,7 +560,7 @@ Partial Public Class cRumMacros
                 Case "bollingerbandwidth"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyBollingerBandWidth
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolNine, 14, 7) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -571,7 +571,7 @@ Partial Public Class cRumMacros
                 Case "breadthadvancedecline"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyBreadthAdvanceDecline
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMBreadthAdvanceDecline(SheetName, openrng, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -580,7 +580,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyCCI
                   ' CCI reads the period and the moving-average type. The type is checked for 0
                   ' before use.
-                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -593,7 +593,7 @@ Partial Public Class cRumMacros
                 Case "ccialert"
                   key = velranoEnums.EnumTypeFunctionsTA.Alert
                   form = velranoEnums.keyFunctions.keyCCIAlert
-                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -611,7 +611,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyChaikinADOscillator
                   ' Two periods go into intFieldToolTen and intFieldToolNine, and a False return
                   ' stops the list.
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolNine, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolNine, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -623,42 +623,42 @@ Partial Public Class cRumMacros
                 Case "chaikinmoneyflow"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyChaikinMoneyFlow
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 21)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 21)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMChaikinMoneyFlow(SheetName, highrng, lowrng, closerng, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "change"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyChange
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMChange(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "correlationcoefficient"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyCorrelationCoefficient
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMCorrelationCoefficient(SheetName, openrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "covariance"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyCovariance
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMCovariance(SheetName, openrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "cumulativesum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyCumulativeSum
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMCumulativeSum(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "dema"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyDEMA
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 26)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 26)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMDEMA(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -667,7 +667,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyEaseOfMovement
                   ' The third argument is the moving-average type. As with balanceofpower, the
                   ' label lists it before the period.
-                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -680,7 +680,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyEnvelope
                   ' The second integer goes into intFieldToolEleven here, next to the period and
                   ' the moving-average type.
-                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolEleven, intFieldToolSeven, 14, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolEleven, intFieldToolSeven, 14, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -693,7 +693,7 @@ Partial Public Class cRumMacros
                 Case "expmovavg"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyExpMovAvg
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMExpMovAvg(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -702,7 +702,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyExpMovAvgDiff
                   ' The slow period lives in intFieldToolThirteen in this and the other two-period
                   ' difference cases.
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -715,7 +715,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyExpMovAvgFactor
                   ' The smoothing factor is a Double in dblFieldToolFirst. No integer period is
                   ' read, and ProverkakeyFunAddMethod receives 0, 0.
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, dblFieldToolFirst, 0.15)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, dblFieldToolFirst, 0.15)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = RUMExpMovAvgFactor(SheetName, closerng, dblFieldToolFirst, Order)
                   ' Double.ToString follows the current culture. Where the decimal separator is a
@@ -727,7 +727,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyExpMovAvgFactorDiff
                   ' Two smoothing factors are read into dblFieldToolFirst and dblFieldToolSecond,
                   ' and a False return stops the list.
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, dblFieldToolFirst, dblFieldToolSecond, 0.15, 0.075) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, dblFieldToolFirst, dblFieldToolSecond, 0.15, 0.075) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -738,35 +738,35 @@ Partial Public Class cRumMacros
                 Case "fosbackunchangedissues"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyFosbackUnchangedIssues
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = RUMFosbackUnchangedIssues(SheetName, openrng, highrng, lowrng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "highvalue"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyHighValue
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMHighValue(SheetName, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "hughesbreadthindex"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyHughesBreadthIndex
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = RUMHughesBreadthIndex(SheetName, openrng, highrng, lowrng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "linearweightedmovavg"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyLinearWeightedMovAvg
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMLineWeightedMovAvg(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "linearweightedmovavgdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyLinearWeightedMovAvgDiff
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -777,7 +777,7 @@ Partial Public Class cRumMacros
                 Case "lowvalue"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyLowValue
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMLowValue(SheetName, lowrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -785,7 +785,7 @@ Partial Public Class cRumMacros
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMACD
                   ' For periods 12 and 26 the MACD label is "<tool name>:12,26,".
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -796,63 +796,63 @@ Partial Public Class cRumMacros
                 Case "marketfacilitationindex"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMarketFacilitationIndex
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = RUMMarketFacilitationIndex(SheetName, highrng, lowrng, volumerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "mcclellanoscillator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMcClellanOscillator
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = RUMMcClellanOscillator(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "mcclellansumindex"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMcClellanSumIndex
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = RUMMcClellanSumIndex(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "mean"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMean
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMMean(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "medianprice"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMedianPrice
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = RUMMedianPrice(SheetName, highrng, lowrng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "momentum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMomentum
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMMomentum(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "morrisdailypressureindicator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMorrisDailyPressure
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 10)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 10)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMMorrisDailyPressure(SheetName, openrng, highrng, lowrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "movavg"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMovAvg
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMMovAvg(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "movavgdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyMovAvgDiff
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -863,77 +863,77 @@ Partial Public Class cRumMacros
                 Case "negativechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyNegativeChanges
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMNegativeChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "negativechangessum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyNegativeChangesSum
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMNegativeChangesSum(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "nicoski"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyNicoski
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 30)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 30)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMNicoski(SheetName, openrng, highrng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "obvoscillator"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyOBVOscillator
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 21)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 21)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMOBVOscillator(SheetName, closerng, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "obvwithaveragevolume"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyOBVwithAverageVolume
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 15)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 15)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = RUMOBVwithAverageVolume(SheetName, closerng, volumerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "onbalancevolume"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyOnBalanceVolume
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyOnBalanceVolume(SheetName, closerng, volumerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "percentchange"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPercentChange
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPercentChange(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "performance"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPerformance
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyPerformance(SheetName, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "positivechanges"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPositiveChanges
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPositiveChanges(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "positivechangessum"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPositiveChangesSum
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPositiveChangesSum(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "positivenegativechangesdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPositiveNegativeChangesDiff
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyPositiveNegativeChangesDiff(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -942,7 +942,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyPriceOscillatorPercentDiff
                   ' Period, second period and moving-average type fill intFieldToolTen,
                   ' intFieldToolThirteen and intFieldToolSeven. The type alone is checked for 0.
-                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -954,7 +954,7 @@ Partial Public Class cRumMacros
                 Case "priceoscillatorpointsdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyPriceOscillatorPointsDiff
-                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -968,7 +968,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyQstickIndicator
                   ' Period and moving-average type. The label lists the type first, as
                   ' balanceofpower does.
-                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
+                  fReturnPeriodAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolSeven)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -979,7 +979,7 @@ Partial Public Class cRumMacros
                 Case "rsi"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyRSI
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyRSI(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -989,7 +989,7 @@ Partial Public Class cRumMacros
                   ' Reads a period plus two doubles into dblFieldToolFourteen and
                   ' dblFieldToolFiveteen. Those two reach PrintOutput and stay set for later
                   ' macros in the list.
-                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
+                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1004,7 +1004,7 @@ Partial Public Class cRumMacros
                 Case "standarddeviation"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyStandardDeviation
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyStandardDeviation(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -1012,7 +1012,7 @@ Partial Public Class cRumMacros
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyStochasticOscillator
                   ' Two periods go into intFieldToolTen and intFieldToolTwelve.
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, 12, 26) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, 12, 26) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1025,7 +1025,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyStochasticOscillatorAlert
                   ' Uses five argument slots: two periods and two doubles, which reach PrintOutput
                   ' as with the other alert cases.
-                  If Not fReturnTwoPeriodsAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, FieldToolFifth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, dblFieldToolFourteen, dblFieldToolFiveteen, 12, 26, 20.0, 80.0) Then
+                  If Not fReturnTwoPeriodsAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, FieldToolFifth, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolTwelve, dblFieldToolFourteen, dblFieldToolFiveteen, 12, 26, 20.0, 80.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1037,49 +1037,49 @@ Partial Public Class cRumMacros
                 Case "sumlag"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keySumLag
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeySumLag(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "tema"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.KeyTEMA
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 26)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 26)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyFunTEMA(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "truerange"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyTrueRange
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyTrueRange(SheetName, highrng, lowrng, closerng, volumerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "typicalprice"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyTypicalPrice
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyTypicalPrice(SheetName, highrng, lowrng, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "variance"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVariance
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyVariance(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "volatility"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVolatility
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyVolatility(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "volatilitychaikin"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVolatilityChaikin
-                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 10, 12) Then
+                  If Not fReturnTwoParameters(FieldToolFirst, FieldToolSecond, FieldToolThird, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, 10, 12) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1092,7 +1092,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyVolumeOscillatorPercentDiff
                   ' The same three-value layout as the price oscillators, applied to the volume
                   ' column.
-                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -1104,7 +1104,7 @@ Partial Public Class cRumMacros
                 Case "volumeoscillatorpointsdiff"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyVolumeOscillatorPointsDiff
-                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
+                  fReturnTwoPeriodsAndOrder(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, intFieldToolThirteen, intFieldToolSeven, 10, 20)
                   If intFieldToolSeven = 0 Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
@@ -1116,21 +1116,21 @@ Partial Public Class cRumMacros
                 Case "weightedclose"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyWeightedClose
-                  fReturnHLOCV(FieldToolFirst, SheetName, unitrng, OutputAddress)
+                  fReturnHLOCV(FieldToolFirst, SheetName, emptyrng, OutputAddress)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, 0, 0)
                   Value = ProverkakeyWeightedClose(SheetName, highrng, lowrng, closerng, Order)
                   ToolFunction = ProverkaStringKeyTools(form)
                 Case "wilderrsi"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyWilderRSI
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyWilderRSI(SheetName, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
                 Case "wilderrsialert"
                   key = velranoEnums.EnumTypeFunctionsTA.Alert
                   form = velranoEnums.keyFunctions.keyWilderRSIAlert
-                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
+                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, 30.0, 70.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1142,7 +1142,7 @@ Partial Public Class cRumMacros
                 Case "williamsr"
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyWilliamsR
-                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 14)
+                  fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 14)
                   intFieldToolSix = ProverkakeyFunAddMethod(form, intFieldToolTen, 0)
                   Value = ProverkakeyWilliamsR(SheetName, highrng, lowrng, closerng, intFieldToolTen, Order)
                   ToolFunction = ProverkaStringKeyTools(form) + ":" + intFieldToolTen.ToString + ","
@@ -1151,7 +1151,7 @@ Partial Public Class cRumMacros
                   form = velranoEnums.keyFunctions.keyWilliamsRAlert
                   ' Williams %R runs from -100 to 0, so the values passed alongside it are
                   ' negative.
-                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, unitrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, -80.0, -20.0) Then
+                  If Not fReturnPeriodAndTwoValues(FieldToolFirst, FieldToolSecond, FieldToolThird, FieldToolFourth, SheetName, emptyrng, OutputAddress, intFieldToolTen, dblFieldToolFourteen, dblFieldToolFiveteen, 14, -80.0, -20.0) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
@@ -1163,7 +1163,7 @@ Partial Public Class cRumMacros
                   key = velranoEnums.EnumTypeFunctionsTA.Values
                   form = velranoEnums.keyFunctions.keyTool_PrevClose
                   ' The return is checked here, and False stops the list.
-                  If Not fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, unitrng, OutputAddress, intFieldToolTen, 1) Then
+                  If Not fReturnParameter(FieldToolFirst, FieldToolSecond, SheetName, emptyrng, OutputAddress, intFieldToolTen, 1) Then
                     ToolFunction = ProverkaStringKeyTools(form) + ":" + BulkQuotesXLManager.TextParametersAreNotValid
                     Throw New BulkQuotesXLFunParametersNotValidException(ToolFunction)
                   Else
