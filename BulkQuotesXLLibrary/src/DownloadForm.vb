@@ -24,7 +24,7 @@ Public Class DownloadForm
     Private mIndexAdjustValues As Boolean
     Private mMethodProcessExecute As velranoEnums.ProcessExecute
     ''' <summary>
-    ''' Total number of tickers, set in Form_Load from MasRun's first dimension.
+    ''' Total number of tickers, set in Form_Shown from MasRun's first dimension.
     ''' </summary>
     Private mSummCountTickers As Long = 0
     ''' <summary>
@@ -39,7 +39,7 @@ Public Class DownloadForm
 
 #Region "Constructor"
     ''' <summary>
-    ''' Every AddHandler here needs a matching RemoveHandler in Form_Unload.
+    ''' Every AddHandler here needs a matching RemoveHandler in Form_Disposed.
     ''' </summary>
     Public Sub New()
 
@@ -204,7 +204,7 @@ Public Class DownloadForm
     Private Sub Loader_OnRequestWebExceprion(ByVal e As System.Net.WebException, _
                                              ByVal Request As AxdlRequest)
 
-        VariableDescriptionTypeDataSource = e.Message.ToString & _
+        VariableDescriptionTypeDataSource = e.Message & _
                                             ml_string(165, bcLiterals(165)) & _
                                             currentTicker & _
                                             ml_string(166, bcLiterals(166)) & _
@@ -352,12 +352,12 @@ Public Class DownloadForm
     End Sub
 #End Region
 
-#Region "Form_Unload"
+#Region "Form_Disposed"
     ''' <summary>
     ''' Runs on Disposed. The loader and the shared language event hold references to their
     ''' handlers, so the handlers are removed here to stop calls into a disposed form.
     ''' </summary>
-    Private Sub Form_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub Form_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
 
         RemoveHandler mLoader.OnRequestFinished, AddressOf OnRequestFinished
         RemoveHandler mLoader.OnRequestStart, AddressOf OnRequestStart
@@ -368,12 +368,12 @@ Public Class DownloadForm
     End Sub
 #End Region
 
-#Region "Form_Load"
+#Region "Form_Shown"
     ''' <summary>
     ''' Handles Shown, so work starts only after the dialog is visible. MasRun, MethodProcessExecute
     ''' and the other properties must be set before then.
     ''' </summary>
-    Private Sub Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub Form_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         ' Сбрасываем флаг остановки
         stopProcess = False
@@ -424,7 +424,7 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub NextIndexQueonstQuotes()
         Dim enddate As Date
-        Dim lautorunmacro As String
+        Dim lPeriodicity As String
         Dim usdate As Date
 
         ' indexTicker counts from 0 and is compared against the number of rows, so MasRun's first
@@ -458,7 +458,7 @@ Public Class DownloadForm
                 enddate = CDate(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnEndDate)))
                 '---------------------------------------------------------------
                 ' Переодичность
-                lautorunmacro = cFieldsSheet.DecodePeriodicity(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnPeriodicity)), _
+                lPeriodicity = cFieldsSheet.DecodePeriodicity(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnPeriodicity)), _
                                                                VariableTypeWebRequest)
 
                 ' Отправляем запрос
@@ -467,9 +467,9 @@ Public Class DownloadForm
                     ' A server type without a Case here starts no request, and nothing in this
                     ' call advances indexTicker.
                     Case velranoEnums.TypeWebRequest.WebYahooServer
-                        mLoader.StartLoadYahooHistoricalData(usdate, enddate, currentTicker, lautorunmacro)
+                        mLoader.StartLoadYahooHistoricalData(usdate, enddate, currentTicker, lPeriodicity)
                     Case velranoEnums.TypeWebRequest.WebGoogleServer
-                        mLoader.StartLoadGoogleHistoricalData(usdate, enddate, currentTicker, lautorunmacro)
+                        mLoader.StartLoadGoogleHistoricalData(usdate, enddate, currentTicker, lPeriodicity)
                     Case velranoEnums.TypeWebRequest.WebPiFinServer
                         ' The Pifin and dividend loaders take the ticker first, unlike the Yahoo
                         ' and Google historical loaders.
@@ -519,7 +519,7 @@ Public Class DownloadForm
             VariableDescriptionTypeDataSource = Nothing
 
             ' The loop runs once per MasRun row, but the row itself is chosen by indexTicker,
-            ' which Form_Load set to 0.
+            ' which Form_Shown set to 0.
             For i = LBound(MasRun) To UBound(MasRun)
                 ' Проверяем значение индекса тикера
                 If indexTicker < (UBound(MasRun) - LBound(MasRun) + 1) Then
@@ -634,9 +634,9 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub ReceivedGoogleHistoricalData(ByRef historical As LoadGoogleHistoricalDataResponse)
         Dim rngTarget As String
-        Dim startRow As Integer
+        Dim statusRow As Integer
         Dim lhistorical As GoogleHistoricalData
-        Dim bTransfer As Boolean
+        Dim hasError As Boolean
         Dim lCodeResult, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
@@ -644,16 +644,16 @@ Public Class DownloadForm
         Try
 
             ' Номер строки загрузки
-            startRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
+            statusRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
 
             ' Получаем сообщение
             lmessage = FormatDateTime(Now(), DateFormat.LongTime)
 
             lhistorical = historical.HistoricalData
-            ' bTransfer True means failure. It turns False once the table has been written, and
+            ' hasError True means failure. It turns False once the table has been written, and
             ' RunAutoRunMacro may set it back to True when the macro fails, so the status flag
             ' also reflects the macro.
-            bTransfer = True
+            hasError = True
             lCodeResult = Nothing
             rngTarget = Nothing
 
@@ -676,12 +676,12 @@ Public Class DownloadForm
                 ' Выводим на лист
                 cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
-                bTransfer = False
+                hasError = False
             End If
 
             ' Запускаем макрос и выводим сообщение 
-            If Not bTransfer Then RunAutoRunMacro(bTransfer, lmessage)
-            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, startRow, bTransfer)
+            If Not hasError Then RunAutoRunMacro(hasError, lmessage)
+            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, statusRow, hasError)
 
             ' Lets Excel and the dialog process pending messages between tickers.
             Application.DoEvents()
@@ -925,9 +925,9 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub ReceiveYahooHistoricalData(ByRef historical As LoadYahooHistoricalDataResponse)
         Dim rngTarget As String
-        Dim startString As Integer
+        Dim statusRow As Integer
         Dim ryh As YahooHistoricalData
-        Dim bTransfer As Boolean
+        Dim hasError As Boolean
         Dim lCodeResult, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
@@ -935,13 +935,13 @@ Public Class DownloadForm
         Try
 
             ' Номер строки загрузки
-            startString = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
+            statusRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
 
             ' Получаем сообщение
             lmessage = FormatDateTime(Now(), DateFormat.LongTime)
 
             ryh = historical.HistoricalData
-            bTransfer = True
+            hasError = True
             lCodeResult = Nothing
             rngTarget = Nothing
 
@@ -962,12 +962,12 @@ Public Class DownloadForm
                 ' Выводим на лист
                 cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
-                bTransfer = False
+                hasError = False
             End If
 
             ' Запускаем макрос и выводим сообщение 
-            If Not bTransfer Then RunAutoRunMacro(bTransfer, lmessage)
-            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, startString, bTransfer)
+            If Not hasError Then RunAutoRunMacro(hasError, lmessage)
+            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, statusRow, hasError)
             Application.DoEvents()
 
             ' Увеличиваем тикер
@@ -1311,9 +1311,9 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub ReceiveYahooDividendsData(ByRef DividendResult As LoadYahooDividendsDataResponse)
         Dim rngTarget As String
-        Dim startString As Integer
+        Dim statusRow As Integer
         Dim ryh As YahooDividendData
-        Dim bTransfer As Boolean
+        Dim hasError As Boolean
         Dim lCodeResult, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
@@ -1321,13 +1321,13 @@ Public Class DownloadForm
         Try
 
             ' Номер строки загрузки
-            startString = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
+            statusRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
 
             ' Получаем сообщение
             lmessage = FormatDateTime(Now(), DateFormat.LongTime)
 
             ryh = DividendResult.YahooDividendData
-            bTransfer = True
+            hasError = True
             lCodeResult = Nothing
             rngTarget = Nothing
 
@@ -1348,12 +1348,12 @@ Public Class DownloadForm
                 ' Выводим на лист
                 cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
-                bTransfer = False
+                hasError = False
             End If
 
             ' Запускаем макрос и выводим сообщение 
-            If Not bTransfer Then RunAutoRunMacro(bTransfer, lmessage)
-            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, startString, bTransfer)
+            If Not hasError Then RunAutoRunMacro(hasError, lmessage)
+            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, statusRow, hasError)
             Application.DoEvents()
 
             ' Увеличиваем тикер
@@ -1486,9 +1486,9 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub ReceivedPifinHistoricalData(ByRef pifinHistoricalData As LoadPIFINHistoricalDataResponse)
         Dim rngTarget As String
-        Dim startString As Integer
+        Dim statusRow As Integer
         Dim historical As PIFINHistoricalData
-        Dim bTransfer As Boolean
+        Dim hasError As Boolean
         Dim lCodeResult, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
@@ -1496,13 +1496,13 @@ Public Class DownloadForm
         Try
 
             ' Номер строки загрузки
-            startString = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
+            statusRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
 
             ' Получаем сообщение
             lmessage = FormatDateTime(Now(), DateFormat.LongTime)
 
             historical = pifinHistoricalData.PIFINHistoricalData
-            bTransfer = True
+            hasError = True
             lCodeResult = Nothing
             rngTarget = Nothing
 
@@ -1523,12 +1523,12 @@ Public Class DownloadForm
                 ' Выводим на лист
                 cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
-                bTransfer = False
+                hasError = False
             End If
 
             ' Запускаем макрос и выводим сообщение 
-            If Not bTransfer Then RunAutoRunMacro(bTransfer, lmessage)
-            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, startString, bTransfer)
+            If Not hasError Then RunAutoRunMacro(hasError, lmessage)
+            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, statusRow, hasError)
             Application.DoEvents()
 
             ' Увеличиваем тикер
@@ -1759,15 +1759,15 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub ReceivedCBOEOptionData(ByRef cBoeResult As LoadCBOEOptionDataResponse)
         Dim rngTarget As String
-        Dim startString As Integer
+        Dim statusRow As Integer
         Dim ryh As CBOEStock
-        Dim bTransfer As Boolean
+        Dim hasError As Boolean
         Dim listNumberTargetColumn, listhideNumberColumn, listNumberColumn As List(Of Integer)
         Dim oTransfer(,) As Object
         Dim dTransfer(,) As Object
         Dim blTitlePriceNow, lCodeResult, lsection, lmessage As String
         Dim listDateRows, listEndRows As List(Of Integer)
-        Dim tarrvalue() As OptionHeaderHandler
+        Dim tarrvalue() As ClassicOptionRow
 
         Try
 
@@ -1784,10 +1784,10 @@ Public Class DownloadForm
             End If
 
             ' Номер строки загрузки
-            startString = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
+            statusRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
             lmessage = FormatDateTime(Now(), DateFormat.LongTime)
 
-            bTransfer = True
+            hasError = True
 
             ' Преобразуем массив в двухмерный массив
             oTransfer = ViewCboeStockToTwoArray(ryh)
@@ -1839,8 +1839,8 @@ Public Class DownloadForm
                 ' change.
                 With listhideNumberColumn
                     .Clear()
-                    .Add(4)
-                    .Add(12)
+                    .Add(velranoEnums.mOptClassic.ChangeCall)
+                    .Add(velranoEnums.mOptClassic.ChangePut)
                 End With
 
                 ' Модифицируем опцион
@@ -1886,10 +1886,10 @@ Public Class DownloadForm
             End If
 
             lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
-            bTransfer = False
+            hasError = False
 
             ' Выводим сообщение 
-            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, startString, bTransfer)
+            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, statusRow, hasError)
             Application.DoEvents()
 
             ' Увеличиваем тикер
@@ -1912,15 +1912,15 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub PassCBEODate()
         Dim lmessage As String
-        Dim startString As Integer
-        Dim bTransfer As Boolean
+        Dim statusRow As Integer
+        Dim hasError As Boolean
 
         ' Сообщение и переход на следующий тикер
         lmessage = FormatDateTime(Now(), DateFormat.LongTime) & bcLiterals(145) & BulkQuotesXLManager.textDownloadError
         ' Read before the increment below, so the status goes to the ticker that failed.
-        startString = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
-        bTransfer = True
-        cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, startString, bTransfer)
+        statusRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
+        hasError = True
+        cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, statusRow, hasError)
         Application.DoEvents()
 
         ' Увеличиваем тикер
@@ -1939,7 +1939,7 @@ Public Class DownloadForm
     ''' </summary>
     Private Function CboeArrayToOptionRows(ByRef arr(,) As Object, ByRef listDateRows As List(Of Integer), ByRef listEndRows As List(Of Integer)) As Object
         Dim rowIndex, upperRow As Integer
-        Dim rows() As OptionHeaderHandler
+        Dim rows() As ClassicOptionRow
         Dim lastDate As Date
         Dim i As Integer
 
@@ -2007,15 +2007,15 @@ Public Class DownloadForm
 
 #Region "Классическое представление опционов Cboe"
     ''' <summary>
-    ''' Lays out OptionHeaderHandler rows in 15 columns: 0 call name, 1 bid, 2 ask, 3 last, 4 net, 5
+    ''' Lays out ClassicOptionRow rows in 15 columns: 0 call name, 1 bid, 2 ask, 3 last, 4 net, 5
     ''' volume, 6 open interest, 7 strike, 8 put name, and 9 to 14 the same values for the put. Row
     ''' 0 is an empty header row, so the result has one more row than rows.
     ''' </summary>
-    Private Function ViewClassicCboeOptions(ByRef rows() As OptionHeaderHandler) As Object
+    Private Function ViewClassicCboeOptions(ByRef rows() As ClassicOptionRow) As Object
         Dim colCount, i, rowCount As Integer
         Dim oArray(,) As Object
         Dim local_format As String
-        Dim row As OptionHeaderHandler
+        Dim row As ClassicOptionRow
 
         Try
             colCount = 15
@@ -2300,15 +2300,15 @@ Public Class DownloadForm
     ''' </summary>
     Private Sub ReceiveYahooOptionsData(ByRef historical As LoadYahooOptionsDataResponse)
         Dim rngTarget As String
-        Dim startString As Integer
+        Dim statusRow As Integer
         Dim ryh As YahooOptionsData
-        Dim bTransfer As Boolean
-        Dim listNumberTargetColumn, listhideNumberColumn, listNumberColumn As List(Of Integer)
+        Dim hasError As Boolean
+        Dim listhideNumberColumn, listNumberColumn As List(Of Integer)
         Dim sortRange() As OptionStrikeRow
         Dim oTransfer(,) As Object
         Dim lCodeResult, lsection, lmessage As String
         Dim listDateRows, listEndRows As List(Of Integer)
-        Dim tarrvalue() As OptionHeaderHandler
+        Dim tarrvalue() As ClassicOptionRow
 
         Try
 
@@ -2324,11 +2324,11 @@ Public Class DownloadForm
             End If
 
             ' Номер строки загрузки
-            startString = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
+            statusRow = CInt(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnLastStatusMessage)))
 
             ' Получаем сообщение
             lmessage = FormatDateTime(Now(), DateFormat.LongTime)
-            bTransfer = True
+            hasError = True
 
             ' Определяем ячейку отработки массива
             lCodeResult = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
@@ -2341,8 +2341,6 @@ Public Class DownloadForm
             sortRange = Me.ViewSellerYahooOptionsSortRange(ryh)
 
             listNumberColumn = New List(Of Integer)
-
-            listNumberTargetColumn = New List(Of Integer)
 
             listhideNumberColumn = New List(Of Integer)
 
@@ -2361,8 +2359,8 @@ Public Class DownloadForm
                 ' CBOE view.
                 With listhideNumberColumn
                     .Clear()
-                    .Add(4)
-                    .Add(12)
+                    .Add(velranoEnums.mOptClassic.ChangeCall)
+                    .Add(velranoEnums.mOptClassic.ChangePut)
                 End With
 
                 ' Модифицируем опцион
@@ -2387,14 +2385,6 @@ Public Class DownloadForm
                     .Add(9)
                 End With
 
-                With listNumberTargetColumn
-                    .Clear()
-                    .Add(32) ' Красим фон в серый цвет для индикации незаполненного пространства
-                    .Add(34)
-                    .Add(3)
-                    .Add(34)
-                End With
-
                 With listhideNumberColumn
                     .Clear()
                     .Add(4)
@@ -2412,10 +2402,10 @@ Public Class DownloadForm
 
 
             lmessage = lmessage + bcLiterals(145) + BulkQuotesXLManager.textDataDownloaded
-            bTransfer = False
+            hasError = False
 
             ' Выводим сообщение 
-            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, startString, bTransfer)
+            cSheetExcelBulkQuotes.OutputMessageToRngExcel(lmessage, statusRow, hasError)
             Application.DoEvents()
 
             ' Увеличиваем тикер
@@ -2537,11 +2527,11 @@ Public Class DownloadForm
     ''' <summary>
     ''' Uses the same 15-column layout, header row and blanking rules as ViewClassicCboeOptions.
     ''' </summary>
-    Private Function ViewClassicYahooOptions(ByRef rows() As OptionHeaderHandler) As Object
+    Private Function ViewClassicYahooOptions(ByRef rows() As ClassicOptionRow) As Object
         Dim colCount, i, rowCount As Integer
         Dim oArray(,) As Object
         Dim local_format As String
-        Dim row As OptionHeaderHandler
+        Dim row As ClassicOptionRow
 
         Try
             colCount = 15
@@ -2618,7 +2608,7 @@ Public Class DownloadForm
     ''' </summary>
     Private Function YahooRowsToOptionHeaders(ByRef rows() As OptionStrikeRow, ByRef listDateRows As List(Of Integer), ByRef listEndRows As List(Of Integer)) As Object
         Dim rowIndex, upperRow As Integer
-        Dim result() As OptionHeaderHandler
+        Dim result() As ClassicOptionRow
         Dim lastDate As Date
         Dim row As OptionStrikeRow
 
@@ -2986,7 +2976,7 @@ Public Class DownloadForm
     Private Delegate Sub LoadYahooOptionsData(ByRef response As LoadYahooOptionsDataResponse)
 
     ' Строка классического представления опционов
-    Private Structure OptionHeaderHandler
+    Private Structure ClassicOptionRow
         ''' <summary>
         ''' A Strike of -1 marks a date header row, whose CallName and PutName hold the expiration
         ''' date text. Zero values in the other fields print as blank cells.
