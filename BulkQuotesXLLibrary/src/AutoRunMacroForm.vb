@@ -122,7 +122,7 @@ Public Class AutoRunMacroForm
     Private Sub ButtonStatus()
         Dim EnableRightAndLeftButton As Boolean
         ' Only the remove buttons depend on the list having items; the add buttons stay enabled.
-        EnableRightAndLeftButton = IIf(Me.ListBoxMacroFunctions.Items.Count = 0, False, True)
+        EnableRightAndLeftButton = Me.ListBoxMacroFunctions.Items.Count <> 0
         Me.ButtonLeft.Enabled = EnableRightAndLeftButton
         Me.ButtonLeftAll.Enabled = EnableRightAndLeftButton
     End Sub

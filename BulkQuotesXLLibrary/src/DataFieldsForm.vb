@@ -111,7 +111,6 @@ Public Class DataFieldsForm
     End Sub
 
     Private Sub InitCheckBoxState()
-        Dim ex As Exception
         Dim DataField As String
 
         Try
@@ -224,7 +223,7 @@ Public Class DataFieldsForm
                         End With
                 End Select
             Next
-        Catch ex
+        Catch ex As Exception
         End Try
     End Sub
 

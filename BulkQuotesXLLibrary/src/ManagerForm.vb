@@ -488,8 +488,8 @@ Public Class ManagerForm
                         aTicker = .TextBoxTicker.Text.Trim
                         aStartDate = Nothing
                         aEndDate = Nothing
-                        aPeriodicity = .ComboBoxPeriodicity.Text.ToString()
-                        aDataDirection = .ComboBoxDataDirection.Text.ToString()
+                        aPeriodicity = .ComboBoxPeriodicity.Text
+                        aDataDirection = .ComboBoxDataDirection.Text
                         aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue
@@ -523,8 +523,8 @@ Public Class ManagerForm
                         aTicker = .TextBoxTicker.Text.Trim
                         aStartDate = .TextBoxStartDate.Text.Trim
                         aEndDate = .TextBoxEndDate.Text.Trim
-                        aPeriodicity = .ComboBoxPeriodicity.Text.ToString
-                        aDataDirection = .ComboBoxDataDirection.Text.ToString
+                        aPeriodicity = .ComboBoxPeriodicity.Text
+                        aDataDirection = .ComboBoxDataDirection.Text
                         aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue

@@ -43,7 +43,7 @@ Public Class SelectiveDownloadForm
     Private Sub SettingEnabledButton()
 
         Dim isEnabled As Boolean = False
-        If DataGridTicker.SelectedRows.Count.ToString() > 0 Then isEnabled = True
+        If DataGridTicker.SelectedRows.Count > 0 Then isEnabled = True
 
         ButtonRun.Enabled = isEnabled
         ButtonRunOnlyMacros.Enabled = isEnabled

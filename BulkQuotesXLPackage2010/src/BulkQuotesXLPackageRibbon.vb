@@ -214,7 +214,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) _
 
         ' Mid is 1-based, so starting at 7 drops the same six-character "file:\" prefix that
         ' LoadLanguages removes.
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             ' Any failure to open the workbook, not only a missing file, is reported with the
             ' "File not found" message.
@@ -231,7 +231,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) _
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesRowByRow.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
@@ -245,7 +245,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) _
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesSummary.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
@@ -259,7 +259,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) _
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesMajorWorldIndexes.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
@@ -273,7 +273,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonHistori
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesFuturesData.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
@@ -287,7 +287,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonExportD
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesExportData.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
@@ -301,7 +301,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonCopyDat
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesCopyData.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
@@ -315,7 +315,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonDownloa
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesDownload.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
@@ -329,7 +329,7 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonDownloa
         fileTemplate = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName.CodeBase) & _
            "\TemplatesAllFunctionsTA.xlsm"
 
-        fileTemplate = Mid(fileTemplate, CInt(7))
+        fileTemplate = Mid(fileTemplate, 7)
         Try
             MyExcel.Workbooks.Open(fileTemplate)
         Catch ex As Exception
