@@ -1052,10 +1052,10 @@ Public Class BulkQuotesXLManager
         TableStillYellow = GetLanguageText(131, TextTableStillYellow)
         TableStillNone = GetLanguageText(132, TextTableStillNone)
         ReDim ArrayTableStill(3)
-        ArrayTableStill(0) = TableStillBlue
-        ArrayTableStill(1) = TableStillGreen
-        ArrayTableStill(2) = TableStillYellow
-        ArrayTableStill(3) = TableStillNone
+        ArrayTableStill(velranoEnums.IndexTableStil.IndexTableStillBlue) = TableStillBlue
+        ArrayTableStill(velranoEnums.IndexTableStil.IndexTableStillGreen) = TableStillGreen
+        ArrayTableStill(velranoEnums.IndexTableStil.IndexTableStillYellow) = TableStillYellow
+        ArrayTableStill(velranoEnums.IndexTableStil.IndexTableStillNone) = TableStillNone
 
 
         textErrorOutputArrayLessLag = GetLanguageText(133, textErrorOutputArrayLessLagMessage)
@@ -1119,16 +1119,16 @@ Public Class BulkQuotesXLManager
         TextGroupTA_ToolDeveloper = Text_Tool_Developer
         ' Ten groups, indexes 0 to 9, with All Functions first.
         ReDim ArrayGroupFunctions(9)
-        ArrayGroupFunctions(0) = textGroupTA_AllFunctions
-        ArrayGroupFunctions(1) = textGroupTA_TrendIndicators
-        ArrayGroupFunctions(2) = textGroupTA_VolatilityIndicators
-        ArrayGroupFunctions(3) = textGroupTA_MomentumIndicators
-        ArrayGroupFunctions(4) = textGroupTA_MarketStrengthIndicators
-        ArrayGroupFunctions(5) = textGroupTA_SupportandResistanceIndicators
-        ArrayGroupFunctions(6) = textGroupTA_BasicFunctions
-        ArrayGroupFunctions(7) = textGroupTA_StatisticalFunctions
-        ArrayGroupFunctions(8) = textGroupTA_AlertFunctions
-        ArrayGroupFunctions(9) = TextGroupTA_ToolDeveloper
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.AllFunctions) = textGroupTA_AllFunctions
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.TrendIndicators) = textGroupTA_TrendIndicators
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.VolatilityIndicators) = textGroupTA_VolatilityIndicators
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.MomentumIndicators) = textGroupTA_MomentumIndicators
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.MarketStrengthIndicators) = textGroupTA_MarketStrengthIndicators
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.SupportandResistanceIndicators) = textGroupTA_SupportandResistanceIndicators
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.BasicFunctions) = textGroupTA_BasicFunctions
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.StatisticalFunctions) = textGroupTA_StatisticalFunctions
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.AlertFunctions) = textGroupTA_AlertFunctions
+        ArrayGroupFunctions(velranoEnums.TypeFunctions.ToolDeveloper) = TextGroupTA_ToolDeveloper
 
         ReDim ArrayChartStillEOD(2)
         ArrayChartStillEOD(0) = StillIntra_Link
@@ -1139,11 +1139,11 @@ Public Class BulkQuotesXLManager
         textStyleChartLight = ""
 
         ReDim ArrayChartStyle(1)
-        ArrayChartStyle(0) = textStyleChartDark
-        ArrayChartStyle(1) = textStyleChartLight
+        ArrayChartStyle(velranoEnums.IndexChartStill.IndexStyleChartDark) = textStyleChartDark
+        ArrayChartStyle(velranoEnums.IndexChartStill.IndexStyleChartLight) = textStyleChartLight
         ReDim ArrayChartSize(1)
-        ArrayChartSize(0) = ValueChartSize
-        ArrayChartSize(1) = ValueChartWidthHeight
+        ArrayChartSize(velranoEnums.typeChartSize.typeSmall) = ValueChartSize
+        ArrayChartSize(velranoEnums.typeChartSize.typeNormal) = ValueChartWidthHeight
 
         ' Must run before the separator replacement only in the sense that it does not use those
         ' lists. It is placed here so one call loads both texts and function data.

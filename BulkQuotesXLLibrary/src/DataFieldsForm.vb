@@ -345,7 +345,7 @@ Public Class DataFieldsForm
     Protected Overridable Sub ml_UpdateControls()
         'This form has caption & controls so translate these
         Me.Text = MlTranslator.TranslateMessage(9, "")
-        ButtonOK.Text = MlTranslator.TranslateMessage(8, "")
+        ButtonOK.Text = MlTranslator.TranslateMessage(rInfo.OK, "")
     End Sub
 
     Private Sub DataFieldsForm_Disposed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Disposed

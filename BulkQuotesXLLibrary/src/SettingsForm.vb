@@ -298,7 +298,7 @@ Public Class SettingsForm
     If valore = False Then
       ' ComboBoxTableStyle must hold at least four entries here. Otherwise setting SelectedIndex
       ' throws ArgumentOutOfRangeException.
-      ComboBoxTableStyle.SelectedIndex = 3
+      ComboBoxTableStyle.SelectedIndex = velranoEnums.IndexTableStil.IndexTableStillNone
     End If
     ComboBoxTableStyle.Enabled = valore
   End Sub
