@@ -1,6 +1,6 @@
 Public Class AutoRunMacroForm
 
-    Private ListFunctions As List(Of String) = New List(Of String)
+    Private ListDescriptions As List(Of String) = New List(Of String)
     Private ListIndex As List(Of Integer) = New List(Of Integer)
 
     Public Property FormLocationValue As Point
@@ -99,17 +99,17 @@ Public Class AutoRunMacroForm
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub LoadListFunctions(ByRef FunctionsType As velranoEnums.TypeFunctions, ByVal FunctionIndex As Integer, ByVal GroupName As String)
-        BulkQuotesXLManager.LoadListFunction(ListFunctions, ListIndex, ListBoxFunctions, RichTextBoxDescription, FunctionsType, FunctionIndex, GroupName, Nothing)
+        BulkQuotesXLManager.LoadListFunction(ListDescriptions, ListIndex, ListBoxFunctions, RichTextBoxDescription, FunctionsType, FunctionIndex, GroupName, Nothing)
     End Sub
 
     Private Sub ListBoxFunctions_DoubleClick(sender As Object, e As EventArgs) Handles ListBoxFunctions.DoubleClick
-        DoubleClick()
+        AddSelectedFunction()
     End Sub
     ''' <summary>
     ''' Double click
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub DoubleClick()
+    Private Sub AddSelectedFunction()
         Dim SelectedValue As String = ListBoxFunctions.SelectedItem
         ' The same function can be added more than once; with no function selected nothing is added.
         If SelectedValue IsNot Nothing Then ListBoxMacroFunctions.Items.Add(SelectedValue)
@@ -149,7 +149,7 @@ Public Class AutoRunMacroForm
     End Sub
 
     Private Sub ButtonRight_Click(sender As Object, e As EventArgs) Handles ButtonRight.Click
-        DoubleClick()
+        AddSelectedFunction()
     End Sub
 
     Private Sub ListBoxMacroFunctions_DoubleClick(sender As Object, e As EventArgs) Handles ListBoxMacroFunctions.DoubleClick
@@ -171,9 +171,9 @@ Public Class AutoRunMacroForm
     ''' <remarks></remarks>
     Private Sub ListBoxFunctions_SelectedIndexChanged_1(sender As Object, e As EventArgs) Handles ListBoxFunctions.SelectedIndexChanged
         If ListBoxFunctions.SelectedIndex > -1 Then
-            ' ListFunctions is indexed by the list box position, so it must hold one description
+            ' ListDescriptions is indexed by the list box position, so it must hold one description
             ' per item in the same order.
-            RichTextBoxDescription.Text = ListFunctions(Me.ListBoxFunctions.SelectedIndex)
+            RichTextBoxDescription.Text = ListDescriptions(Me.ListBoxFunctions.SelectedIndex)
             ButtonStatus()
         End If
     End Sub

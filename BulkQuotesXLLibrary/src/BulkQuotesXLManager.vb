@@ -1131,9 +1131,9 @@ Public Class BulkQuotesXLManager
         ArrayGroupFunctions(velranoEnums.TypeFunctions.ToolDeveloper) = TextGroupTA_ToolDeveloper
 
         ReDim ArrayChartStillEOD(2)
-        ArrayChartStillEOD(0) = StillIntra_Link
-        ArrayChartStillEOD(1) = StillEOD_Link
-        ArrayChartStillEOD(2) = StillEOD_Error
+        ArrayChartStillEOD(0) = ChartTypeLines
+        ArrayChartStillEOD(1) = ChartTypeCandlestick
+        ArrayChartStillEOD(2) = ChartTypeBars
 
         textStyleChartDark = ""
         textStyleChartLight = ""
@@ -1420,8 +1420,8 @@ Public Class BulkQuotesXLManager
         ' below therefore leaves everything empty and clears the description.
         ListComments.Clear()
         ListIndexFunctions.Clear()
-        Dim PagingText As Object = ListObject.items
-        PagingText.Clear()
+        Dim listItems As Object = ListObject.items
+        listItems.Clear()
         ' Each group below picks fixed positions in ArrayFunctions, not names. Apart from
         ' AllFunctions, the eight groups together cover every index from 0 to 88 exactly once.
         ' Adding, removing or reordering an entry in LoadAllConstantCommentLanguage silently moves
@@ -1429,7 +1429,7 @@ Public Class BulkQuotesXLManager
         Select Case indexGroup
             Case velranoEnums.TypeFunctions.AllFunctions
                 For Each item As String In ArrayFunctions
-                    PagingText.Add(item)
+                    listItems.Add(item)
                     ' ListComments and ListIndexFunctions grow in step with the visible rows. Row
                     ' k of the control matches ListComments(k) and the original function index
                     ' ListIndexFunctions(k).
@@ -1441,10 +1441,10 @@ Public Class BulkQuotesXLManager
                     If TypeName(ListObject) = "CheckedListBox" Then
                         If Not strCkeckedAllFunction Is Nothing Then
                             If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                ' PagingText.Count - 1 is the row just added, not I, because
+                                ' listItems.Count - 1 is the row just added, not I, because
                                 ' filtered groups skip indexes. For example, in TrendIndicators
                                 ' function index 12 lands on row 4.
-                                ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                ListObject.SetItemChecked(listItems.Count - 1, True)
                             End If
                         End If
                     End If
@@ -1454,13 +1454,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 2, 3, 4, 5, 12, 25, 28, 29, 30, 31, 35, 36, 38, 46, 47, 50, 58, 61, 68
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1471,13 +1471,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 10, 13, 14, 16, 15, 69, 72, 73
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1488,13 +1488,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 0, 1, 11, 17, 32, 34, 40, 41, 44, 45, 51, 52, 53, 55, 59, 60, 62, 65, 76, 77, 79
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1505,13 +1505,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 8, 19, 20, 26, 39, 74, 75
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1522,13 +1522,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 27
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1540,13 +1540,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 6, 7, 9, 21, 24, 33, 37, 42, 43, 48, 49, 54, 56, 57, 67, 70
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1558,13 +1558,13 @@ Public Class BulkQuotesXLManager
 
                     Select Case I
                         Case 22, 23, 64, 71
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1576,13 +1576,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 18, 63, 66, 78, 80
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1593,13 +1593,13 @@ Public Class BulkQuotesXLManager
                 For Each item As String In ArrayFunctions
                     Select Case I
                         Case 81, 82, 83, 84, 85, 86, 87, 88
-                            PagingText.Add(item)
+                            listItems.Add(item)
                             ListComments.Add(ArrayComments(I))
                             ListIndexFunctions.Add(I)
                             If TypeName(ListObject) = "CheckedListBox" Then
                                 If Not strCkeckedAllFunction Is Nothing Then
                                     If Mid(strCkeckedAllFunction, I + 1, 1) = numTrue Then
-                                        ListObject.SetItemChecked(PagingText.Count - 1, True)
+                                        ListObject.SetItemChecked(listItems.Count - 1, True)
                                     End If
                                 End If
                             End If
@@ -1610,13 +1610,13 @@ Public Class BulkQuotesXLManager
         ' A checked list always starts on its first row. Other lists use SelectedIndexFunction
         ' when it is below the row count, and use row 0 for -1 or any index at or beyond the
         ' count.
-        If PagingText.Count > 0 Then
+        If listItems.Count > 0 Then
             If TypeName(ListObject) = "CheckedListBox" Then
                 ListObject.SelectedIndex = 0
             Else
                 If SelectedIndexFunction = -1 Then
                     ListObject.SelectedIndex = 0
-                ElseIf SelectedIndexFunction < PagingText.Count Then
+                ElseIf SelectedIndexFunction < listItems.Count Then
                     ListObject.SelectedIndex = SelectedIndexFunction
                 Else
                     ListObject.SelectedIndex = 0
@@ -1629,7 +1629,7 @@ Public Class BulkQuotesXLManager
             ' set it.
             RichTextBoxDescription.Text = Nothing
         End If
-        PagingText = Nothing
+        listItems = Nothing
 
     End Sub
     ''' <summary>
@@ -1682,7 +1682,7 @@ Public Class BulkQuotesXLManager
                                         GetLanguageText(52, TextHour), GetLanguageText(53, TextIs12hoursFormat), GetLanguageText(9, TextDateFormat), _
                                         GetLanguageText(54, TextSymbol), GetLanguageText(55, TextSuffix)}
             Dim MasHeareDescription() As String = {GetLanguageText(152, TextCreated), _
-                                   Text_From_Project, Text, GetLanguageText(173, nonText), nonText, _
+                                   DefaultStartDateText, DefaultEndDateText, GetLanguageText(173, nonText), nonText, _
                                    nonText, DefaultName, nonText, nonText, _
                                    String.Empty, String.Empty}
 
@@ -2094,9 +2094,9 @@ Public Class BulkQuotesXLManager
 
     ' The settings form's chart type list, in the order ProverkaStringDefaultChart reads the
     ' chosen index: lines, candlestick, bars.
-    Private Const StillIntra_Link As String = "Lines"
-    Private Const StillEOD_Link As String = "Candlestick"
-    Private Const StillEOD_Error As String = "Bars"
+    Private Const ChartTypeLines As String = "Lines"
+    Private Const ChartTypeCandlestick As String = "Candlestick"
+    Private Const ChartTypeBars As String = "Bars"
     ' The settings form's chart size list, in typeChartSize order.
     Private Const ValueChartSize As String = "Small"
     Private Const ValueChartWidthHeight As String = "Normal"
@@ -2116,8 +2116,8 @@ Public Class BulkQuotesXLManager
     Private Const TextCreated As String = "Created"
     ' These two fill the default row's start and end dates, which CheckStartEndDate requires and
     ' reads as dates in the current culture: the same 60 days up to today that ManagerForm offers.
-    Private Shared ReadOnly Text_From_Project As String = DateAdd(DateInterval.Day, -60, Date.Today).ToShortDateString()
-    Private Shared ReadOnly Text As String = Date.Today.ToShortDateString()
+    Private Shared ReadOnly DefaultStartDateText As String = DateAdd(DateInterval.Day, -60, Date.Today).ToShortDateString()
+    Private Shared ReadOnly DefaultEndDateText As String = Date.Today.ToShortDateString()
 
     ' Messages. TextErrorField's default marks the field name with a pair of double quotes, the
     ' placeholder SettingsForm replaces; messages with TEXTREPLICATEConst name a sheet or field.

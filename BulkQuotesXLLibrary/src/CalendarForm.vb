@@ -47,12 +47,12 @@ Public Class CalendarForm
 
     'lorsque on click sur le bouton OK
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
-        MonthCalendarCurrent_DateSelectionEnded()
+        AcceptSelectedDate()
     End Sub
 
 
 
-    Private Sub MonthCalendarCurrent_DateSelectionEnded()
+    Private Sub AcceptSelectedDate()
         ' returns result by reading the property 
         Me.CurrentDate = MonthCalendarCurrent.SelectionEnd.Date.ToShortDateString
         ' If the window is closed any other way, CurrentDate keeps the value it was given.
@@ -89,7 +89,7 @@ Public Class CalendarForm
     Private Sub MonthCalendarCurrent_DateSelected(ByVal sender As Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles MonthCalendarCurrent.DateSelected
         'Event is raised only on single click or install of current date
         ' double click
-        MonthCalendarCurrent_DateSelectionEnded()
+        AcceptSelectedDate()
     End Sub
 
     Protected Overridable Sub ml_UpdateControls()

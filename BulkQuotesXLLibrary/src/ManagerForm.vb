@@ -237,9 +237,9 @@ Public Class ManagerForm
         Me.ErrorProvider.SetError(RefEditDataBeginning, String.Empty)
     End Sub
     ''' <summary>
-    ''' Despite the name, this detaches the two RefEdit handlers added in InitRefEdit.
+    ''' Detaches the two RefEdit handlers added in InitRefEdit.
     ''' </summary>
-    Private Sub RefEditDataBeginning_TextChanged()
+    Private Sub DetachRefEditHandlers()
         RemoveHandler Me.RefEditDataBeginning.RefEditGotFocus, AddressOf Me.RefEditDataBeginning_GotFocus
         RemoveHandler Me.RefEditDataBeginning.RefEditTextChanged, AddressOf Me.RefEditDataBeginning_TextTextChanged
     End Sub
@@ -286,7 +286,7 @@ Public Class ManagerForm
     ''' </summary>
     Private Sub ManagerForm_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not e.Cancel Then
-            Me.RefEditDataBeginning_TextChanged()
+            Me.DetachRefEditHandlers()
             Me.DestroyMyExcel()
             Me.PersistManagerFormSettings()
         End If
@@ -313,7 +313,7 @@ Public Class ManagerForm
     Private Function ShowCalendarForm(ByVal currDate As String, ByRef btn As Button) As String
         Dim myDate As String = Nothing
         Try
-            Dim calendarForm As String = Nothing
+            Dim pickedDate As String = Nothing
             Dim oForm As New CalendarForm
             With oForm
                 .CurrentDate = currDate
@@ -322,12 +322,12 @@ Public Class ManagerForm
                 .FormLocationValue = New Point(Me.Location.X + 20, _
                                                Me.Location.Y + btn.Location.Y + 220)
                 .ShowDialog()
-                calendarForm = .CurrentDate
+                pickedDate = .CurrentDate
                 .Dispose()
 
             End With
             oForm = Nothing
-            myDate = calendarForm
+            myDate = pickedDate
         Catch ex As Exception
 
         End Try
@@ -479,10 +479,10 @@ Public Class ManagerForm
                     Dim aDataDirection As String
                     Dim aDataLocation As String
                     Dim aRangeAddress As String
+                    Dim aDataSource As String
                     Dim aDataFields As String
-                    Dim aDataOption As String
                     Dim aAutorunMacro As String
-                    ' For options sources, the dates, data option and macro are sent as Nothing.
+                    ' For options sources, the dates, data fields and macro are sent as Nothing.
                     ' Periodicity and direction are still read from the disabled combo boxes.
                     If .typeWebRequest = velranoEnums.TypeManagerRequest.CBOEOptions Or .typeWebRequest = velranoEnums.TypeManagerRequest.YahooOptions Then
                         aTicker = .TextBoxTicker.Text.Trim
@@ -493,14 +493,11 @@ Public Class ManagerForm
                         aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue
-                        ' The source key from GetDataOption goes in as aDataFields, and the text
-                        ' box fields go in as aDataOption. The argument names look swapped against
-                        ' their contents, but this is the order AddNewRecordToSheet receives them.
-                        aDataFields = GetDataOption()
-                        aDataOption = Nothing
+                        aDataSource = GetDataSourceKey()
+                        aDataFields = Nothing
                         aAutorunMacro = Nothing
                         cSheetExcelBulkQuotes.AddNewRecordToSheet(aTicker, aStartDate, aEndDate, aPeriodicity, aDataDirection, _
-                                                                  aDataLocation, aRangeAddress, aDataFields, aDataOption, aAutorunMacro)
+                                                                  aDataLocation, aRangeAddress, aDataSource, aDataFields, aAutorunMacro)
                         ref.RefEditValue = aRangeAddress
                     ' Dividend records carry dates, fields and macro, but no periodicity or
                     ' direction.
@@ -513,11 +510,11 @@ Public Class ManagerForm
                         aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue
-                        aDataFields = GetDataOption()
-                        aDataOption = .TextBoxDataFields.Text.Trim
+                        aDataSource = GetDataSourceKey()
+                        aDataFields = .TextBoxDataFields.Text.Trim
                         aAutorunMacro = .TextBoxAutorunMacro.Text.Trim
                         cSheetExcelBulkQuotes.AddNewRecordToSheet(aTicker, aStartDate, aEndDate, aPeriodicity, aDataDirection, _
-                                                                  aDataLocation, aRangeAddress, aDataFields, aDataOption, aAutorunMacro)
+                                                                  aDataLocation, aRangeAddress, aDataSource, aDataFields, aAutorunMacro)
                         ref.RefEditValue = aRangeAddress
                     Else
                         aTicker = .TextBoxTicker.Text.Trim
@@ -528,11 +525,11 @@ Public Class ManagerForm
                         aDataLocation = .TextBoxDataLocation.Text.Trim
                         Dim ref As RefEditControl.Excel2010RefEdit = .RefEditDataBeginning
                         aRangeAddress = ref.RefEditValue
-                        aDataFields = GetDataOption()
-                        aDataOption = .TextBoxDataFields.Text.Trim
+                        aDataSource = GetDataSourceKey()
+                        aDataFields = .TextBoxDataFields.Text.Trim
                         aAutorunMacro = .TextBoxAutorunMacro.Text.Trim
                         cSheetExcelBulkQuotes.AddNewRecordToSheet(aTicker, aStartDate, aEndDate, aPeriodicity, aDataDirection, _
-                                                                  aDataLocation, aRangeAddress, aDataFields, aDataOption, aAutorunMacro)
+                                                                  aDataLocation, aRangeAddress, aDataSource, aDataFields, aAutorunMacro)
                         ref.RefEditValue = aRangeAddress
                     End If
                 End If
@@ -544,7 +541,7 @@ Public Class ManagerForm
         End Try
         Return blResult
     End Function
-    Private Function GetDataOption() As String
+    Private Function GetDataSourceKey() As String
         Dim strDataField As String = Nothing
         Try
             Dim dataSources() As String

@@ -90,7 +90,7 @@ Public Class SelectiveDownloadForm
             End If
         End With
     End Sub
-    Private Sub GetCountSelectRow()
+    Private Sub ShowSelectedRowCount()
 
         With DataGridTicker
             ' The total leaves out the highlighted row 0.
@@ -101,7 +101,7 @@ Public Class SelectiveDownloadForm
     End Sub
 
     Private Sub DataGridTicker_SelectionChanged(sender As Object, e As EventArgs) Handles DataGridTicker.SelectionChanged
-        Call GetCountSelectRow()
+        Call ShowSelectedRowCount()
     End Sub
 
     Private Sub ButtonRun_Click(sender As Object, e As EventArgs) Handles ButtonRun.Click

@@ -7,7 +7,7 @@ Imports EncryptData.My.Resources
 
 Public Class SettingsForm
 
-  Private Sub SettingsForm_Closed(sender As System.Object, e As System.EventArgs) Handles Me.Disposed
+  Private Sub SettingsForm_Disposed(sender As System.Object, e As System.EventArgs) Handles Me.Disposed
 
   End Sub
 

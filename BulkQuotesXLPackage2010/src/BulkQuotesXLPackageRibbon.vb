@@ -340,13 +340,13 @@ e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonDownloa
     Private Sub btnHelp_Click(ByVal sender As Object,
 e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnHelp.Click
         Try
-            Dim baseDir As String = Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase),
+            Dim helpFilePath As String = Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase),
                               "BulkQuotesXL.chm")
 
             ' Mid from 7 drops the "file:\" prefix, as the template buttons do. Under Mono only the
             ' overload without a HelpNavigator starts a viewer (the one in MONO_HELP_VIEWER), so
             ' the file opens at its default page.
-            Help.ShowHelp(Nothing, Mid(baseDir, 7))
+            Help.ShowHelp(Nothing, Mid(helpFilePath, 7))
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, TitleProduct)
