@@ -17,9 +17,10 @@ Public Class SettingsForm
       Size = .SettingsForm
       Location = .SettingsPosition
 
-      ' Load runs after the form is visible. Setting control values raises their CheckedChanged
-      ' handlers, which align the enabled state of dependent controls with the stored values.
-      Load()
+      ' LoadSettings runs after the form is visible. Setting control values raises their
+      ' CheckedChanged handlers, which align the enabled state of dependent controls with the
+      ' stored values.
+      LoadSettings()
     End With
 
   End Sub
@@ -111,7 +112,7 @@ Public Class SettingsForm
       .BulkQuotesDecimalPlaces = NumericUpDownPredictionDecimalPlaces.Value
       .CheckBoxNumberFormating = CheckBoxNumberFormating.Checked
       .CheckBoxNull = CheckBoxNull.Checked
-      ' SelectedIndex is -1 when nothing is selected, and Load writes the same value back.
+      ' SelectedIndex is -1 when nothing is selected, and LoadSettings writes the same value back.
       .ComboBoxViewOptions = ComboBoxViewOptions.SelectedIndex
 
       .SettingSheetName = TextBoxSettingSheetName.Text
@@ -146,7 +147,7 @@ Public Class SettingsForm
   ''' <summary>
   ''' Carica le impostazioni del programma
   ''' </summary>
-  Private Sub Load()
+  Private Sub LoadSettings()
     With My.Settings
       TextBoxDate.Text = .HeadersDate
       TextBoxOpen.Text = .HeadersOpen
@@ -283,9 +284,9 @@ Public Class SettingsForm
     Dim MyValue As MsgBoxResult = MsgBox(ml_string(172, RestoreDefaultSettingsText), MsgBoxStyle.YesNo, WarningString)
     If MyValue = MsgBoxResult.Yes Then
       My.Settings.Reset()
-      ' Load does not touch Size or Location, so the window keeps its current bounds until it is
-      ' shown again.
-      Load()
+      ' LoadSettings does not touch Size or Location, so the window keeps its current bounds until
+      ' it is shown again.
+      LoadSettings()
     End If
   End Sub
 
