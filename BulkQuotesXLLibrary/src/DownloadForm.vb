@@ -35,7 +35,7 @@ Public Class DownloadForm
     ''' One number format per output column, refilled by every table builder. A sheet write uses
     ''' whatever the last builder left here.
     ''' </summary>
-    Private CollectionHeadersColumnViewExcel As New ArrayList
+    Private ColumnFormats As New ArrayList
 
 #Region "Constructor"
     ''' <summary>
@@ -637,7 +637,7 @@ Public Class DownloadForm
         Dim statusRow As Integer
         Dim lhistorical As GoogleHistoricalData
         Dim hasError As Boolean
-        Dim lCodeResult, lmessage As String
+        Dim lSheetName, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
 
@@ -654,7 +654,7 @@ Public Class DownloadForm
             ' RunAutoRunMacro may set it back to True when the macro fails, so the status flag
             ' also reflects the macro.
             hasError = True
-            lCodeResult = Nothing
+            lSheetName = Nothing
             rngTarget = Nothing
 
             ' A missing payload still writes a status and advances, so one failed ticker does not
@@ -667,14 +667,14 @@ Public Class DownloadForm
                 oTMP = ViewGoogleArrayToTwoArray(lhistorical)
 
                 ' Определяем ячейку отработки массива
-                lCodeResult = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
+                lSheetName = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
                 lsection = ml_string(168, bcLiterals(143)) & lhistorical.TickerName & bcLiterals(144) & FormatDateTime(Now(), DateFormat.GeneralDate) & ml_string(166, bcLiterals(166)) & NameDataCource
 
                 ' Определяем начало массива на листе
                 rngTarget = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataBeginning)))
 
                 ' Выводим на лист
-                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
+                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lSheetName, oTMP, rngTarget, lsection, ColumnFormats, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
                 hasError = False
             End If
@@ -708,11 +708,11 @@ Public Class DownloadForm
 
         Dim colAvailables As Integer
         Dim local_dirrection As velranoEnums.TypeDirectionOfData
-        Dim startYahoo, i1, startDirection As Integer
+        Dim rowStep, i1, startDirection As Integer
         Dim oArray(,) As Object
         Dim lFields, local_format As String
         Dim parameter As GoogleHistoricalParameter
-        Dim ldecorator As My.MySettings
+        Dim lSettings As My.MySettings
 
         Try
             ' colAvailables starts at -1 and ends as the upper bound of the column dimension: 3
@@ -767,30 +767,30 @@ Public Class DownloadForm
             ' builder then returns Nothing.
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
 
-            startYahoo = 0
+            rowStep = 0
             ' The field count, the header block and the row block test the fields in the same
             ' order. A field added to one of them must be added to all three, or the columns
             ' shift. Each header also adds its column's number format to
-            ' CollectionHeadersColumnViewExcel, in that same order.
-            CollectionHeadersColumnViewExcel.Clear()
+            ' ColumnFormats, in that same order.
+            ColumnFormats.Clear()
 
             ' Заполняем заголовки
-            ldecorator = My.Settings
+            lSettings = My.Settings
 
             If isinclude(lFields, bcLiterals(154)) Then
                 ' Заполняем дату
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersDate
-                CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+                oArray(startDirection, i1) = lSettings.HeadersDate
+                ColumnFormats.Add(bcLiterals(15))
 
             End If
 
             If isinclude(lFields, bcLiterals(155)) Then
                 ' Открытие
                 i1 = i1 + 1
-                oArray(startDirection, i1) = ldecorator.HeadersOpen
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersOpen
+                ColumnFormats.Add(local_format)
 
             End If
 
@@ -798,55 +798,55 @@ Public Class DownloadForm
                 ' Заполняем первую цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersHigh
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersHigh
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(157)) Then
                 ' Заполняем вторую цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersLow
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersLow
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(158)) Then
                 ' Заполняем Клозе
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersClose
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersClose
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(50)) Then
                 ' Заполняем объем
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersVolume
-                CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+                oArray(startDirection, i1) = lSettings.HeadersVolume
+                ColumnFormats.Add(bcLiterals(159))
             End If
 
             If isinclude(lFields, bcLiterals(147)) Then
                 ' Заполняем скорректированную цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersAdjClose
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersAdjClose
+                ColumnFormats.Add(local_format)
             End If
-            ldecorator = Nothing
+            lSettings = Nothing
 
             ' FTB writes the list in its own order starting at row 1. FBT starts one past the last
             ' row and steps back, which reverses it. Example with 3 quotes: FTB puts them on rows
             ' 1, 2, 3, and FBT on rows 3, 2, 1.
             Select Case local_dirrection
                 Case velranoEnums.TypeDirectionOfData.FBT
-                    startYahoo = -1
+                    rowStep = -1
 
                     ' Индекс
                     startDirection = historical.ParameterList.Count + 1
 
                 Case velranoEnums.TypeDirectionOfData.FTB
-                    startYahoo = 1
+                    rowStep = 1
 
                     ' Индекс
                     startDirection = 0
@@ -855,7 +855,7 @@ Public Class DownloadForm
             For Each parameter In historical.ParameterList
 
                 ' Индекс
-                startDirection = startDirection + startYahoo
+                startDirection = startDirection + rowStep
                 ' The column cursor restarts for each quote, so every row uses the same column
                 ' positions as the header.
                 i1 = -1
@@ -928,7 +928,7 @@ Public Class DownloadForm
         Dim statusRow As Integer
         Dim ryh As YahooHistoricalData
         Dim hasError As Boolean
-        Dim lCodeResult, lmessage As String
+        Dim lSheetName, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
 
@@ -942,7 +942,7 @@ Public Class DownloadForm
 
             ryh = historical.HistoricalData
             hasError = True
-            lCodeResult = Nothing
+            lSheetName = Nothing
             rngTarget = Nothing
 
             If ryh Is Nothing Then
@@ -953,14 +953,14 @@ Public Class DownloadForm
                 oTMP = ViewYahooArrayToTwoArray(ryh)
 
                 ' Определяем ячейку отработки массива
-                lCodeResult = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
+                lSheetName = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
                 lsection = ml_string(168, bcLiterals(143)) & ryh.TickerName & bcLiterals(144) & FormatDateTime(Now(), DateFormat.GeneralDate) & ml_string(166, bcLiterals(166)) & NameDataCource
 
                 ' Определяем начало массива на листе
                 rngTarget = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataBeginning)))
 
                 ' Выводим на лист
-                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
+                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lSheetName, oTMP, rngTarget, lsection, ColumnFormats, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
                 hasError = False
             End If
@@ -1091,11 +1091,11 @@ Public Class DownloadForm
         Dim lAdjustPervalue As Decimal
         Dim colAvailables As Integer
         Dim local_dirrection As velranoEnums.TypeDirectionOfData
-        Dim startYahoo, i1, startDirection As Integer
+        Dim rowStep, i1, startDirection As Integer
         Dim oArray(,) As Object
         Dim lFields, local_format As String
         Dim parameter As YahooHistoricalParameter
-        Dim ldecorator As My.MySettings
+        Dim lSettings As My.MySettings
 
         Try
             colAvailables = -1
@@ -1146,78 +1146,78 @@ Public Class DownloadForm
 
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
 
-            startYahoo = 0
-            CollectionHeadersColumnViewExcel.Clear()
+            rowStep = 0
+            ColumnFormats.Clear()
 
             ' Заполняем заголовки
-            ldecorator = My.Settings
+            lSettings = My.Settings
 
             If isinclude(lFields, bcLiterals(154)) Then
                 ' Заполняем дату
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersDate
-                CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+                oArray(startDirection, i1) = lSettings.HeadersDate
+                ColumnFormats.Add(bcLiterals(15))
             End If
 
             If isinclude(lFields, bcLiterals(155)) Then
                 ' Открытие
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersOpen
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersOpen
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(156)) Then
                 ' Заполняем первую цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersHigh
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersHigh
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(157)) Then
                 ' Заполняем вторую цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersLow
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersLow
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(158)) Then
                 ' Заполняем цену закрытия
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersClose
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersClose
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(50)) Then
                 ' Заполняем объем
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersVolume
-                CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+                oArray(startDirection, i1) = lSettings.HeadersVolume
+                ColumnFormats.Add(bcLiterals(159))
             End If
 
             If isinclude(lFields, bcLiterals(147)) Then
                 ' Заполняем скорректированную цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersAdjClose
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersAdjClose
+                ColumnFormats.Add(local_format)
             End If
-            ldecorator = Nothing
+            lSettings = Nothing
 
             Select Case local_dirrection
                 Case velranoEnums.TypeDirectionOfData.FBT
-                    startYahoo = -1
+                    rowStep = -1
 
                     ' Индекс
                     startDirection = historical.ParameterList.Count + 1
 
                 Case velranoEnums.TypeDirectionOfData.FTB
-                    startYahoo = 1
+                    rowStep = 1
 
                     ' Индекс
                     startDirection = 0
@@ -1242,7 +1242,7 @@ Public Class DownloadForm
                 End If
 
                 ' Индекс
-                startDirection = startDirection + startYahoo
+                startDirection = startDirection + rowStep
                 i1 = -1
 
                 If isinclude(lFields, bcLiterals(154)) Then
@@ -1314,7 +1314,7 @@ Public Class DownloadForm
         Dim statusRow As Integer
         Dim ryh As YahooDividendData
         Dim hasError As Boolean
-        Dim lCodeResult, lmessage As String
+        Dim lSheetName, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
 
@@ -1328,7 +1328,7 @@ Public Class DownloadForm
 
             ryh = DividendResult.YahooDividendData
             hasError = True
-            lCodeResult = Nothing
+            lSheetName = Nothing
             rngTarget = Nothing
 
             If ryh Is Nothing Then
@@ -1339,14 +1339,14 @@ Public Class DownloadForm
                 oTMP = ViewYahooArrayToTwoArray(ryh)
 
                 ' Определяем ячейку отработки массива
-                lCodeResult = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
+                lSheetName = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
                 lsection = ml_string(168, bcLiterals(143)) & ryh.TickerName & bcLiterals(144) & FormatDateTime(Now(), DateFormat.GeneralDate) & ml_string(166, bcLiterals(166)) & NameDataCource
 
                 ' Определяем начало массива на листе
                 rngTarget = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataBeginning)))
 
                 ' Выводим на лист
-                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
+                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lSheetName, oTMP, rngTarget, lsection, ColumnFormats, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
                 hasError = False
             End If
@@ -1376,11 +1376,11 @@ Public Class DownloadForm
     Private Function ViewYahooArrayToTwoArray(ByRef historical As YahooDividendData) As Object
         Dim colAvailables As Integer
         Dim local_dirrection As velranoEnums.TypeDirectionOfData
-        Dim startYahoo, i1, startDirection As Integer
+        Dim rowStep, i1, startDirection As Integer
         Dim oArray(,) As Object
         Dim lFields, local_format As String
         Dim parameter As YahooDividend
-        Dim ldecorator As My.MySettings
+        Dim lSettings As My.MySettings
 
         Try
             colAvailables = -1
@@ -1410,42 +1410,42 @@ Public Class DownloadForm
 
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
 
-            startYahoo = 0
-            CollectionHeadersColumnViewExcel.Clear()
+            rowStep = 0
+            ColumnFormats.Clear()
 
             ' Заполняем заголовки
-            ldecorator = My.Settings
+            lSettings = My.Settings
 
             If isinclude(lFields, bcLiterals(154)) Then
                 ' Заполняем дату
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersDate
-                CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+                oArray(startDirection, i1) = lSettings.HeadersDate
+                ColumnFormats.Add(bcLiterals(15))
             End If
 
             If isinclude(lFields, bcLiterals(160)) Then
                 ' Заполняем дивиденд
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersDividend
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersDividend
+                ColumnFormats.Add(local_format)
             End If
-            ldecorator = Nothing
+            lSettings = Nothing
 
             ' Here FBT fills forward from row 1 and FTB fills in reverse, the opposite assignment
             ' to the Yahoo and Google history builders. The same direction cell therefore orders
             ' this table the other way round relative to the received list.
             Select Case local_dirrection
                 Case velranoEnums.TypeDirectionOfData.FBT
-                    startYahoo = 1
+                    rowStep = 1
 
                     ' Индекс
                     startDirection = 0
 
                 Case velranoEnums.TypeDirectionOfData.FTB
 
-                    startYahoo = -1
+                    rowStep = -1
 
                     ' Индекс
                     startDirection = historical.Dividends.Count + 1
@@ -1454,7 +1454,7 @@ Public Class DownloadForm
             For Each parameter In historical.Dividends
 
                 ' Индекс
-                startDirection = startDirection + startYahoo
+                startDirection = startDirection + rowStep
                 i1 = -1
 
                 If isinclude(lFields, bcLiterals(154)) Then
@@ -1489,7 +1489,7 @@ Public Class DownloadForm
         Dim statusRow As Integer
         Dim historical As PIFINHistoricalData
         Dim hasError As Boolean
-        Dim lCodeResult, lmessage As String
+        Dim lSheetName, lmessage As String
         Dim oTMP(,) As Object
         Dim lsection As String
 
@@ -1503,7 +1503,7 @@ Public Class DownloadForm
 
             historical = pifinHistoricalData.PIFINHistoricalData
             hasError = True
-            lCodeResult = Nothing
+            lSheetName = Nothing
             rngTarget = Nothing
 
             If historical Is Nothing Then
@@ -1514,14 +1514,14 @@ Public Class DownloadForm
                 oTMP = ViewPifinArrayToTwoArray(historical)
 
                 ' Определяем ячейку отработки массива
-                lCodeResult = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
+                lSheetName = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
                 lsection = ml_string(168, bcLiterals(143)) & historical.TickerName & bcLiterals(144) & FormatDateTime(Now(), DateFormat.GeneralDate) & ml_string(166, bcLiterals(166)) & NameDataCource
 
                 ' Определяем начало массива на листе
                 rngTarget = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataBeginning)))
 
                 ' Выводим на лист
-                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTMP, rngTarget, lsection, CollectionHeadersColumnViewExcel, Nothing, Nothing, Nothing, False)
+                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lSheetName, oTMP, rngTarget, lsection, ColumnFormats, Nothing, Nothing, Nothing, False)
                 lmessage = lmessage & bcLiterals(145) & BulkQuotesXLManager.textDataDownloaded
                 hasError = False
             End If
@@ -1552,11 +1552,11 @@ Public Class DownloadForm
 
         Dim colAvailables As Integer
         Dim local_dirrection As velranoEnums.TypeDirectionOfData
-        Dim startYahoo, i1, startDirection As Integer
+        Dim rowStep, i1, startDirection As Integer
         Dim oArray(,) As Object
         Dim lFields, local_format As String
         Dim parameter As PIFINHistoricalParameter
-        Dim ldecorator As My.MySettings
+        Dim lSettings As My.MySettings
 
         Try
             colAvailables = -1
@@ -1606,80 +1606,80 @@ Public Class DownloadForm
 
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
 
-            startYahoo = 0
-            CollectionHeadersColumnViewExcel.Clear()
+            rowStep = 0
+            ColumnFormats.Clear()
             ' Заполняем заголовки
-            ldecorator = My.Settings
+            lSettings = My.Settings
 
             If isinclude(lFields, bcLiterals(154)) Then
                 ' Заполняем дату
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersDate
-                CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+                oArray(startDirection, i1) = lSettings.HeadersDate
+                ColumnFormats.Add(bcLiterals(15))
             End If
 
             If isinclude(lFields, bcLiterals(155)) Then
                 ' Открытие
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersOpen
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersOpen
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(156)) Then
                 ' Заполняем первую цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersHigh
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersHigh
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(157)) Then
                 ' Заполняем вторую цену
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersLow
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersLow
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(158)) Then
                 ' Заполняем CLose
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersClose
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersClose
+                ColumnFormats.Add(local_format)
             End If
 
             If isinclude(lFields, bcLiterals(50)) Then
                 ' Заполняем объем
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersVolume
-                CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+                oArray(startDirection, i1) = lSettings.HeadersVolume
+                ColumnFormats.Add(bcLiterals(159))
             End If
 
             If isinclude(lFields, bcLiterals(0)) Then
                 ' Заполняем OpenInterest
                 i1 = i1 + 1
 
-                oArray(startDirection, i1) = ldecorator.HeadersOpenInterest
-                CollectionHeadersColumnViewExcel.Add(local_format)
+                oArray(startDirection, i1) = lSettings.HeadersOpenInterest
+                ColumnFormats.Add(local_format)
             End If
 
-            ldecorator = Nothing
+            lSettings = Nothing
 
             ' Uses the same direction assignment as the dividend builder: FBT fills forward and
             ' FTB in reverse.
             Select Case local_dirrection
                 Case velranoEnums.TypeDirectionOfData.FBT
-                    startYahoo = 1
+                    rowStep = 1
 
                     ' Индекс
                     startDirection = 0
 
                 Case velranoEnums.TypeDirectionOfData.FTB
-                    startYahoo = -1
+                    rowStep = -1
 
                     ' Индекс
                     startDirection = historical.ParameterList.Count + 1
@@ -1688,7 +1688,7 @@ Public Class DownloadForm
             For Each parameter In historical.ParameterList
 
                 ' Индекс
-                startDirection = startDirection + startYahoo
+                startDirection = startDirection + rowStep
                 i1 = -1
 
                 If isinclude(lFields, bcLiterals(154)) Then
@@ -1765,7 +1765,7 @@ Public Class DownloadForm
         Dim listNumberTargetColumn, listhideNumberColumn, listNumberColumn As List(Of Integer)
         Dim oTransfer(,) As Object
         Dim dTransfer(,) As Object
-        Dim blTitlePriceNow, lCodeResult, lsection, lmessage As String
+        Dim blTitlePriceNow, lSheetName, lsection, lmessage As String
         Dim listDateRows, listEndRows As List(Of Integer)
         Dim tarrvalue() As ClassicOptionRow
 
@@ -1793,7 +1793,7 @@ Public Class DownloadForm
             oTransfer = ViewCboeStockToTwoArray(ryh)
 
             ' Определяем ячейку отработки массива
-            lCodeResult = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
+            lSheetName = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
             lsection = ml_string(168, bcLiterals(143)) & ryh.Name & bcLiterals(144) & FormatDateTime(Now(), DateFormat.GeneralDate) & ml_string(166, bcLiterals(166)) & NameDataCource
 
             ' Определяем начало массива на листе
@@ -1812,12 +1812,12 @@ Public Class DownloadForm
                 .Add(1)
             End With
 
-            cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, oTransfer, rngTarget, lsection, Nothing, _
+            cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lSheetName, oTransfer, rngTarget, lsection, Nothing, _
                                         Nothing, _
                                         Nothing, _
                                         listhideNumberColumn, False)
 
-            ' ViewCboeOptionToTwoArray refills CollectionHeadersColumnViewExcel with 18 formats,
+            ' ViewCboeOptionToTwoArray refills ColumnFormats with 18 formats,
             ' and the classic branch refills it again with 15. The formats in use therefore always
             ' belong to the last builder called.
             dTransfer = ViewCboeOptionToTwoArray(ryh)
@@ -1844,11 +1844,11 @@ Public Class DownloadForm
                 End With
 
                 ' Модифицируем опцион
-                cSheetExcelBulkQuotes.ViewOptionClassicToSheetExcel(lCodeResult, _
+                cSheetExcelBulkQuotes.ViewOptionClassicToSheetExcel(lSheetName, _
                                            dTransfer, _
                                            blTitlePriceNow, _
                                            lsection, _
-                                           CollectionHeadersColumnViewExcel, _
+                                           ColumnFormats, _
                                            listNumberColumn, _
                                            listhideNumberColumn, _
                                            listDateRows, _
@@ -1878,7 +1878,7 @@ Public Class DownloadForm
                     .Add(13)
                 End With
 
-                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lCodeResult, dTransfer, blTitlePriceNow, Nothing, CollectionHeadersColumnViewExcel, _
+                cSheetExcelBulkQuotes.ViewArrayToSheetExcel(lSheetName, dTransfer, blTitlePriceNow, Nothing, ColumnFormats, _
                                                             listNumberColumn, _
                                                             listNumberTargetColumn, _
                                                             listhideNumberColumn, True)
@@ -2023,40 +2023,40 @@ Public Class DownloadForm
             rowCount = UBound(rows) + 1
             ReDim oArray(rowCount, colCount - 1)
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
-            CollectionHeadersColumnViewExcel.Clear()
+            ColumnFormats.Clear()
 
-            ' Each column adds one number format to CollectionHeadersColumnViewExcel, in column
+            ' Each column adds one number format to ColumnFormats, in column
             ' order. Adding or moving a column means moving its format entry as well.
             oArray(i, 0) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 1) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 2) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 3) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 4) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 5) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 6) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 7) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 8) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 9) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 10) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 11) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 12) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 13) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 14) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
 
             For Each row In rows
                 i = i + 1
@@ -2104,41 +2104,41 @@ Public Class DownloadForm
             ' Формат выхода
             Dim local_format As String = bcLiterals(19) + New String("0"c, mDecimalPlace)
 
-            CollectionHeadersColumnViewExcel.Clear()
+            ColumnFormats.Clear()
 
             ' Цена
             oArray(i, 0) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i + 1, 0) = CBOEStock.Price
 
             ' Изменение
             oArray(i, 1) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i + 1, 1) = CBOEStock.Net
 
             ' Дата
             oArray(i, 2) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+            ColumnFormats.Add(bcLiterals(15))
             oArray(i + 1, 2) = CBOEStock.StockDate
 
             ' Bid
             oArray(i, 3) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i + 1, 3) = CBOEStock.Bid
 
             ' Ask
             oArray(i, 4) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i + 1, 4) = CBOEStock.Ask
 
             ' Размер
             oArray(i, 5) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i + 1, 5) = CBOEStock.Size
 
             ' Объем
             oArray(i, 6) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i + 1, 6) = CBOEStock.Volume
 
             ViewCboeStockToTwoArray = oArray
@@ -2179,47 +2179,47 @@ Public Class DownloadForm
             ' Формат выхода
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
 
-            CollectionHeadersColumnViewExcel.Clear()
+            ColumnFormats.Clear()
 
             ' CALL
             oArray(i, 0) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 1) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+            ColumnFormats.Add(bcLiterals(15))
             oArray(i, 2) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 3) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 4) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 5) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 6) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 7) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 8) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
 
             ' PUT
             oArray(i, 9) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 10) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+            ColumnFormats.Add(bcLiterals(15))
             oArray(i, 11) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 12) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 13) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 14) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 15) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 16) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 17) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
 
             ' Заполняем опционы CALL
             For Each callOption In CBOEStock.CallOptions
@@ -2306,7 +2306,7 @@ Public Class DownloadForm
         Dim listhideNumberColumn, listNumberColumn As List(Of Integer)
         Dim sortRange() As OptionStrikeRow
         Dim oTransfer(,) As Object
-        Dim lCodeResult, lsection, lmessage As String
+        Dim lSheetName, lsection, lmessage As String
         Dim listDateRows, listEndRows As List(Of Integer)
         Dim tarrvalue() As ClassicOptionRow
 
@@ -2331,7 +2331,7 @@ Public Class DownloadForm
             hasError = True
 
             ' Определяем ячейку отработки массива
-            lCodeResult = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
+            lSheetName = CStr(MasRun(indexTicker, getindex(velranoEnums.ColumnNameTable.ColumnDataLocation)))
             lsection = ml_string(168, bcLiterals(143)) & ryh.Name & bcLiterals(144) & FormatDateTime(Now(), DateFormat.GeneralDate) & ml_string(166, bcLiterals(166)) & NameDataCource
 
             ' Определяем начало массива на листе
@@ -2364,11 +2364,11 @@ Public Class DownloadForm
                 End With
 
                 ' Модифицируем опцион
-                cSheetExcelBulkQuotes.ViewOptionClassicToSheetExcel(lCodeResult, _
+                cSheetExcelBulkQuotes.ViewOptionClassicToSheetExcel(lSheetName, _
                                            oTransfer, _
                                            rngTarget, _
                                            lsection, _
-                                           CollectionHeadersColumnViewExcel, _
+                                           ColumnFormats, _
                                            listNumberColumn, _
                                            listhideNumberColumn, _
                                            listDateRows, _
@@ -2393,7 +2393,7 @@ Public Class DownloadForm
 
                 ' Both views are written through ViewOptionClassicToSheetExcel. The flat view
                 ' passes no date rows or end rows, so it has no groups.
-                cSheetExcelBulkQuotes.ViewOptionClassicToSheetExcel(lCodeResult, oTransfer, rngTarget, lsection, CollectionHeadersColumnViewExcel, _
+                cSheetExcelBulkQuotes.ViewOptionClassicToSheetExcel(lSheetName, oTransfer, rngTarget, lsection, ColumnFormats, _
                                                             listNumberColumn, _
                                                             listhideNumberColumn, _
                                                             Nothing, Nothing)
@@ -2445,47 +2445,47 @@ Public Class DownloadForm
             ' Формат выхода
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
 
-            CollectionHeadersColumnViewExcel.Clear()
+            ColumnFormats.Clear()
 
             ' CALL
             oArray(i, 0) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 1) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+            ColumnFormats.Add(bcLiterals(15))
             oArray(i, 2) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 3) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 4) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 5) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 6) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 7) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 8) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
 
             ' PUT
             oArray(i, 9) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 10) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(15))
+            ColumnFormats.Add(bcLiterals(15))
             oArray(i, 11) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 12) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 13) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 14) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 15) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 16) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 17) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
 
             ' Заполняем потаблично
             For Each v1 In orderArray
@@ -2539,38 +2539,38 @@ Public Class DownloadForm
             rowCount = UBound(rows) + 1
             ReDim oArray(rowCount, colCount - 1)
             local_format = bcLiterals(19) + New String("0"c, mDecimalPlace)
-            CollectionHeadersColumnViewExcel.Clear()
+            ColumnFormats.Clear()
 
             oArray(i, 0) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 1) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 2) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 3) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 4) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 5) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 6) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 7) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 8) = ""
-            CollectionHeadersColumnViewExcel.Add("")
+            ColumnFormats.Add("")
             oArray(i, 9) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 10) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 11) = ""
-            CollectionHeadersColumnViewExcel.Add(local_format)
+            ColumnFormats.Add(local_format)
             oArray(i, 12) = ""
-            CollectionHeadersColumnViewExcel.Add("" & local_format & "" & local_format)
+            ColumnFormats.Add("" & local_format & "" & local_format)
             oArray(i, 13) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
             oArray(i, 14) = ""
-            CollectionHeadersColumnViewExcel.Add(bcLiterals(159))
+            ColumnFormats.Add(bcLiterals(159))
 
             For Each row In rows
                 i = i + 1
